@@ -1,0 +1,51 @@
+Partial Class CTActionCenter
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabControlExt_ActionCenter As HZH_Controls.Controls.TabControlExt
+    Friend WithEvents 日誌上傳 As TabPage
+    Friend WithEvents Guna2Elipse1 As Guna.UI2.WinForms.Guna2Elipse
+    Friend WithEvents Guna2DragControl1 As Guna.UI2.WinForms.Guna2DragControl
+    Friend WithEvents Guna2Panel5 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_Log_Upload_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_Log_Upload_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Lab_Log_Upload As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox4 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents 問題回報 As TabPage
+    Friend WithEvents Guna2Panel6 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents TB_ProblemMsg As Guna.UI2.WinForms.Guna2TextBox
+    Friend WithEvents Btn_Log_ProblemUpload_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_Log_ProblemUpload_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2CirclePictureBox5 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents 軟體更新 As System.Windows.Forms.TabPage
+    Friend WithEvents Guna2Panel7 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_OnlineUpdate_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_OnlineUpdate_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2HtmlLabel7 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox6 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents 還原備份 As System.Windows.Forms.TabPage
+    Friend WithEvents Guna2Panel8 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_ReBackup_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_ReBackup_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2HtmlLabel8 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox1 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents BindingSource_GroupSignal As System.Windows.Forms.BindingSource
+    Friend WithEvents Guna2Transition1 As Guna.UI2.WinForms.Guna2Transition
+    Friend WithEvents 刪除訊號 As System.Windows.Forms.TabPage
+    Friend WithEvents Guna2Panel11 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2CirclePictureBox9 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents Lab_DelectList As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Btn_Del_Signal_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_Del_Signal_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Lab_Del_Signal As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox8 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents 免責聲明 As System.Windows.Forms.TabPage
+    Friend WithEvents Panel_TradSwitch As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_TradSwitch_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_TradSwitch_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2HtmlLabel11 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox11 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents 同步補單 As System.Windows.Forms.TabPage
+    Friend WithEvents Guna2Panel16 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Lab_AccNo As Label
+    Friend WithEvents Guna2CircleButton4 As Guna.UI2.WinForms.Guna2CircleButton
+End Class

@@ -1,0 +1,55 @@
+Partial Class CTActionCenter
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Btn_OrderSync_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_OrderSync_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Lab_OrderSync As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents 查無訊號 As TabPage
+    Friend WithEvents Guna2Panel17 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_NoSignal_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Lab_NoSignal As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox12 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents 查無庫存 As TabPage
+    Friend WithEvents Guna2Panel18 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_NoAccQty_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Lab_NoAccQty As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox13 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents 同步清倉 As TabPage
+    Friend WithEvents Guna2Panel19 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Lab_AccNo_Close As Label
+    Friend WithEvents Guna2CircleButton5 As Guna.UI2.WinForms.Guna2CircleButton
+    Friend WithEvents Btn_OrderClose_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_OrderClose_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Lab_OrderClose As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents 系統登出 As TabPage
+    Friend WithEvents Guna2Panel20 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_Exit_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_Exit_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2HtmlLabel12 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox14 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents Guna2Panel21 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2Transition2 As Guna.UI2.WinForms.Guna2Transition
+    Friend WithEvents Guna2DragControl2 As Guna.UI2.WinForms.Guna2DragControl
+    Friend WithEvents CheckBox_OrderSync As Guna.UI2.WinForms.Guna2CheckBox
+    Friend WithEvents CheckBox_OrderClose As Guna.UI2.WinForms.Guna2CheckBox
+    Friend WithEvents 批量刪除群組 As TabPage
+    Friend WithEvents Guna2Panel23 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2CirclePictureBox17 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents Guna2HtmlLabel15 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Btn_Del_GroupList_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_Del_GroupList_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Lab_Del_SignalList As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox18 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents 批量刪除策略 As TabPage
+    Friend WithEvents Guna2Panel15 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2CirclePictureBox15 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents Guna2HtmlLabel13 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Btn_Strategy_Cancel As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_DelStrategy_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Lab_Del_STrategyList As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox16 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents Guna2BorderlessForm1 As Guna.UI2.WinForms.Guna2BorderlessForm
+    Friend WithEvents TV同步訊號 As TabPage
+    Friend WithEvents Guna2Panel24 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_TV_Sync_Cancel As Guna.UI2.WinForms.Guna2Button
+End Class

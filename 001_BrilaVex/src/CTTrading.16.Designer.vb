@@ -1,0 +1,55 @@
+Partial Class CTTrading
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Tag_StopLoss_USD As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Lab_StopWinMoney_USD As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Tag_StopWin_USD As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Lab_Acc_SumProfit_USD As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel47 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Lab_Acc_Profit_USD As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Lab_Acc_Money_USD As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel52 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel83 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Timer_Disconnect As Timer
+    Friend WithEvents BindingSource_Group_Signal As BindingSource
+    Friend WithEvents DataGridView_Group_Signal As Guna.UI2.WinForms.Guna2DataGridView
+    Friend WithEvents Btn_Strategy_Connect As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_Broker_Connect As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents DragControl2 As Guna.UI2.WinForms.Guna2DragControl
+    Friend WithEvents Btn_Broker_Cast As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2HtmlLabel1 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents BindingSource_OrderNO As BindingSource
+    Friend WithEvents Timer_ROD_Check As Timer
+    Friend WithEvents Timer_GetNewSignal As Timer
+    Friend WithEvents Timer_Create_Check As Timer
+    Friend WithEvents Guna2Panel2 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Lab_APISeconds As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2ImageButton4 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2RatingStar1 As Guna.UI2.WinForms.Guna2RatingStar
+    Friend WithEvents Label11 As Label
+    Friend WithEvents Guna2HtmlLabel10 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents UcTrackBar_APISeconds As HZH_Controls.Controls.UCTrackBar
+    Friend WithEvents Guna2HtmlToolTip1 As Guna.UI2.WinForms.Guna2HtmlToolTip
+    Friend WithEvents ShowBtn_StopLossMoney_USD As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents ShowBtn_StopWinMoney_USD As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents ShowBtn_StopLossMoney_TWD As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents ShowBtn_StopWinMoney_TWD As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents ShowBtn_Strategy_Connect As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents ShowBtn_Broker_Connect As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Timer_OrderNotSyncToNotice As Timer
+    Friend WithEvents Timer_CheckOrderQty As Timer
+    Friend WithEvents Guna2HScrollBar_Signal_List As Guna.UI2.WinForms.Guna2HScrollBar
+    Friend WithEvents Btn_庫存_Dn As Guna.UI2.WinForms.Guna2GradientCircleButton
+    Friend WithEvents Btn_庫存_Up As Guna.UI2.WinForms.Guna2GradientCircleButton
+    Friend WithEvents Btn_訊號_Dn As Guna.UI2.WinForms.Guna2GradientCircleButton
+    Friend WithEvents Btn_訊號_Up As Guna.UI2.WinForms.Guna2GradientCircleButton
+    Friend WithEvents Btn_均價_Dn As Guna.UI2.WinForms.Guna2GradientCircleButton
+    Friend WithEvents Btn_均價_Up As Guna.UI2.WinForms.Guna2GradientCircleButton
+    Friend WithEvents Btn_代碼_Dn As Guna.UI2.WinForms.Guna2GradientCircleButton
+    Friend WithEvents Btn_代碼_Up As Guna.UI2.WinForms.Guna2GradientCircleButton
+    Friend WithEvents Guna2HtmlLabel31 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Btn_更新時間_Dn As Guna.UI2.WinForms.Guna2GradientCircleButton
+    Friend WithEvents Btn_更新時間_Up As Guna.UI2.WinForms.Guna2GradientCircleButton
+    Friend WithEvents Panel_TotalStatus As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Lab_TotalStatus As Guna.UI2.WinForms.Guna2HtmlLabel
+End Class

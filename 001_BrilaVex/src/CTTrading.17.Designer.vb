@@ -1,0 +1,63 @@
+Partial Class CTTrading
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Btn_TotalStatus As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Timer_ReSetMoneymanage As Timer
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents Btn_Start2 As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Btn_ShowDueday As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Timer_CheckSendOrder As Timer
+    Friend WithEvents DragControl3 As Guna.UI2.WinForms.Guna2DragControl
+    Friend WithEvents Lab_CheckTrading As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Pan_CheckTrading As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2Panel4 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2HtmlLabel5 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel11 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents ContextMenuStrip_GroupList As Guna.UI2.WinForms.Guna2ContextMenuStrip
+    Friend WithEvents 顯示交易模組欄位 As ToolStripMenuItem
+    Friend WithEvents 顯示最大口數 As ToolStripMenuItem
+    Friend WithEvents 顯示調控比例 As ToolStripMenuItem
+    Friend WithEvents 顯示評分數值 As ToolStripMenuItem
+    Friend WithEvents 顯示權重數值 As ToolStripMenuItem
+    Friend WithEvents 顯示模擬交易狀態 As ToolStripMenuItem
+    Friend WithEvents 顯示交易時段狀態 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents 批量刪除群組 As ToolStripMenuItem
+    Friend WithEvents 顯示使用權重狀態 As ToolStripMenuItem
+    Friend WithEvents WinProgress_UpdateAcc As Guna.UI2.WinForms.Guna2WinProgressIndicator
+    Friend WithEvents Timer_UpdateAcc As Timer
+    Friend WithEvents Guna2Panel3 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2ImageButton7 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2RatingStar2 As Guna.UI2.WinForms.Guna2RatingStar
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Guna2HtmlLabel18 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Btn_Setup_eToro As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents 帳戶選擇權 As TabPage
+    Friend WithEvents NotificationPaint_OPCount As Guna.UI2.WinForms.Guna2NotificationPaint
+    Friend WithEvents Guna2VScrollBar_Account_OP As Guna.UI2.WinForms.Guna2VScrollBar
+    Friend WithEvents Guna2HScrollBar_Account_OP As Guna.UI2.WinForms.Guna2HScrollBar
+    Friend WithEvents DataGridView_Account_OP As Guna.UI2.WinForms.Guna2DataGridView
+    Friend WithEvents BindingSource_Account_OP As BindingSource
+    Friend WithEvents Guna2Panel7 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2Button1 As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Lab_OPCopyTrading As Label
+    Friend WithEvents Guna2Panel8 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Switch_OPCopyTrading As MaterialSkin.Controls.MaterialSwitch
+    Friend WithEvents Guna2HtmlLabel20 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2ImageButton8 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2RatingStar3 As Guna.UI2.WinForms.Guna2RatingStar
+    Friend WithEvents Label13 As Label
+    Friend WithEvents Guna2HtmlLabel21 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Column27 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn13 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn15 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn21 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn16 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn17 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn24 As DataGridViewTextBoxColumn
+    Friend WithEvents 狀態 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewImageColumn2 As DataGridViewImageColumn
+    Friend WithEvents Column24 As DataGridViewImageColumn
+
+End Class

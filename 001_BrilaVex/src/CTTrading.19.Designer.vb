@@ -1,0 +1,57 @@
+Partial Class CTTrading
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DataGridView_SignalSetup As Guna.UI2.WinForms.Guna2DataGridView
+    Friend WithEvents Lab_List_SelectQty As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Btn_SignalSetup1_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents TB_SignalPath As Guna.UI2.WinForms.Guna2TextBox
+    Friend WithEvents 訊號設定2 As TabPage
+    Friend WithEvents Guna2Panel29 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_JoinGroup As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_CreatGroup As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents TabControl_群組建立條件 As HZH_Controls.Controls.TabControlExt
+    Friend WithEvents 建立群組 As TabPage
+    Friend WithEvents TB_CreateSingleGroupName As Guna.UI2.WinForms.Guna2TextBox
+    Friend WithEvents 加入群組 As TabPage
+    Friend WithEvents Cmb_StrategyGroup As Guna.UI2.WinForms.Guna2ComboBox
+    Friend WithEvents Btn_SignalSetup2_Back As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_SignalSetup2_OK As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents 設定完畢 As TabPage
+    Friend WithEvents Btn_SignalSetup_Leave As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Lab_Strategy_CreateOK As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2CirclePictureBox16 As Guna.UI2.WinForms.Guna2CirclePictureBox
+    Friend WithEvents ProgressBar_Load As Guna.UI2.WinForms.Guna2ProgressBar
+    Friend WithEvents ContextMenuStrip_SignalSetup As Guna.UI2.WinForms.Guna2ContextMenuStrip
+    Friend WithEvents 批量選取 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents 批量取消 As ToolStripMenuItem
+    Friend WithEvents BindingSource_SignalSetup As BindingSource
+    Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
+    Friend WithEvents Guna2Transition1 As Guna.UI2.WinForms.Guna2Transition
+    Friend WithEvents Timer_Runing As Timer
+    Friend WithEvents Guna2Panel30 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Label_Switch As Label
+    Friend WithEvents Btn_07 As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Guna2Panel31 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Switch_DLL As MaterialSkin.Controls.MaterialSwitch
+    Friend WithEvents Guna2ImageButton9 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2RatingStar4 As Guna.UI2.WinForms.Guna2RatingStar
+    Friend WithEvents Label28 As Label
+    Friend WithEvents Guna2HtmlLabel33 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Label29 As Label
+    Friend WithEvents Guna2Panel32 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents TrackBar_ScanTime As HZH_Controls.Controls.UCTrackBar
+    Friend WithEvents Btn_08 As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Lab_ReadSeconds As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2ImageButton10 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2RatingStar5 As Guna.UI2.WinForms.Guna2RatingStar
+    Friend WithEvents Label30 As Label
+    Friend WithEvents Guna2HtmlLabel38 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2Panel33 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_06 As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Label41 As Label
+    Friend WithEvents TB_Continuous As Guna.UI2.WinForms.Guna2TextBox
+    Friend WithEvents Label_Continuous As Label
+    Friend WithEvents Label31 As Label
+    Friend WithEvents Guna2Panel34 As Guna.UI2.WinForms.Guna2Panel
+End Class

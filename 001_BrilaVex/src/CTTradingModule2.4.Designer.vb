@@ -1,0 +1,57 @@
+Partial Class CTTradingModule2
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Guna2HtmlToolTip1 As Guna.UI2.WinForms.Guna2HtmlToolTip
+    Friend WithEvents Guna2DragControl1 As Guna.UI2.WinForms.Guna2DragControl
+    Friend WithEvents BindingSource_Settlement As BindingSource
+    Friend WithEvents Guna2Elipse1 As Guna.UI2.WinForms.Guna2Elipse
+    Friend WithEvents Btn_BackPage As Guna.UI2.WinForms.Guna2CircleButton
+    Friend WithEvents Label8 As Label
+    Friend WithEvents CircleBtn_OrderSetup As Guna.UI2.WinForms.Guna2CircleButton
+    Friend WithEvents Btn_OrderSetup_Settlement As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_OrderSetup_Qty As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_OrderSetup_Type As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_OrderSetup_Symb As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2Panel36 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents TabControl_OrderSetup As HZH_Controls.Controls.TabControlExt
+    Friend WithEvents 下單商品設定 As TabPage
+    Friend WithEvents Btn_UpdateSymbList As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_FFProduct As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Btn_FProduct As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Guna2Separator15 As Guna.UI2.WinForms.Guna2Separator
+    Friend WithEvents Guna2HtmlLabel57 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2Separator12 As Guna.UI2.WinForms.Guna2Separator
+    Friend WithEvents Guna2HtmlLabel56 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents ComboBox_Product As Guna.UI2.WinForms.Guna2ComboBox
+    Friend WithEvents ComboBox_Exchange As Guna.UI2.WinForms.Guna2ComboBox
+    Friend WithEvents Guna2HtmlLabel54 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel55 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents 下單口數設定 As TabPage
+    Friend WithEvents Guna2ImageButton21 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Chk_Correction As Guna.UI2.WinForms.Guna2CheckBox
+    Friend WithEvents Guna2ImageButton19 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2ImageButton18 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2ImageButton16 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2ImageButton17 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2ImageButton15 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents TB_RatioValue As Guna.UI2.WinForms.Guna2TextBox
+    Friend WithEvents UpDown_Max As Guna.UI2.WinForms.Guna2NumericUpDown
+    Friend WithEvents Guna2HtmlLabel91 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2Separator14 As Guna.UI2.WinForms.Guna2Separator
+    Friend WithEvents UpDown_RatioLimitQty As Guna.UI2.WinForms.Guna2NumericUpDown
+    Friend WithEvents Guna2Panel44 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2Button18 As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2HtmlLabel70 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents UpDown_ratio As Guna.UI2.WinForms.Guna2NumericUpDown
+    Friend WithEvents UpDown_RatioSTQty As Guna.UI2.WinForms.Guna2NumericUpDown
+    Friend WithEvents Guna2Separator13 As Guna.UI2.WinForms.Guna2Separator
+    Friend WithEvents Guna2HtmlLabel61 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel72 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel73 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel63 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents MaxSwitch As Guna.UI2.WinForms.Guna2ToggleSwitch
+    Friend WithEvents Guna2HtmlLabel69 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel64 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Btn_Normal As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Btn_Proportion As Guna.UI2.WinForms.Guna2GradientButton
+End Class

@@ -1,0 +1,56 @@
+Partial Class CTTradingModule2
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents 下單方式設定 As TabPage
+    Friend WithEvents Guna2ImageButton26 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Chk_DayTrad As Guna.UI2.WinForms.Guna2CheckBox
+    Friend WithEvents Guna2ImageButton22 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2ImageButton24 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Guna2HtmlLabel89 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Switch_UnsoldToMarket As Guna.UI2.WinForms.Guna2ToggleSwitch
+    Friend WithEvents Guna2HtmlLabel90 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel75 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Switch_OrderDeletion As Guna.UI2.WinForms.Guna2ToggleSwitch
+    Friend WithEvents Guna2HtmlLabel74 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2HtmlLabel78 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents UpDown_Sec As Guna.UI2.WinForms.Guna2NumericUpDown
+    Friend WithEvents Switch_MarketClosing As Guna.UI2.WinForms.Guna2ToggleSwitch
+    Friend WithEvents UpDown_Price As Guna.UI2.WinForms.Guna2NumericUpDown
+    Friend WithEvents Guna2HtmlLabel77 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Switch_PriceIncrease As Guna.UI2.WinForms.Guna2ToggleSwitch
+    Friend WithEvents Btn_LMarket As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Guna2HtmlLabel85 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Switch_PMarket As Guna.UI2.WinForms.Guna2ToggleSwitch
+    Friend WithEvents Btn_Market As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Guna2Panel45 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2Button14 As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2HtmlLabel76 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2Separator17 As Guna.UI2.WinForms.Guna2Separator
+    Friend WithEvents Guna2HtmlLabel87 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2Panel38 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Btn_Save As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2HtmlLabel58 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Pan_SymbSetup As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2VScrollBar_Module As Guna.UI2.WinForms.Guna2VScrollBar
+    Friend WithEvents 下單換倉設定 As TabPage
+    Friend WithEvents Btn_FFProduct_Settlement As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Guna2HtmlLabel96 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2Separator18 As Guna.UI2.WinForms.Guna2Separator
+    Friend WithEvents Btn_FProduct_Settlement As Guna.UI2.WinForms.Guna2GradientButton
+    Friend WithEvents Btn_UpdateSymbSettList As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2HtmlLabel1 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents UpDown_earlyDay As Guna.UI2.WinForms.Guna2NumericUpDown
+    Friend WithEvents Guna2Panel47 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents DataGridView_Settlement As Guna.UI2.WinForms.Guna2DataGridView
+    Friend WithEvents Guna2Panel46 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2Panel43 As Guna.UI2.WinForms.Guna2Panel
+    Friend WithEvents Guna2Button17 As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Guna2HtmlLabel59 As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2ImageButton20 As Guna.UI2.WinForms.Guna2ImageButton
+    Friend WithEvents Lab_StrategyGroupName As Guna.UI2.WinForms.Guna2HtmlLabel
+    Friend WithEvents Guna2DragControl2 As Guna.UI2.WinForms.Guna2DragControl
+    Friend WithEvents Guna2MessageDialog1 As Guna.UI2.WinForms.Guna2MessageDialog
+    Friend WithEvents Btn_AddSymb As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_AddSettlemet As Guna.UI2.WinForms.Guna2Button
+    Friend WithEvents Btn_Del_symbCode As Guna.UI2.WinForms.Guna2ImageButton
+End Class

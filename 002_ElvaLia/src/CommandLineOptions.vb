@@ -301,4 +301,39 @@ Partial Public NotInheritable Class CommandLineOptions
         Dim installedVersion = ReadInstalledVersionOrEmpty(executablePath)
         Return If(String.IsNullOrWhiteSpace(installedVersion), LegacyFallbackVersion, installedVersion)
     End Function
+
+    ''' <summary>
+    ''' The file version of the main program, or "" when the file is missing, unreadable or has no
+    ''' version resource.
+    ''' </summary>
+    Friend Shared Function ReadInstalledVersionOrEmpty(executablePath As String) As String
+        Try
+            If String.IsNullOrWhiteSpace(executablePath) OrElse Not IO.File.Exists(executablePath) Then Return String.Empty
+            Dim info = Diagnostics.FileVersionInfo.GetVersionInfo(executablePath)
+            If info.FileMajorPart = 0 AndAlso info.FileMinorPart = 0 AndAlso info.FileBuildPart = 0 Then Return String.Empty
+            Return String.Format(CultureInfo.InvariantCulture, "{0}.{1}.{2}", info.FileMajorPart, info.FileMinorPart, info.FileBuildPart)
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' 舊版主程式啟動更新器前會在 DB\UpdateStatus（DataTable.WriteXml）寫入一列：UpdateKey 為
+    ''' 安裝目錄 &amp; "\DB\ElvaLiaStatus"，更新狀態為「執行更新」。讀不到就當作沒有請求。
+    ''' </summary>
+    Friend Shared Function HasLegacyUpdateRequest(installRoot As String) As Boolean
+        Try
+            Dim statusPath = IO.Path.Combine(installRoot, "DB", "UpdateStatus")
+            If Not IO.File.Exists(statusPath) Then Return False
+            Using statusTable As New DataTable("UpdateStatus")
+                statusTable.Columns.Add("更新狀態", GetType(String))
+                statusTable.Columns.Add("UpdateKey", GetType(String))
+                statusTable.ReadXml(statusPath)
+                Dim updateKey = installRoot & "\DB\ElvaLiaStatus"
+                Return statusTable.Rows.Cast(Of DataRow)().Any(Function(row) String.Equals(Convert.ToString(row("UpdateKey")), updateKey, StringComparison.OrdinalIgnoreCase) AndAlso Convert.ToString(row("更新狀態")) = "執行更新")
+            End Using
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 End Class

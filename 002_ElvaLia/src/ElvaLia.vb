@@ -328,6 +328,25 @@ Public NotInheritable Partial Class UpdateInstaller
         Throw New ArgumentNullException(parameterName)
     End Function
 
+    Friend Shared Sub TrySetHidden(path As String)
+        ' 隱藏 .elvalia 只是外觀，失敗不影響更新。
+        Try
+            Dim folder As New DirectoryInfo(path)
+            If folder.Exists Then folder.Attributes = folder.Attributes Or FileAttributes.Hidden
+        Catch ex As Exception
+            Debug.WriteLine("無法隱藏更新資料夾：" & ex.Message)
+        End Try
+    End Sub
+
+    Friend Shared Sub TryDeleteDirectory(path As String)
+        ' Best effort: a leftover staging folder is swept by PrepareWorkDirectory on the next run.
+        Try
+            If Directory.Exists(path) Then Directory.Delete(path, True)
+        Catch ex As Exception
+            Debug.WriteLine("無法刪除更新暫存：" & ex.Message)
+        End Try
+    End Sub
+
 End Class
 
 Friend NotInheritable Partial Class UpdateWaiter
@@ -356,6 +375,26 @@ Friend NotInheritable Partial Class UpdateWaiter
         Catch ex As ArgumentException
             ' 父程序已結束。
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Compatibility mode has no parent ID, so it waits until the main program can be opened with
+    ''' FileShare.None, which Windows refuses while the exe is running.
+    ''' </summary>
+    Friend Shared Sub WaitForExclusiveFile(path As String, progress As Action(Of UpdateProgress))
+        UpdateInstaller.Report(progress, "正在等待 FenvoDex 安全關閉…", 72)
+        If String.IsNullOrWhiteSpace(path) OrElse Not File.Exists(path) Then Return
+        Dim deadline As DateTime = DateTime.UtcNow.AddMilliseconds(ParentExitTimeoutMilliseconds)
+        Do
+            Try
+                Using probe As New FileStream(path, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                End Using
+                Return
+            Catch ex As IOException
+                If DateTime.UtcNow >= deadline Then Throw New TimeoutException("FenvoDex 在 30 秒內未關閉。", ex)
+                Threading.Thread.Sleep(500)
+            End Try
+        Loop
     End Sub
 
 End Class
@@ -401,6 +440,7 @@ Public NotInheritable Class UpdateFailureMessages
             Case "INSTALL_FAILED_ROLLED_BACK" : Return "安裝時發生錯誤，但所有檔案都已換回原版。"
             Case "INSTALL_OR_ROLLBACK_FAILED" : Return "安裝與自動換回沒有完整完成，原版本可能已損壞。"
             Case "WEBSITE_OPEN_FAILED" : Return "無法使用預設瀏覽器開啟 FenvoDex 下載頁，請再試一次或手動前往官網。"
+            Case "FENVODEX_RESTART_FAILED" : Return "無法自動開啟 FenvoDex，請從安裝資料夾手動開啟主程式。"
             Case Else : Return "更新未完成，固定原因已寫入本機更新錯誤紀錄。"
         End Select
     End Function

@@ -32,6 +32,27 @@ Public NotInheritable Class UpdateErrorLogger
     End Sub
 
     ''' <summary>
+    ''' Appends one line (UTC time, reason code, exception type and message) to
+    ''' .elvalia\update-error.log under the install root. Never throws.
+    ''' </summary>
+    Public Shared Sub Write(installRoot As String, reasonCode As String, failure As Exception)
+        Try
+            If String.IsNullOrWhiteSpace(installRoot) OrElse Not Directory.Exists(installRoot) Then Return
+            Dim logDirectory As String = Path.Combine(installRoot, ".elvalia")
+            Directory.CreateDirectory(logDirectory)
+            Dim logPath As String = Path.Combine(logDirectory, "update-error.log")
+            RotateIfNeeded(logPath)
+            Dim detail As String = If(failure Is Nothing, String.Empty, failure.GetType().FullName & ": " & failure.Message)
+            File.AppendAllText(logPath,
+                DateTime.UtcNow.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "Z" & vbTab &
+                Sanitize(UpdateFailureMessages.Normalize(reasonCode)) & vbTab & Sanitize(detail) & Environment.NewLine,
+                New Text.UTF8Encoding(False))
+        Catch ex As Exception
+            Debug.WriteLine("更新錯誤紀錄寫入失敗：" & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Line breaks become spaces first, so one value stays on one log line. This also lets a
     ''' Windows path match run to the end of the text.
     ''' </summary>

@@ -802,8 +802,14 @@ Public Class UpdaterPreviewForm
         ' A press on empty header space starts a system caption drag. The close button and
         ' chips-free hit areas are tested first, so they are never turned into drags.
         If logicalPoint.Y < HeaderHeight Then
-            ReleaseCapture()
-            SendMessage(Handle, WmNclButtonDown, New IntPtr(HtCaption), IntPtr.Zero)
+            Try
+                ReleaseCapture()
+                SendMessage(Handle, WmNclButtonDown, New IntPtr(HtCaption), IntPtr.Zero)
+            Catch ex As DllNotFoundException
+                Debug.WriteLine("user32 不可用，無法拖曳視窗：" & ex.Message)
+            Catch ex As EntryPointNotFoundException
+                Debug.WriteLine("ReleaseCapture/SendMessage 不可用，無法拖曳視窗：" & ex.Message)
+            End Try
         End If
     End Sub
 

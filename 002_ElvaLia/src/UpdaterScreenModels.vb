@@ -176,7 +176,9 @@ Public NotInheritable Class UpdaterScreenModels
             model.Title = If(
                 normalizedReason = "INSTALL_FAILED_ROLLED_BACK",
                 "更新未完成，已換回原版本",
-                "更新未完成，原版本沒有變動")
+                If(normalizedReason = "FENVODEX_RESTART_FAILED",
+                   "無法重新開啟 FenvoDex",
+                   "更新未完成，原版本沒有變動"))
             ' FailureSteps decides which step is shown as failed for this reason code.
             model.Steps = FailureSteps(normalizedReason)
             model.Note = If(
@@ -255,6 +257,10 @@ Public NotInheritable Class UpdaterScreenModels
                 Return StepsOf(
                     StepStatus.Done, StepStatus.Done, StepStatus.Failed,
                     StepStatus.Pending, StepStatus.Pending)
+            Case "FENVODEX_RESTART_FAILED"
+                Return StepsOf(
+                    StepStatus.Done, StepStatus.Done, StepStatus.Done,
+                    StepStatus.Done, StepStatus.Failed)
             Case Else
                 Return StepsOf(
                     StepStatus.Done, StepStatus.Done, StepStatus.Done,

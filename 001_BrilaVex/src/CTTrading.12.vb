@@ -572,7 +572,6 @@ Partial Public Class CTTrading
             End Select
         End With
     End Sub
-    Dim accountINFO As String
 
     Public Sub SetTradingSwitch(Open As Boolean, msg As String)
         ' Read before SelfSwitch is overwritten. Only "手動關閉交易" clears SelfSwitch, so the first

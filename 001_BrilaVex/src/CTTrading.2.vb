@@ -341,7 +341,7 @@ Partial Public Class CTTrading
 
     Private Sub OnMobileBindingMembersReceived(sender As Object, e As FenvodexBindingMembersEventArgs)
         If e Is Nothing OrElse e.Result Is Nothing Then Exit Sub
-        SafeMobileBindingUi(Sub(form) form.ShowMembers(e.Result.Members))
+        SafeMobileBindingUi(Sub(form) form.ShowMembers(FenvodexDeviceIdentity.BuildDeviceName(Nothing), e.Result))
     End Sub
 
     Private Sub OnMobileBindingRemovalResult(message As JObject)
@@ -571,7 +571,7 @@ Partial Public Class CTTrading
     ''' <summary>
     ''' Captured once when the form is created and not updated after midnight.
     ''' </summary>
-    Private ReadOnly TodayDate As Date = Now.ToString("yyyy/MM/dd")
+    Private TodayDate As Date = Now.ToString("yyyy/MM/dd")
 
     Private ShownStatus As Boolean = False
     Private ReadOnly Str As System.Text.StringBuilder = New System.Text.StringBuilder("", 9999)
@@ -645,8 +645,11 @@ Partial Public Class CTTrading
     Private WinForeColor As Color = Color.FromArgb(CType(CType(189, Byte), Integer), CType(CType(94, Byte), Integer), CType(CType(106, Byte), Integer))
     Private LossFillColor As Color = Color.FromArgb(CType(CType(245, Byte), Integer), CType(CType(252, Byte), Integer), CType(CType(250, Byte), Integer))
     Private LossForeColor As Color = Color.FromArgb(CType(CType(54, Byte), Integer), CType(CType(165, Byte), Integer), CType(CType(127, Byte), Integer))
-    Private ChatLineColor As System.Windows.Media.Color = System.Windows.Media.Color.FromRgb(CType(CType(241, Byte), Byte), CType(CType(211, Byte), Byte), CType(CType(150, Byte), Byte))
-    Private ChatLineFillColor As System.Windows.Media.Color = System.Windows.Media.Color.FromRgb(CType(CType(250, Byte), Byte), CType(CType(247, Byte), Byte), CType(CType(239, Byte), Byte))
+    ' WPF 型別欄位放在巢狀類別：CTTrading 載入時不必解析 WPF（無 WPF 的環境也能建立表單）
+    Private NotInheritable Class ChatLineColors
+        Public Shared ChatLineColor As System.Windows.Media.Color = System.Windows.Media.Color.FromRgb(CType(CType(241, Byte), Byte), CType(CType(211, Byte), Byte), CType(CType(150, Byte), Byte))
+        Public Shared ChatLineFillColor As System.Windows.Media.Color = System.Windows.Media.Color.FromRgb(CType(CType(250, Byte), Byte), CType(CType(247, Byte), Byte), CType(CType(239, Byte), Byte))
+    End Class
 
     ' 績效報表檔案狀態：未載入、啟動中或已就緒；只有 Ready 可保存主檔。
     Private _accReportLoadState As AccReportLoadState = AccReportLoadState.NotLoaded

@@ -326,7 +326,7 @@ Partial Public Class CTTrading
     End Sub
 
 
-    Public Sub Log_Add(sItem As String, sMsg As String, UseNotify As Boolean, ToCT As Boolean)
+    Public Sub Log_Add(sItem As String, sMsg As String, Optional UseNotify As Boolean = False, Optional ToCT As Boolean = False)
         Try
             If String.IsNullOrWhiteSpace(sMsg) Then Exit Try
             Try

@@ -10,7 +10,6 @@ Imports System.Net.Http.Headers
 Imports System.ComponentModel
 Imports System.Security.Cryptography
 Imports BridgeHiddenPosition = System.Tuple(Of String, String, String)
-Imports BridgePositionUpdate = System.Tuple(Of MasterFutTradeCS.MLQuoteSymInfoTouchInfo, String(), System.Collections.Generic.IReadOnlyList(Of System.Tuple(Of String, Boolean)), System.Collections.Generic.IReadOnlyList(Of System.Tuple(Of String, String, String)))
 
 
 Partial Public Class CTTrading

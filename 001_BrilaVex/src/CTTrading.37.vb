@@ -127,7 +127,7 @@ Partial Public Class CTTrading
 
         ' Runs the connection loop off the UI thread. Events above are attached first so early
         ' notifications are not missed.
-        _syncTask = Task.Run(Async Function() Await _sync.StartAsync(_syncCts.Token))
+        _syncTask = Task.Run(Function() _sync.StartAsync(_syncCts.Token))
     End Sub
 
     Public Async Function RequestMobileWebBindingCodeAsync() As Task

@@ -105,7 +105,7 @@ Partial Public Class CTTrading
             Me.Invoke(CType(Sub() state = GetCurrentConnectionUiState(), MethodInvoker))
             Return state
         End If
-        Return BuildCurrentConnectionUiState(IIf(Btn_Start2.Checked, "running", "stopped"))
+        Return GetCurrentConnectionStatusUiState()
     End Function
 
     Public Async Function CompleteFenvodexMobileOwnerRegistrationAsync(registrationEmail As String) As Task

@@ -1,6 +1,7 @@
 Partial Public Class CTTrading
     Inherits Form
 
+#If False Then ' 已改建置 CTTradingX86.vb 的同名列舉（含 MemoryOnly）
     Private Enum AccReportLoadState
         NotLoaded = 0
         Loaded = 1
@@ -13,6 +14,7 @@ Partial Public Class CTTrading
         LastGood = 2
         Failed = 3
     End Enum
+#End If
 
     Private Async Sub DelayThenUpdateAcc(message As String, delayMs As Integer, Symb As String)
         Try

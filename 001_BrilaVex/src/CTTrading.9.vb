@@ -670,7 +670,7 @@ Partial Public Class CTTrading
     End Function
 
 
-    Private Function GetCurrentConnectionUiState() As JObject
+    Private Function GetCurrentConnectionStatusUiState() As JObject
         Dim accountId As String = Cmb_Broker_Acc.Text.Trim()
         Dim brokerName As String = CircleBtn_Broker.Text.Trim()
         Dim accountName As String = brokerName + " " + accountId

@@ -248,7 +248,6 @@ Partial Public Class CTTrading
     Private dt_Settlement As DataTable '未符合商品檔結算日資料
     Private dt_ChangeSettlement As DataTable '未符合商品檔結算日資料
 
-    Private accountINFO As String
 
     Private HeartbeatCts As CancellationTokenSource
 

@@ -234,8 +234,8 @@ Partial Public Class CTTrading
             ' One column per distinct code. Rows that share a code are summed, so rows with 訊號 2
             ' and 3 for one code give a single bar of 5.
             Dim symbName() As String = DRs.Select(Function(row) row("代碼").ToString()).Distinct().ToArray
-            Dim symbValue1() As Decimal = symbName.Select(Function(row) GetNullChange(dt_Acc_List.Compute("sum(訊號)", "代碼='" & row & "'"))).ToArray()
-            Dim symbValue2() As Decimal = symbName.Select(Function(row) GetNullChange(dt_Acc_List.Compute("sum(庫存)", "代碼='" & row & "'"))).ToArray()
+            Dim symbValue1() As Decimal = symbName.Select(Function(row) CDec(GetNullChange(dt_Acc_List.Compute("sum(訊號)", "代碼='" & row & "'")))).ToArray()
+            Dim symbValue2() As Decimal = symbName.Select(Function(row) CDec(GetNullChange(dt_Acc_List.Compute("sum(庫存)", "代碼='" & row & "'")))).ToArray()
             SetSymbOrderChart(symbName, symbValue1, symbValue2)
             If ShownStatus Then SetReturn_AccChart()
         Catch ex As Exception

@@ -56,7 +56,7 @@ Partial Public Class CTTrading
     Public Function SetCheckCreatName(Optional quickCreate As Boolean = False) As Boolean
 
         TB_CreateSingleGroupName.Text = TB_CreateSingleGroupName.Text.Trim()
-        Dim strNameLeft As String = Left(TB_CreateSingleGroupName.Text, 1)
+        Dim strNameLeft As String = Strings.Left(TB_CreateSingleGroupName.Text, 1)
         Dim invalidCharacterMessage As String = FenvodexGroupNameRules.GetInvalidCharacterMessage(Me.TB_CreateSingleGroupName.Text, quickCreate)
         Dim reservedWordMessage As String = FenvodexGroupNameRules.GetReservedWordMessage(Me.TB_CreateSingleGroupName.Text)
         ' The rules are checked in order, and only the first failing rule's message is shown. The

@@ -323,6 +323,25 @@ Public NotInheritable Class ElvaLiaStartupLockGuard
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Records that startup stopped because the updater holds ElvaLia.lock. Never throws.
+    ''' </summary>
+    Public Shared Sub RecordActiveLockDiagnostic()
+        Try
+            Dim diagnosticsDirectory = Path.Combine(
+                Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData),
+                "FenvoDex",
+                "Diagnostics")
+            Directory.CreateDirectory(diagnosticsDirectory)
+            File.AppendAllText(
+                Path.Combine(diagnosticsDirectory, "startup.log"),
+                DateTimeOffset.Now.ToString("O", CultureInfo.InvariantCulture) & " FenvoDex startup stopped: ElvaLia.lock is held by the updater" & Environment.NewLine,
+                New UTF8Encoding(encoderShouldEmitUTF8Identifier:=False))
+        Catch exception As Exception
+            Trace.TraceWarning("無法寫入 FenvoDex 更新鎖檢查診斷：" & exception.GetType().Name)
+        End Try
+    End Sub
+
     Public Shared Sub RecordInspectionDiagnostic(stage As String, exception As Exception)
         Try
             Dim diagnosticsDirectory = Path.Combine(

@@ -356,7 +356,7 @@ Public NotInheritable Class FenvodexBindingRemovalTracker
     Private Const MaximumLateRequestIds As Integer = 16
     Private ReadOnly LateRequestIds As New Queue(Of String)()
 
-    Private PendingRequestId As String
+    Friend PendingRequestId As String
     Private PendingBindingId As String
     Private PendingLabel As String
     Private PendingDeadlineUtc As DateTimeOffset

@@ -200,6 +200,58 @@ Partial Public NotInheritable Class FenvodexHostInstallationIdentityStore
         Return fullPath
     End Function
 
+    ''' <summary>
+    ''' 每個安裝資料夾一個子目錄（LocalAppData\FenvoDex\HostInstallation\{instanceKey}），不存在時建立。
+    ''' </summary>
+    Friend Shared Function ResolveStorageDirectory(installationRoot As String, instanceKey As String) As String
+        If String.IsNullOrWhiteSpace(instanceKey) Then
+            Throw New ArgumentException("FenvoDex 安裝識別鍵不可空白。", NameOf(instanceKey))
+        End If
+
+        Dim storageDirectory = Path.Combine(
+            Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData),
+            "FenvoDex",
+            "HostInstallation",
+            instanceKey)
+        Directory.CreateDirectory(storageDirectory)
+        Return storageDirectory
+    End Function
+
+    ''' <summary>
+    ''' Returns Nothing when the file cannot be read, has another schema or installation key, or
+    ''' holds no valid id; the caller then replaces it.
+    ''' </summary>
+    Friend Shared Function TryLoad(identityPath As String, installationKey As String) As FenvodexHostInstallationIdentity
+        Try
+            Dim payload = JObject.Parse(File.ReadAllText(identityPath, Encoding.UTF8))
+            Dim parsedId As Guid
+            If payload.Value(Of Integer?)("schemaVersion").GetValueOrDefault() <> SchemaVersion Then Return Nothing
+            If Not String.Equals(payload.Value(Of String)("installationKey"), installationKey, StringComparison.Ordinal) Then Return Nothing
+            If Not Guid.TryParse(payload.Value(Of String)("installationId"), parsedId) OrElse parsedId = Guid.Empty Then Return Nothing
+
+            Return New FenvodexHostInstallationIdentity(parsedId, installationKey, Path.GetDirectoryName(identityPath))
+        Catch ex As Exception
+            Trace.TraceWarning("FenvoDex InstallationId 檔案無法讀取，將重新建立：" & ex.GetType().Name)
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Windows 的 MachineGuid；讀不到登錄（非 Windows 或權限不足）時改用電腦名稱。
+    ''' </summary>
+    Friend Shared Function ResolveMachineIdentity() As String
+        Try
+            Using key = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64).OpenSubKey("SOFTWARE\Microsoft\Cryptography", False)
+                Dim machineGuid As String = key?.GetValue("MachineGuid")?.ToString()
+                If Not String.IsNullOrWhiteSpace(machineGuid) Then Return machineGuid.Trim()
+            End Using
+        Catch ex As Exception
+            Trace.TraceWarning("FenvoDex MachineGuid 讀取失敗，改用電腦名稱：" & ex.GetType().Name)
+        End Try
+
+        Return Environment.MachineName
+    End Function
+
     Private Shared Function ComputeSha256(value As String) As String
         Using sha As SHA256 = SHA256.Create()
             Dim bytes = Encoding.UTF8.GetBytes(value)

@@ -40,10 +40,73 @@ Public NotInheritable Class FenvodexSingleInstanceGuard
     End Function
 
     Private Shared HeldMutex As Mutex
+    Private Shared HeldLockFile As IO.FileStream
     Private Shared ReadOnly Gate As New Object()
 
     Private Sub New()
     End Sub
+
+    ''' <summary>
+    ''' True when this process holds (or already held) the lock of its installation folder. Fails
+    ''' closed: any error is thrown to the caller, which then refuses to start.
+    ''' </summary>
+    Public Shared Function TryAcquire(executablePath As String, arguments As IEnumerable(Of String)) As Boolean
+        SyncLock Gate
+            If HeldMutex IsNot Nothing Then Return True
+
+            ' 由更新器重新啟動時，先等舊程序結束（最多 30 秒）再取鎖。
+            WaitForRestartParentIfRequested(arguments, AddressOf WaitForProcessExit)
+
+            Dim lockName = BuildLockName(executablePath, Nothing)
+            Dim candidate As New Mutex(False, lockName)
+            Dim acquired As Boolean
+            Try
+                acquired = candidate.WaitOne(NormalAcquireTimeoutMilliseconds, False)
+            Catch ex As AbandonedMutexException
+                ' 前一個程序未釋放就結束，鎖已轉給本程序。
+                acquired = True
+            End Try
+
+            ' Mono 的具名 Mutex 只在同一程序內有效，另以檔案位元組鎖擋下同資料夾的第二個程序。
+            If acquired AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
+                acquired = TryLockFile(lockName)
+                If Not acquired Then candidate.ReleaseMutex()
+            End If
+
+            If Not acquired Then
+                candidate.Dispose()
+                Return False
+            End If
+
+            HeldMutex = candidate
+            Return True
+        End SyncLock
+    End Function
+
+    Private Shared Function TryLockFile(lockName As String) As Boolean
+        Dim lockFile As New IO.FileStream(IO.Path.Combine(IO.Path.GetTempPath(), lockName.Substring(lockName.IndexOf("\"c) + 1) & ".lock"),
+                                          IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite)
+        Try
+            lockFile.Lock(0, 1)
+        Catch ex As IO.IOException
+            lockFile.Dispose()
+            Return False
+        End Try
+
+        HeldLockFile = lockFile
+        Return True
+    End Function
+
+    Private Shared Function WaitForProcessExit(processId As Integer, timeoutMilliseconds As Integer) As Boolean
+        Try
+            Using parent = Process.GetProcessById(processId)
+                Return parent.WaitForExit(timeoutMilliseconds)
+            End Using
+        Catch ex As ArgumentException
+            ' 指定的程序已不存在。
+            Return True
+        End Try
+    End Function
 
     Friend Shared Function BuildLockName(executablePath As String, finalPathResolver As Func(Of String, String)) As String
         Return ComputeLockNameFromInstallationRoot(ResolveInstallationRoot(executablePath, finalPathResolver))

@@ -785,6 +785,18 @@ Partial Public NotInheritable Class FenvodexStartupNoticeForm
     End Function
 
     ''' <summary>
+    ''' 取主程式執行檔的圖示；讀取失敗時回傳 Nothing，視窗沿用預設圖示。
+    ''' </summary>
+    Private Shared Function LoadApplicationIcon() As Icon
+        Try
+            Return Icon.ExtractAssociatedIcon(Application.ExecutablePath)
+        Catch ex As Exception
+            Trace.TraceWarning("FenvoDex 啟動提示圖示讀取失敗：" & ex.GetType().Name)
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>
     ''' 建立當前 client size 的背景快取：高品質繪製素材並疊加漸層遮罩，避免以舊尺寸拉伸造成模糊。
     ''' </summary>
     Private Sub RebuildBackgroundCache()

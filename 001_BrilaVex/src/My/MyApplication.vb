@@ -17,14 +17,14 @@ Namespace My
             End Try
             Try
                 If Not FenvodexSingleInstanceGuard.TryAcquire(System.Windows.Forms.Application.ExecutablePath, eventArgs.CommandLine) Then
-                    FenvodexStartupNoticeForm.ShowAlreadyRunning("BrilaVex.exe", 30)
+                    FenvodexStartupNoticeForm.ShowAlreadyRunning(IO.Path.GetFileName(System.Windows.Forms.Application.ExecutablePath), 30)
                     Return False
                 End If
             Catch lockEx As Exception
                 ' Unlike the update-lock check above, a failure here stops launch, since an
                 ' unchecked lock could let a second copy run from the same folder.
                 Trace.TraceWarning("BrilaVex 單一執行個體鎖檢查失敗，為避免同資料夾重複啟動而停止：" & lockEx.GetType().FullName)
-                FenvodexStartupNoticeForm.ShowAlreadyRunning("BrilaVex.exe", 30)
+                FenvodexStartupNoticeForm.ShowAlreadyRunning(IO.Path.GetFileName(System.Windows.Forms.Application.ExecutablePath), 30)
                 Return False
             End Try
             Try

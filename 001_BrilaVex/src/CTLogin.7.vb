@@ -647,4 +647,46 @@ Partial Public Class CTLogin
         My.Settings.Broker_Name = Btn_Login.Text
     End Sub
 
+    Private Sub Btn_Login_TextChanged(sender As Object, e As EventArgs) Handles Btn_Login.TextChanged
+        ' Without a window handle, BeginInvoke cannot be used, so the call falls through and
+        ' runs on the current thread.
+        If Me.IsHandleCreated AndAlso Me.InvokeRequired Then
+            Me.BeginInvoke(New EventHandler(AddressOf Btn_Login_TextChanged), sender, e)
+            Exit Sub
+        End If
+
+        SynchronizeBrokerNameToTrading(Btn_Login.Text)
+    End Sub
+
+    Private Sub SynchronizeBrokerNameToTrading(brokerName As String)
+        ' Only the first open CTTrading instance is updated.
+        Dim tradingForm = Application.OpenForms.OfType(Of CTTrading)().FirstOrDefault
+
+        ' The sync is skipped when the trading form is not open or is being torn down.
+        If tradingForm Is Nothing OrElse tradingForm.IsDisposed OrElse tradingForm.Disposing Then Exit Sub
+
+        If tradingForm.InvokeRequired Then
+            ' With no handle, the broker name update is dropped instead of raising an error.
+            If tradingForm.IsHandleCreated Then
+                tradingForm.BeginInvoke(New Action(Of String)(AddressOf SynchronizeBrokerNameToTrading), brokerName)
+            End If
+        Else
+            tradingForm.CircleBtn_Broker.Text = brokerName
+        End If
+    End Sub
+
+
+    Private Sub Btn_ViewPw_Click(sender As Object, e As EventArgs) Handles Btn_ViewPw.Click
+        SetPWstatus(Btn_ViewPw.Checked)
+    End Sub
+
+
+    Public Sub SetPWstatus(switch As Boolean)
+        With TB_Login_PW
+            ' When switch is True, the password is shown as plain text with the open-eye icon.
+            .IconRight = If(switch, My.Resources.eye_line_y, My.Resources.eye_off_line_g)
+            .UseSystemPasswordChar = If(switch, False, True)
+        End With
+    End Sub
+
 End Class

@@ -380,6 +380,69 @@ Partial Public Class CTLogin
 
     End Function
 
+    ''' <summary>
+    ''' Runs on the UI thread. While a dialog is open, further calls are dropped rather than queued.
+    ''' </summary>
+    Private Sub SetMessageDialog(ByVal caption As String, ByVal text As String, Optional ByVal msgType As String = "info")
+        If Me.InvokeRequired Then
+            ' 使用 Invoke 來確保所有 UI 操作都在同一個執行緒上執行
+            Me.Invoke(New Action(Of String, String, String)(AddressOf SetMessageDialog), caption, text, msgType)
+        Else
+            ' 先檢查而不設置，以減少 UI 線程爭用
+            If isDialogOpen Then Return
+
+            ' 使用旗標來避免多次重複顯示訊息
+            isDialogOpen = True
+
+            ' 設置 MessageDialog 的外觀和行為
+            Select Case msgType.ToLower()
+                Case "success"
+                    Guna2MessageDialog1.Icon = Guna.UI2.WinForms.MessageDialogIcon.Information
+                Case "warning"
+                    Guna2MessageDialog1.Icon = Guna.UI2.WinForms.MessageDialogIcon.Warning
+                Case "error"
+                    Guna2MessageDialog1.Icon = Guna.UI2.WinForms.MessageDialogIcon.Error
+            End Select
+
+            With Guna2MessageDialog1
+                .Style = Guna.UI2.WinForms.MessageDialogStyle.Light
+                .Caption = caption
+                .Buttons = Guna.UI2.WinForms.MessageDialogButtons.OK
+                .Text = text
+            End With
+
+            ' 顯示對話框
+            Guna2MessageDialog1.Show()
+            isDialogOpen = False
+        End If
+    End Sub
+
+
+    Private Function FormatHostUpdateNotes(ByVal text As String) As String
+        Return HostUpdateNotesFormatter.Format(text)
+    End Function
+
+    Private Function BuildHostUpdateSummary(ByVal formattedNotes As String) As String
+        Dim firstNoteLine As String = String.Empty
+        ' Lines are split on CRLF only, so LF-only notes count as a single line. Blank and
+        ' whitespace-only lines are skipped.
+        For Each rawLine As String In (If(formattedNotes, String.Empty)).Split(New String() {ChrW(13) & ChrW(10)}, StringSplitOptions.RemoveEmptyEntries)
+            Dim normalized As String = rawLine.Trim()
+            If normalized.Length = 0 Then Continue For
+            firstNoteLine = normalized
+            Exit For
+        Next
+
+        If firstNoteLine.Length = 0 Then Return "請開啟改版內容查看本次更新說明。"
+        ' Caps the summary at 72 characters plus an ellipsis. A 100-character line becomes its
+        ' first 72 characters, trailing spaces trimmed, then "…".
+        If firstNoteLine.Length > 72 Then
+            firstNoteLine = firstNoteLine.Substring(0, 72).TrimEnd() & "…"
+        End If
+
+        Return firstNoteLine
+    End Function
+
     Private Sub Guna2HtmlLabel8_Click(sender As Object, e As EventArgs) Handles Guna2HtmlLabel8.Click
 
     End Sub

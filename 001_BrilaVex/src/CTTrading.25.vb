@@ -285,6 +285,7 @@ Partial Public Class CTTrading
         ' the quantity, and the other numbers 0.
         Dim 輸出總整理 = $"{商品組合},{策略名稱2},{日期格式},{訂單數字0},{口數},{買賣點2},{訂單數字0},{最大口數},{MTM}"
         Me.BeginInvoke(Sub()
+                           ChengeOutTxT(輸出總整理)
                            SetIniSetup(False)
                        End Sub)
 

@@ -1,0 +1,132 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports BrilaVex
+Imports WebSocket4Net
+Imports Xunit
+
+Public Class CTLoginTests
+
+    ' 程式啟動：主表單 CTTrading 的 Load 顯示 CTLogin，CTLogin_Shown 隱藏 CTTrading
+    Private Shared Function StartProgram() As CTLogin
+        Dim forms = Global.BrilaVex.My.MyProject.Forms
+        forms.CTTrading.Show()
+        PumpUntil(Function() forms.CTLogin.Visible AndAlso Not forms.CTTrading.Visible, 20)
+        Return forms.CTLogin
+    End Function
+
+    Private Shared Sub EndProgram()
+        Dim forms = Global.BrilaVex.My.MyProject.Forms
+        forms.CTLogin = Nothing
+        forms.CTTrading = Nothing
+    End Sub
+
+    Private Shared Sub PumpUntil(done As Func(Of Boolean), seconds As Integer)
+        Dim deadline = DateTime.Now.AddSeconds(seconds)
+        While Not done() AndAlso DateTime.Now < deadline
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ' 驗證主機送來的訊框，交給 CTLogin 的 websocket 訊息處理
+    Private Shared Sub ReceiveHostFrame(login As CTLogin, frame As String)
+        GetType(CTLogin).GetMethod("Websocket_MessageReceived", BindingFlags.Instance Or BindingFlags.NonPublic).
+            Invoke(login, New Object() {Nothing, New MessageReceivedEventArgs(frame)})
+    End Sub
+
+    <Theory>
+    <InlineData("王小明", True)>
+    <InlineData("", False)>
+    <InlineData("王 小明", False)>
+    <InlineData("王小明!", False)>
+    Public Sub CheckName_RefusesBlankAndSymbols(name As String, accepted As Boolean)
+        Using login As New CTLogin()
+            Assert.Equal(accepted, login.CheckName(name))
+            If Not accepted Then Assert.NotEqual("", login.Lab_ApplyError.Text)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("member@mail.example.com", True)>
+    <InlineData("", False)>
+    <InlineData("member@mail", False)>
+    <InlineData("mem｜ber@mail.example.com", False)>
+    Public Sub CheckMail_NeedsAddressWithDomain(mail As String, accepted As Boolean)
+        Using login As New CTLogin()
+            Assert.Equal(accepted, login.CheckMail(mail))
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("0912345678", True)>
+    <InlineData("", False)>
+    <InlineData("09123", False)>
+    <InlineData("0912-345678", False)>
+    Public Sub CheckPhone_NeedsNineToTwelveDigits(phone As String, accepted As Boolean)
+        Using login As New CTLogin()
+            Assert.Equal(accepted, login.CheckPhone(phone))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CodeSenders_CheckAddressAndMobileNumber()
+        ' 信箱驗證碼：不可含「｜」；簡訊驗證碼：台灣手機 09 開頭 10 碼（分隔符號略過）
+        Assert.True(EmailVerifier.IsValidEmailFormat("member@mail.example.com"))
+        Assert.False(EmailVerifier.IsValidEmailFormat("mem｜ber@mail.example.com"))
+        Assert.False(EmailVerifier.IsValidEmailFormat("not-a-mail"))
+        Assert.True(SMSVerifier.IsValidPhone("0912-345-678"))
+        Assert.False(SMSVerifier.IsValidPhone("0212345678"))
+        Assert.False(SMSVerifier.IsValidPhone("091234567"))
+    End Sub
+
+    <Fact>
+    Public Sub LoginRules_RefuseBeforeAnythingIsSent()
+        Using login As New CTLogin()
+            login.CreatMsgTable()
+            ' 帳號空白：CTLogin 自己的規則擋下
+            login.TB_Login_ID.Text = ""
+            login.TB_Login_PW.Text = "pw"
+            Assert.True(login.CheckAcountID())
+            Assert.Equal("帳號欄位不可空白", login.Lab_CreateError.Text)
+            ' 未取得 Host 更新政策前不送出登入
+            login.IsLogingRule()
+            Assert.Equal("正在確認 FenvoDex 最新版本，請稍候再登入。", login.Lab_CreateError.Text)
+            ' 未連線不送出註冊
+            login.IsApplyRule()
+            Assert.Equal("與伺服器連線中斷!", login.Lab_ApplyError.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HostRefusal_ShowsMessage_LoginStays_TradingHidden()
+        Try
+            Dim login = StartProgram()
+            Assert.True(login.Visible)
+
+            ReceiveHostFrame(login, "帳號驗證失敗!")
+
+            Assert.Equal("帳號驗證失敗!", login.Lab_CreateError.Text)
+            Assert.True(login.Visible)
+            Assert.False(Global.BrilaVex.My.MyProject.Forms.CTTrading.Visible)
+        Finally
+            EndProgram()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BehindLogin_LoginSuccess_ShowsTrading()
+        Try
+            Dim login = StartProgram()
+            login.CheckBox_SkipAPI.Checked = True
+            ' CTLogin 收到 Host 的 驗證成功 並送出 ACK 後，以該訊框的欄位呼叫 LoginSuccess
+            login.LoginSuccess("驗證成功|王小明|0912345678|member@mail.example.com|LitePro|正式版|2099/12/31".Split("|"c))
+
+            PumpUntil(Function() Global.BrilaVex.My.MyProject.Forms.CTTrading.Visible, 20)
+
+            Assert.True(Global.BrilaVex.My.MyProject.Forms.CTTrading.Visible)
+            Assert.False(login.Visible)
+        Finally
+            EndProgram()
+        End Try
+    End Sub
+End Class

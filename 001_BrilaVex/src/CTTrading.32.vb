@@ -55,10 +55,11 @@ Partial Public Class CTTrading
     Function GetBrokerAPIHandler(brokerName As String) As Object
         Select Case brokerName
             Case "台新"
-                ' Every broker name returns API_YuanFu, so Nothing is only possible when
-                ' API_YuanFu itself is Nothing.
                 Return API_YuanFu
         End Select
+        ' 其他券商的視窗標題為「券商名稱API」（FenvoDex）；找不到時沿用 API_YuanFu。
+        Dim brokerWindow = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = brokerName & "API")
+        If brokerWindow IsNot Nothing Then Return brokerWindow
         Return API_YuanFu
     End Function
     Function GetSendOrderMethod(apiHandler As Object, isTWExchange As Boolean) As Action(Of DataRow, Int16, String)

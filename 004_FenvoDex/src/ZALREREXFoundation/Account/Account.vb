@@ -7,6 +7,7 @@ Namespace ZALREREXFoundation.Account
         TWSE = 1
         TAIFEX = 2
         Overseas = 3
+        Future = TAIFEX '國內期貨帳號
     End Enum
 
     ''' <summary>

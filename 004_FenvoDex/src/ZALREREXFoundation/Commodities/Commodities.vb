@@ -21,6 +21,8 @@ Namespace ZALREREXFoundation.Commodities
         ShortSellOnly = 1
         LongOnly = 2
         LongAndShort = 3
+        Both = LongAndShort '可先買先賣
+        BuyFirst = LongOnly '僅可先買
     End Enum
 
     Public Enum QuoteUpdateType

@@ -769,7 +769,7 @@ Namespace ZALREREXFoundation.Commodities
             If _mType = "1" Then
                 Return {}
             Else  '選擇權
-                Return (From p In productList.Values Where p.SettleMonth = settleMonth Select p.Strike.ToString).Distinct.OrderBy(Function(s) s).ToArray
+                Return (From p In productList.Values Where p.SettleMonth = settleMonth Select strike = p.Strike.ToString).Distinct.OrderBy(Function(s) s).ToArray
             End If
         End Function
 
@@ -855,7 +855,7 @@ Namespace ZALREREXFoundation.Commodities
                         printProduct = Me.ContractID & future1.SettleMonth.Substring(2) & "/" & future2.SettleMonth.Substring(2)
                     End If
 
-                    spreadFutures = New Spread(printProduct, future1, future2, Spread.OptionStrategy.TimeSpread, Exchange, Me.SpreadType)
+                    spreadFutures = New Spread(printProduct, future1, future2, Commodities.Spread.OptionStrategy.TimeSpread, Exchange, Me.SpreadType)
 
                     ''Add the spread futures into the futures manager
                     CommodityManager.DefaultManager.AddFutures(spreadFutures)

@@ -37,6 +37,8 @@ Namespace ZALREREXFoundation.Order
         [Expired] = 11 'When a DAY order is not completely filled as of the market close, or a cancel request is received after the market close, or an IOC order is partially filled or not filled at all, then that orders status is updaeted to Expired.
         [Timeout] = 12 'Use this value when a previous transaction has timed out, and state cannot be determined.
         [NotAvailable] = 13 'Use when RejectReason is "Reject/RoutingNotAvailable".
+        [NoTransaction] = 14 '委託成功、尚未成交（含預約單）
+        [OrderExistance_Online] = 15 '新單已在交易所上線
     End Enum
 
     '值參考YuantaTAP API 40 所記載之 TwsePriceType

@@ -1,0 +1,247 @@
+Imports System.IO
+Imports System.Threading
+Imports System.Windows.Forms
+Imports FenvoDex
+Imports Xunit
+
+''' <summary>
+''' 其他八家券商視窗：一條 STA 執行緒持有 CTTrading、CTLogin 與券商視窗等預設表單；
+''' 登入主機替身一律拒絕，所以由 CTLogin.ReOpenBrokerAPI（登入後開啟券商視窗的流程）開始。
+''' </summary>
+Friend NotInheritable Class BrokerUi
+    Private Shared ReadOnly Ready As New ManualResetEventSlim()
+    Private Shared Host As Control
+    Friend Shared StartError As Exception
+
+    Shared Sub New()
+        Dim t As New Thread(Sub()
+                                Host = New Control()
+                                Host.CreateControl()
+                                Dim h = Host.Handle
+                                Try
+                                    Forms.CTTrading.Show()
+                                Catch ex As Exception
+                                    StartError = ex
+                                End Try
+                                Ready.Set()
+                                Application.Run()
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.IsBackground = True
+        t.Start()
+        Ready.Wait()
+    End Sub
+
+    Friend Shared ReadOnly Property Forms As FenvoDex.My.MyProject.MyForms
+        Get
+            Return FenvoDex.My.MyProject.Forms
+        End Get
+    End Property
+
+    Friend Shared Function Run(Of T)(action As Func(Of T)) As T
+        If StartError IsNot Nothing Then Throw New InvalidOperationException("CTTrading 啟動失敗", StartError)
+        Dim result As T = Nothing
+        Dim err As Exception = Nothing
+        Host.Invoke(CType(Sub()
+                              Try
+                                  result = action()
+                              Catch ex As Exception
+                                  err = ex
+                              End Try
+                          End Sub, MethodInvoker))
+        If err IsNot Nothing Then Throw New InvalidOperationException(err.Message, err)
+        Return result
+    End Function
+
+    ''' <summary>等到主視窗日誌出現含 text 的訊息（回報在背景執行緒送達，經 UI 執行緒處理）。</summary>
+    Friend Shared Function WaitLog(text As String, seconds As Integer) As Boolean
+        Dim deadline = DateTime.Now.AddSeconds(seconds)
+        Do
+            If Run(Function() LogRows().Any(Function(m) m.Contains(text))) Then Return True
+            Thread.Sleep(100)
+        Loop While DateTime.Now < deadline
+        Return False
+    End Function
+
+    Friend Shared Function LogRows() As List(Of String)
+        Dim dt = CType(GetType(CTTrading).GetField("dt_Log", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Forms.CTTrading), DataTable)
+        Return dt.Rows.Cast(Of DataRow).Select(Function(r) r("訊息").ToString()).ToList()
+    End Function
+
+    ''' <summary>切換券商並登入：CTLogin 的券商與帳密，再走 ReOpenBrokerAPI 開啟該券商視窗並登入。</summary>
+    Friend Shared Function OpenBroker(broker As String, id As String) As Form
+        Return Run(Function()
+                       Forms.CTLogin.TB_Login_ID.Text = id
+                       Forms.CTLogin.TB_Login_PW.Text = "pw-" & id
+                       Forms.CTLogin.Btn_Login.Text = broker
+                       Forms.CTLogin.ReOpenBrokerAPI()
+                       Return Application.OpenForms.Cast(Of Form).First(Function(f) f.Text = broker & "API")
+                   End Function)
+    End Function
+
+    ''' <summary>路由的下單入口：SetSendOrder(列, 口數)，列只需「代碼」。</summary>
+    Friend Shared Sub SendOrder(window As Form, symbol As String, qty As Short)
+        Run(Function()
+                Dim dt As New DataTable()
+                dt.Columns.Add("代碼")
+                CallByName(window, "SetSendOrder", CallType.Method, dt.Rows.Add(symbol), qty)
+                Return True
+            End Function)
+    End Sub
+End Class
+
+<CollectionDefinition("Brokers", DisableParallelization:=True)>
+Public Class BrokerCollection
+End Class
+
+<Collection("Brokers")>
+Public Class BrokerTests
+
+    ''' <summary>群益、元大、國票：登入列出帳號，下單成交，經各自的回覆解析更新庫存，登出。</summary>
+    <Theory>
+    <InlineData("群益", "C100000001", "TXFF6")>
+    <InlineData("元大", "Y100000001", "MXFF6")>
+    <InlineData("國票", "Z100000001", "TMFF6")>
+    Public Sub BrokerWindow_LogsIn_OrdersFills_AndReadsPositions(broker As String, id As String, symbol As String)
+        Dim window = BrokerUi.OpenBroker(broker, id)
+        Assert.True(BrokerUi.WaitLog(broker & "[登入] 登入成功", 5))
+        Assert.True(BrokerUi.Run(Function() BrokerUi.Forms.CTTrading.Cmb_Broker_Acc.Items.Count = 1 AndAlso BrokerUi.Forms.CTTrading.Btn_Broker_Connect.Checked))
+        BrokerUi.SendOrder(window, symbol, 2)
+        BrokerUi.SendOrder(window, symbol, -1)
+        ' 成交後 3 秒靜止再查庫存：淨口數 2 - 1 = 1
+        Assert.True(BrokerUi.WaitLog("商品代碼:" & symbol & " 淨口數:1", 15))
+        BrokerUi.Run(Function()
+                         BrokerUi.Forms.CTLogin.SetCloseAPI()
+                         Return True
+                     End Function)
+        Assert.False(BrokerUi.Run(Function() BrokerUi.Forms.CTTrading.Btn_Broker_Connect.Checked))
+    End Sub
+
+    ''' <summary>華南、永豐、康和、凱基、統一：登入與登出；錯誤密碼登入失敗。</summary>
+    <Fact>
+    Public Sub OtherBrokers_LogInAndOut()
+        For Each broker In {"華南", "永豐", "康和", "凱基", "統一"}
+            BrokerUi.OpenBroker(broker, "B100000001")
+            Assert.True(BrokerUi.WaitLog(broker & "[登入] 登入成功", 5), broker)
+            BrokerUi.Run(Function()
+                             BrokerUi.Forms.CTLogin.SetCloseAPI()
+                             Return True
+                         End Function)
+            Assert.True(BrokerUi.WaitLog(broker & "API登出", 5), broker)
+        Next
+        BrokerUi.Run(Function()
+                         BrokerUi.Forms.CTLogin.TB_Login_ID.Text = "B100000001"
+                         BrokerUi.Forms.CTLogin.TB_Login_PW.Text = "wrong"
+                         BrokerUi.Forms.CTLogin.ReOpenBrokerAPI()
+                         Return True
+                     End Function)
+        Assert.True(BrokerUi.WaitLog("統一[登入] 登入失敗，帳號或密碼錯誤", 5))
+    End Sub
+
+    <Fact>
+    Public Sub CapitalReply_M999AndBareEnd_FailTheQuery()
+        Dim tracker As New CapitalOpenInterestRefreshTracker()
+        Dim t0 = DateTime.UtcNow
+        Dim snap = tracker.Begin(t0, "1234567")
+        Assert.Equal(CapitalOpenInterestLineKind.Failed, tracker.AcceptDomestic("M999,帳號未登入", t0).Kind)
+        Assert.Equal(CapitalOpenInterestSnapshotState.Failed, snap.Evaluate(t0))
+        Assert.Contains("M999", snap.FailureReason)
+        tracker.Complete(t0)
+
+        snap = tracker.Begin(t0, "1234567")
+        tracker.AcceptDomestic("##", t0)
+        Assert.Equal(CapitalOpenInterestSnapshotState.Failed, snap.Evaluate(t0))
+    End Sub
+
+    <Fact>
+    Public Sub CapitalReply_RowsNoDataAndOverseasStatus_Succeed()
+        Dim tracker As New CapitalOpenInterestRefreshTracker()
+        Dim t0 = DateTime.UtcNow
+        Dim snap = tracker.Begin(t0, "1234567")
+        tracker.AcceptDomestic("TF,1234567,TXFF6,S,2,0,20100.5", t0)
+        tracker.AcceptDomestic("##", t0)
+        tracker.AcceptOverseas("@@,0", t0)
+        tracker.AcceptOverseas("##", t0)
+        Assert.Equal(CapitalOpenInterestSnapshotState.Succeeded, snap.Evaluate(t0))
+        Assert.Equal("TXFF6", snap.DomesticRows.Single().SymbolText)
+        Assert.True(snap.OverseasUpdated)
+        ' 欄位不足的資料列與 "M003" 查無資料
+        Assert.Equal(CapitalOpenInterestLineKind.Failed, CapitalOpenInterestLine.ClassifyDomestic("TF,1,TXFF6,B,2,0").Kind)
+        Assert.Equal(CapitalOpenInterestLineKind.NoData, CapitalOpenInterestLine.ClassifyDomestic("M003,查無資料").Kind)
+        ' 國內只到結束訊號以前，海外等待 3 秒後標示未更新
+        snap = New CapitalOpenInterestSnapshot(t0, "1234567")
+        snap.Accept(CapitalOpenInterestLine.ClassifyDomestic("M003"), t0)
+        snap.Accept(CapitalOpenInterestLine.ClassifyDomestic("##"), t0)
+        Assert.Equal(CapitalOpenInterestSnapshotState.Collecting, snap.Evaluate(t0.AddSeconds(2)))
+        Assert.Equal(CapitalOpenInterestSnapshotState.Succeeded, snap.Evaluate(t0.AddSeconds(3)))
+        Assert.False(snap.OverseasUpdated)
+    End Sub
+
+    Private Shared Function YuantaDomestic(symbol As String, buy As Integer, sell As Integer, price As Double, fields As Integer) As String
+        Dim parts As New List(Of String) From {"ResultCode=0", "Account=1234567", "Count(1)"}
+        For i = 0 To fields - 1
+            parts.Add(If(i = 0, "Symbol=" & symbol, If(i = 12, "BuyLots=" & buy, If(i = 13, "SellLots=" & sell, If(i = 14 OrElse i = 15, "Price=" & price, "F" & i & "=")))))
+        Next
+        Return String.Join("|", parts)
+    End Function
+
+    <Fact>
+    Public Sub YuantaReply_RecordWithMissingField_Fails()
+        Dim ok = YuantaOpenInterestReply.ClassifyDomestic(YuantaDomestic("TXFF6", 3, 1, 20000, 34))
+        Assert.Equal(YuantaOpenInterestReplyKind.Data, ok.Kind)
+        Assert.Equal(CShort(2), ok.Rows.Single().NetQuantity)
+        Dim missing = YuantaOpenInterestReply.ClassifyDomestic(YuantaDomestic("TXFF6", 3, 1, 20000, 15))
+        Assert.Equal(YuantaOpenInterestReplyKind.Failed, missing.Kind)
+        Assert.Equal("第 1 筆欄位不足", missing.Reason)
+        ' 國內失敗整次不採用；海外 13 欄一筆、買賣別只收 B/S
+        Dim tracker As New YuantaOpenInterestRefreshTracker()
+        Dim snap = tracker.Begin(DateTime.Now, "1234567")
+        tracker.AcceptDomestic(YuantaDomestic("TXFF6", 3, 1, 20000, 15), DateTime.Now)
+        Assert.Equal(YuantaOpenInterestSnapshotState.Failed, snap.Evaluate(DateTime.Now))
+        Dim ovs = "ResultCode=0|Account=1|Msg=|Market=OF|Count=1|F5=|F6=|Symbol=CME.NQ|F1=|F2=|F3=|BS=X|Qty=1|F6=|Price=1|F8=|F9=|F10=|F11=|F12="
+        Assert.Equal("第 1 筆買賣別不是 B 或 S", YuantaOpenInterestReply.ClassifyOverseas(ovs).Reason)
+    End Sub
+
+    <Fact>
+    Public Sub CapitalRecovery_TwoDisconnectedChecks_ReconnectThenRestartAfterSixFailures()
+        Dim now = New DateTime(2026, 1, 5, 1, 0, 0, DateTimeKind.Utc)
+        Dim policy As New CapitalReplyRecoveryPolicy(Function() now)
+        policy.BeginLogin()
+        Assert.Equal(CapitalReplyRecoveryAction.Recovered, policy.RecordComplete().Action)
+        Assert.Equal(CapitalReplyRecoveryAction.None, policy.EvaluateHealthCheck(CapitalReplyRecoveryPolicy.DisconnectedStatus).Action)
+        Dim d = policy.EvaluateHealthCheck(CapitalReplyRecoveryPolicy.DisconnectedStatus)
+        Assert.Equal(CapitalReplyRecoveryAction.ScheduleReconnect, d.Action)
+        Assert.Equal(5000, d.DelayMilliseconds)
+        ' 網路異常 1108：改 60 秒慢速重連，不計次數
+        Assert.Equal(CapitalReplyRecoveryAction.ConnectNow, policy.OnReconnectTimerElapsed(0, False).Action)
+        Assert.Equal(60000, policy.RecordConnectResult(CapitalReplyRecoveryPolicy.NetworkFailureCode).DelayMilliseconds)
+        Assert.Equal(0, policy.AttemptsInCurrentRound)
+        ' 其他錯誤每次計 1，第 6 次失敗後要求重新啟動
+        For i = 1 To 6
+            Assert.Equal(CapitalReplyRecoveryAction.ConnectNow, policy.OnReconnectTimerElapsed(0, False).Action)
+            policy.RecordConnectResult(9999)
+        Next
+        Assert.Equal(CapitalReplyRecoveryAction.RequestRestart, policy.OnReconnectTimerElapsed(0, False).Action)
+        ' 重新啟動被限制時回到每 60 秒重連
+        Dim blocked = policy.MarkRestartBlocked("已達重新啟動上限")
+        Assert.Equal(CapitalReplyRecoveryAction.ScheduleReconnect, blocked.Action)
+        Assert.True(policy.IsRestartLimitBlocked)
+    End Sub
+
+    <Fact>
+    Public Sub CapitalRestartLimit_TwoPerThirtyMinutes()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "CapitalRestart-" & Guid.NewGuid().ToString("N"))).FullName
+        Dim now = New DateTime(2026, 1, 5, 1, 0, 0, DateTimeKind.Utc)
+        Dim repo As New CapitalReplyRestartLimitRepository(dir, Function() now, 3000)
+        Assert.True(repo.TryRegisterRestart().Allowed)
+        now = now.AddMinutes(10)
+        Assert.True(repo.TryRegisterRestart().Allowed)
+        now = now.AddMinutes(10)
+        Dim third = repo.TryRegisterRestart()
+        Assert.False(third.Allowed)
+        Assert.True(third.LimitReached)
+        ' 第一次滿 30 分鐘後讓出一個名額
+        now = now.AddMinutes(11)
+        Assert.True(repo.TryRegisterRestart().Allowed)
+    End Sub
+End Class

@@ -597,6 +597,12 @@ Public Class API_YuanFu
         Catch ex As Exception
         End Try
     End Sub
+    ''' <summary>
+    ''' 刪單路由（CTTrading.GetBrokerAPIHandler_SendOrder_CloseOrder）：同 Btn_DelOrder_Click。
+    ''' </summary>
+    Public Sub SetCancelOrder(orderNO As String, symbID As String)
+        Btn_DelOrder_Click(orderNO, symbID)
+    End Sub
     Private Sub Btn_DelOrder_Click(orderNO As String, symbID As String)
         If TxConn = False Then
             Exit Sub
@@ -699,7 +705,7 @@ Public Class API_YuanFu
             ' holdings path, Symbol is used without ChangeSymb.
             Dim SymbID As String = Symbol & CTTradingModule2.GetSymbMonthCode(Strings.Right(Month, 2)) & Mid(Month, 4, 1)
             Dim reBSType As String = GetRebuySell(BSType)
-            Dim rePriType As String = GetRePriceType(PositionEffect)
+            Dim rePriType As String = GetRePriceType(PriType)
             Dim rePrice As String = DealPrice.ToString
             Dim reQty As String = OrderQty.ToString
             Dim reBS As Short = GetBSvalue(reBSType, reQty)

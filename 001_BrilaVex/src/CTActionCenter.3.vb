@@ -61,11 +61,16 @@ Partial Public Class CTActionCenter
                 LogGroup = ActionName
                 CTTradingModule2.Hide()
                 Btn_edit_info.Text = $"{ActionKey} | {ActionName} | {Msg}"
+            Case "手機QRcode" 'ActionName = 綁定碼, Msg = 主機給的QR網址(空白用預設)
+                SetQRcode(ActionName, Msg)
+            Case "手機QRcode_Beta" '舊版本綁定網址
+                SetQRcode_Beta(ActionName)
         End Select
 
         ' "編輯換倉" has no tab of its own and shares the "新增換倉" tab. This runs after the Select, so
         ' Btn_edit_info still shows the original key.
         If ActionKey = "編輯換倉" Then ActionKey = "新增換倉"
+        If ActionKey = "手機QRcode_Beta" Then ActionKey = "手機QRcode"
         ' ActionKey must equal a tab page name, because the tab is picked by name.
         TabControlExt_ActionCenter.SelectTab(ActionKey)
 

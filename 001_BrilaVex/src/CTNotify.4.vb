@@ -124,6 +124,11 @@ Partial Public Class CTNotify
 
 
     End Sub
+    Public Sub Refresh_Status(NoKey As String)
+        '刷新列表中該帳號的狀態 : 刪除鈕跟隨推播開關的顏色
+        Dim found As Control() = FlowLayoutPanel_Notify.Controls.Find("NotifySwitch_" & NoKey, True)
+        If found.Length > 0 Then SetDelColor(found(0))
+    End Sub
 #End Region
 #Region "刪除帳號"
     Public Sub SetDelColor(myBtn As Guna2Button)

@@ -619,7 +619,7 @@ Partial Public Class CTTrading
         Return SelfSwitch
     End Function
 
-    Private Sub Btn_Close_Click(sender As Object, e As EventArgs) Handles Btn_ShortCut.Click, Btn_Close.Click
+    Private Sub Btn_Close_Click(sender As Object, e As EventArgs) Handles Btn_ShortCut.Click, Btn_Close.Click, Btn_Msg.Click, Btn_Notice.Click
         With CType(sender, Guna2CircleButton)
             Select Case .Name
                 Case "Btn_Close"
@@ -631,6 +631,27 @@ Partial Public Class CTTrading
                     With CTShortCut
                         ' Moving is disabled while the panel is positioned below the form's top
                         ' edge and 334 pixels in from its right edge.
+                        .SetMoveStatus(False)
+                        .Top = Me.Top + 71
+                        .Left = Me.Left + Me.Width - 334
+                        .Opacity = 1
+                        .Show()
+                        .SetMoveStatus(True)
+                    End With
+                Case "Btn_Msg"
+                    SetOpacityScreen(CTMessages)
+                    With CTMessages
+                        ' 與 CTShortCut 同位置：表單上緣下 71、右緣往內 334 (CTOpacityScreen 依此跟隨)
+                        .SetMoveStatus(False)
+                        .Top = Me.Top + 71
+                        .Left = Me.Left + Me.Width - 334
+                        .Opacity = 1
+                        .Show()
+                        .SetMoveStatus(True)
+                    End With
+                Case "Btn_Notice"
+                    SetOpacityScreen(CTMessagesNotice)
+                    With CTMessagesNotice
                         .SetMoveStatus(False)
                         .Top = Me.Top + 71
                         .Left = Me.Left + Me.Width - 334

@@ -657,6 +657,46 @@ Partial Public Class CTTrading
         End If
 
     End Sub
+    Private Sub Btn_NickName_Click(sender As Object, e As EventArgs) Handles Btn_NickName.Click
+        ' 暱稱按鈕換成輸入框（同一個 FlowLayoutPanel，隱藏按鈕後輸入框補上其位置）
+        Txt_NickName.Text = GetUserConfig("系統暱稱")
+        Btn_NickName.Visible = False
+        Txt_NickName.Visible = True
+        Txt_NickName.Focus()
+    End Sub
+
+    Private Sub Txt_NickName_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt_NickName.KeyDown
+        If e.KeyCode = Keys.Enter Then
+            e.SuppressKeyPress = True
+            SetNickName()
+        End If
+    End Sub
+
+    Private Sub Txt_NickName_IconRightClick(sender As Object, e As EventArgs) Handles Txt_NickName.IconRightClick
+        SetNickName()
+    End Sub
+
+    Private Sub Txt_NickName_TextChanged(sender As Object, e As EventArgs) Handles Txt_NickName.TextChanged
+        With Txt_NickName
+            ' 與策略名稱相同規則：去空白與特殊符號（貼上的文字也會過濾）
+            Dim filteredText As String = FilterText(.Text.Trim().Replace(" ", ""))
+            If .Text = filteredText Then Exit Sub
+            .Text = filteredText
+            .SelectionStart = filteredText.Length
+        End With
+    End Sub
+
+    Private Sub SetNickName()
+        Try
+            SetUserConfig("系統暱稱", Txt_NickName.Text)
+            ApplyNickname()
+            Log_Add("系統", "系統暱稱已更新:" & Txt_NickName.Text, False, False)
+        Catch ex As Exception
+            Log_Add("異常", "儲存系統暱稱，" & ex.Message, False, False)
+        End Try
+        Txt_NickName.Visible = False
+        Btn_NickName.Visible = True
+    End Sub
     Public Sub SetNotifyIcon(Title As String, mag As String)
         NotifyIcon1.BalloonTipTitle = Title
         NotifyIcon1.BalloonTipText = mag

@@ -277,7 +277,8 @@ Partial Public Class CTTrading
     ''' </summary>
     Private Const AccReportLastGoodSuffix As String = ".last-good"
     Private Const AccReportLoadFailedSuffix As String = ".load-failed-"
-    Private invalidChars As String
+    ' 策略/群組名稱成為檔名與欄位名：逐字元過濾（FilterText）也當作 Regex 字元集（RemoveSpecialCharacters）
+    Private invalidChars As String = "[\\/:*?""<>|']"
 
     ''' <summary>
     ''' A zero result means either no objects or a failed call; GetLastError tells them apart.

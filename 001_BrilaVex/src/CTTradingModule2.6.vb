@@ -225,6 +225,7 @@ Partial Public Class CTTradingModule2
 
     End Sub
 
+#If False Then ' 不編譯：改用下方 SetSymbByOF(Optional ForceReload)
     Public Sub SetSymbByOF()
         Dim brokerName As String = CTTrading.CircleBtn_Broker.Text
         Dim targetRows = CTTrading.GetGroupSignalDataTable.AsEnumerable().Where(Function(r) r("工作站") = brokerName).ToList()
@@ -247,6 +248,8 @@ Partial Public Class CTTradingModule2
         InitializeExchangeComboBox(False)
 
     End Sub
+
+#End If
 
     Public Sub SetSymbByOF(Optional ForceReload As Boolean = False)
         Dim brokerName As String = CTTrading.CircleBtn_Broker.Text

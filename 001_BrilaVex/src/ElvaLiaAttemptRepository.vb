@@ -387,6 +387,57 @@ Partial Public NotInheritable Class ElvaLiaAttemptRepository
         Loop
     End Function
 
+    ''' <summary>
+    ''' A missing file gives Nothing with unreadable False. A file that cannot be read or parsed,
+    ''' or holds another schema version, gives Nothing with unreadable True.
+    ''' </summary>
+    Private Function TryReadRecord(ByRef unreadable As Boolean) As ElvaLiaAttemptRecord
+        unreadable = False
+        Dim attemptPath As String = Path.Combine(_storageDirectory, AttemptFileName)
+        If Not File.Exists(attemptPath) Then Return Nothing
+
+        Try
+            Dim record As ElvaLiaAttemptRecord
+            Using stream As New FileStream(attemptPath, FileMode.Open, FileAccess.Read, FileShare.Read)
+                record = TryCast(New DataContractJsonSerializer(GetType(ElvaLiaAttemptRecord)).ReadObject(stream), ElvaLiaAttemptRecord)
+            End Using
+            If record Is Nothing OrElse record.SchemaVersion <> CurrentSchemaVersion Then
+                unreadable = True
+                Return Nothing
+            End If
+            Return record
+        Catch
+            unreadable = True
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' True only while the recorded process id is alive with the recorded start time, so a
+    ''' reused id does not count. A process whose start time cannot be read counts as running.
+    ''' </summary>
+    Private Shared Function IsRecordedUpdaterRunning(record As ElvaLiaAttemptRecord) As Boolean
+        If record Is Nothing OrElse record.UpdaterProcessId <= 0 Then Return False
+        Dim recordedStart As DateTimeOffset
+        If Not DateTimeOffset.TryParse(record.UpdaterProcessStartedAtUtc, CultureInfo.InvariantCulture, DateTimeStyles.RoundtripKind, recordedStart) Then Return False
+
+        Try
+            Using updaterProcess As Process = Process.GetProcessById(record.UpdaterProcessId)
+                If updaterProcess.HasExited Then Return False
+                ' One second of slack: some platforms derive StartTime from a coarse clock.
+                Dim actualStart As New DateTimeOffset(updaterProcess.StartTime.ToUniversalTime())
+                Return Math.Abs((actualStart - recordedStart).TotalSeconds) < 1
+            End Using
+        Catch ex As ArgumentException
+            ' No process has this id any more.
+            Return False
+        Catch ex As InvalidOperationException
+            Return False
+        Catch
+            Return True
+        End Try
+    End Function
+
     Private Sub WriteRecordAtomically(record As ElvaLiaAttemptRecord)
         Directory.CreateDirectory(_storageDirectory)
         Dim attemptPath As String = Path.Combine(_storageDirectory, AttemptFileName)

@@ -300,12 +300,13 @@ Public NotInheritable Class ElvaLiaStartupLockGuard
     End Function
 
     Private Shared Sub OpenLockExclusive(lockPath As String)
-        Using _
+        Using probe As _
             New FileStream(
                 lockPath,
                 FileMode.Open,
                 FileAccess.ReadWrite,
-                FileShare.None)
+                FileShare.None) ' Mono: FileShare holds only inside one process, so the updater's byte lock is tested too.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then probe.Lock(0, 1) : probe.Unlock(0, 1)
         End Using
     End Sub
 

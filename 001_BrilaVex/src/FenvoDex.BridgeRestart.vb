@@ -158,6 +158,70 @@ Partial Public NotInheritable Class FenvodexBridgeLoginClient
         If loginReply Is Nothing OrElse retryDelay Is Nothing Then Throw New ArgumentNullException("Smoke test 依賴不可為 Nothing。")
         Return RunCoreAsync(apiBaseUrl, email, phone, sessionReady, log, token, False, membershipChanged, membershipHistory, loginReply, retryDelay)
     End Function
+    ''' <summary>登入、依資格狀態通知、取得票據後等待接收器結束再重新登入；暫時失敗依 TransientRetryMilliseconds 重試。</summary>
+    Private Shared Async Function RunCoreAsync(ByVal apiBaseUrl as String, ByVal email as String, ByVal phone as String, ByVal sessionReady as Func(Of String, CancellationToken, Task(Of Task)), ByVal log as Action(Of String), ByVal token as CancellationToken, ByVal allowLoopback as Boolean, ByVal membershipChanged As Func(Of String, CancellationToken, Task), ByVal membershipHistory As FenvodexBridgeMembershipHistory, ByVal loginReply As Func(Of JObject, CancellationToken, Task(Of JObject)), ByVal retryDelay As Func(Of TimeSpan, CancellationToken, Task)) As Task
+        Dim api as New Uri(apiBaseUrl.TrimEnd("/"c) & "/")
+        If api.UserInfo.Length > 0 OrElse (api.Scheme <> "https" AndAlso Not (allowLoopback AndAlso api.IsLoopback AndAlso api.Scheme = "http")) Then Throw New InvalidOperationException("訊號服務必須使用安全連線。")
+        Dim failures as Integer = 0
+        Dim lastStatus as String = Nothing
+        Using http As New HttpClient(New HttpClientHandler With {.AllowAutoRedirect = False}) With {.Timeout = TimeSpan.FromSeconds(10), .MaxResponseContentBufferSize = MaximumHttpResponseBytes}
+            Do
+                token.ThrowIfCancellationRequested()
+                Dim request as New JObject(New JProperty("email", email), New JProperty("phone", phone))
+                Dim reply as JObject = Nothing
+                Dim status as String = Nothing
+                Dim failure as Exception = Nothing
+                Dim watch = Stopwatch.StartNew()
+                Try
+                    If loginReply IsNot Nothing Then
+                        reply = Await loginReply(request, token).ConfigureAwait(False)
+                    Else
+                        Using content As New StringContent(request.ToString(Newtonsoft.Json.Formatting.None), Encoding.UTF8, "application/json")
+                            Using response = Await http.PostAsync(New Uri(api, "api/v1/bridge/login"), content, token).ConfigureAwait(False)
+                                response.EnsureSuccessStatusCode()
+                                reply = FenvodexBridgeReceiver.ParseWireJson(Await response.Content.ReadAsStringAsync().ConfigureAwait(False))
+                            End Using
+                        End Using
+                    End If
+                    If reply Is Nothing Then Throw New InvalidDataException("登入回覆格式錯誤。")
+                    status = FenvodexBridgeReceiver.ReadWireString(reply("status"))
+                    ' An unknown status throws here and is retried like a malformed reply.
+                    Dim notice = DescribeUnavailable(If(status = "assigned", New JObject(New JProperty("status", "unassigned")), reply))
+                    If watch.ElapsedMilliseconds > SlowLoginDiagnosticMilliseconds Then Debug.WriteLine("橋接器登入耗時 " & watch.ElapsedMilliseconds & " ms")
+                    If IsConfirmedMembershipStatus(status) Then
+                        membershipHistory?.RecordListedAccount(email, phone)
+                    Else
+                        membershipHistory?.ClearListedAccount(email, phone)
+                    End If
+                    ' 資格狀態改變時才通知主程式。
+                    If IsConfirmedMembershipStatus(status) AndAlso status <> lastStatus AndAlso membershipChanged IsNot Nothing Then Await membershipChanged(status, token).ConfigureAwait(False)
+                    lastStatus = status
+                    If status = "assigned" Then
+                        Dim sessionToken = FenvodexBridgeReceiver.ReadWireString(reply("sessionToken"))
+                        If String.IsNullOrWhiteSpace(sessionToken) Then Throw New InvalidDataException("登入回覆缺少票據。")
+                        failures = 0
+                        Dim receiverTask = Await sessionReady(sessionToken, token).ConfigureAwait(False)
+                        ' 接收器結束（票據失效或資格變更）後重新登入。
+                        If receiverTask IsNot Nothing Then Await receiverTask.ConfigureAwait(False)
+                    Else
+                        log?.Invoke(notice)
+                    End If
+                Catch ex As OperationCanceledException When token.IsCancellationRequested
+                    Throw
+                Catch ex As Exception
+                    failure = ex
+                End Try
+                If failure IsNot Nothing Then
+                    log?.Invoke("橋接器登入暫時無法完成（診斷：" & GetSafeFailureDiagnostic(If(status = "assigned", "SESSION", "LOGIN"), failure) & "），正在自動重試。")
+                    Await DelayAsync(TimeSpan.FromMilliseconds(TransientRetryMilliseconds(Math.Min(failures, TransientRetryMilliseconds.Length - 1))), token, retryDelay).ConfigureAwait(False)
+                    failures += 1
+                Else
+                    failures = 0
+                    Await DelayAsync(If(status = "assigned", TimeSpan.FromMilliseconds(TransientRetryMilliseconds(0)), TimeSpan.FromSeconds(UnassignedRetrySeconds)), token, retryDelay).ConfigureAwait(False)
+                End If
+            Loop
+        End Using
+    End Function
     Private Shared Function DelayAsync(ByVal delay As TimeSpan, ByVal token As CancellationToken, ByVal retryDelay As Func(Of TimeSpan, CancellationToken, Task)) As Task
         If retryDelay Is Nothing Then Return Task.Delay(delay, token)
         Return retryDelay(delay, token)

@@ -78,6 +78,13 @@ Public NotInheritable Class FenvodexBridgeReceiver
         End SyncLock
     End Function
 
+    ''' <summary>
+    ''' A notice generation counts only while the receiver runs and no suspension has advanced it.
+    ''' </summary>
+    Public Function IsCurrent(generation As Long) As Boolean
+        Return Volatile.Read(_stopped) = 0 AndAlso generation = Threading.Interlocked.Read(_notificationGeneration)
+    End Function
+
     Private Sub SuspendStatusNotifications()
         Volatile.Write(_canReportStatus, 0)
         Threading.Interlocked.Increment(_notificationGeneration)
@@ -211,6 +218,7 @@ Public NotInheritable Class FenvodexBridgeReceiver
             FinishConnection(channel)
         End If
         channel.PrepareConnection(sourceId, CStr(discovery("source")("name")))
+        channel.PendingDiscovery = discovery
         Return channel
     End Function
 
@@ -421,9 +429,14 @@ Public NotInheritable Class FenvodexBridgeReceiver
     End Sub
 
     Public Async Function RunAsync() As Task
+        ' One run per receiver; notices are on from here until a suspension or Stop.
+        If Threading.Interlocked.Exchange(_started, 1) <> 0 Then Throw New InvalidOperationException("接收器已啟動。")
+        Volatile.Write(_canReportStatus, 1)
         While Volatile.Read(_stopped) = 0
             Try
                 Dim discovery = Await DiscoverAsync().ConfigureAwait(False)
+                ' DiscoverAsync gives Nothing for a refused session token.
+                If discovery Is Nothing Then Throw New UnauthorizedAccessException()
                 Dim discoveries = GetSourceDiscoveries(discovery)
                 RetireAbsentChannels(discovery, discoveries)
                 ScheduleStartRefresh(discovery)

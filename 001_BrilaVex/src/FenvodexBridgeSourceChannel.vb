@@ -25,6 +25,7 @@ Public NotInheritable Class FenvodexBridgeSourceChannel
     Private _canReportStatus As Integer
     Private _notificationGeneration As Long
     Friend ConnectionTask As Task
+    Friend PendingDiscovery As JObject
 
     Friend Sub New(owner As FenvodexBridgeReceiver, sourceKey As String, connectionInterrupted As Boolean)
         _owner = owner
@@ -160,6 +161,22 @@ Public NotInheritable Class FenvodexBridgeSourceChannel
         If Not _connectionInterrupted Then Report("下單機與訊號雲端連線中斷，或資料尚未確認，正在重新連線。")
         _connectionInterrupted = True
     End Sub
+
+    ''' <summary>
+    ''' A new channel starts past generation 0, so a batch or notice that never got a generation
+    ''' does not count as current.
+    ''' </summary>
+    Friend Sub StartGeneration()
+        Volatile.Write(_ready, 0)
+        Interlocked.Increment(_generation)
+    End Sub
+
+    ''' <summary>
+    ''' One connection with the discovery PrepareChannel handed over; the receiver finishes it.
+    ''' </summary>
+    Friend Function RunAsync() As Task
+        Return ConnectAsync(PendingDiscovery)
+    End Function
 
     Friend Sub EndGeneration()
         Volatile.Write(_ready, 0)

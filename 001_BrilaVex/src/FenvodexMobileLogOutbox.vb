@@ -63,6 +63,10 @@ Public NotInheritable Class FenvodexMobileLogOutbox
     Private _persistTimer As System.Threading.Timer
     Private _disposed As Boolean
 
+    Public Sub New(deviceId As String, storageDirectory As String, maximumItems As Integer, sendBatchAsync As FenvodexMobileLogBatchSender, isConnected As Func(Of Boolean), logger As FenvodexMobileLogOutboxLogger)
+        Me.New(deviceId, storageDirectory, maximumItems, sendBatchAsync, isConnected, logger, Function() Date.UtcNow, DebounceMilliseconds)
+    End Sub
+
     Friend Sub New(deviceId As String,
                    storageDirectory As String,
                    maximumItems As Integer,

@@ -122,6 +122,31 @@ Partial Public NotInheritable Class FenvodexOwnerRegistrationProof
         End Using
     End Function
 
+    ''' <summary>
+    ''' A key file that cannot be read or decrypted throws; it is never replaced by a new key.
+    ''' </summary>
+    Private Shared Function LoadExistingKey(keyPath As String, deviceUuid As String) As DeviceKeyMaterial
+        Dim envelope = JObject.Parse(File.ReadAllText(keyPath, Encoding.UTF8))
+        If envelope.Value(Of Integer?)("schemaVersion").GetValueOrDefault() <> KeySchemaVersion Then
+            Throw New InvalidDataException("AP 歸戶金鑰檔版本不支援。")
+        End If
+        Dim publicJwk = TryCast(envelope("publicKeyJwk"), JObject)
+        If publicJwk Is Nothing Then Throw New InvalidDataException("AP 歸戶金鑰檔缺少公開金鑰。")
+        Dim [protected] As Byte() = Nothing
+        Dim entropy As Byte() = Nothing
+        Dim plaintext As Byte() = Nothing
+        Try
+            [protected] = Convert.FromBase64String(envelope.Value(Of String)("protectedPrivateKey"))
+            entropy = BuildEntropy(deviceUuid)
+            plaintext = ProtectedData.Unprotect([protected], entropy, DataProtectionScope.CurrentUser)
+            Return New DeviceKeyMaterial(Encoding.UTF8.GetString(plaintext), publicJwk)
+        Finally
+            ZeroByteArray([protected])
+            ZeroByteArray(entropy)
+            ZeroByteArray(plaintext)
+        End Try
+    End Function
+
     Private Shared Function BuildCanonical(timestamp As String, nonce As String, deviceId As String, deviceUuid As String, email As String, deviceName As String, apVersion As String, idempotencyKey As String) As String
         ' Field order and LF separators must match exactly the string rebuilt to verify the
         ' signature; reordering fields or changing the separator makes verification fail.

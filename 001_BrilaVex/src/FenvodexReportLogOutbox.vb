@@ -183,13 +183,13 @@ Partial Public NotInheritable Class FenvodexReportLogOutbox
         Dim temporaryPath = OutboxPath & ".tmp-" & Guid.NewGuid().ToString("N")
         Dim backupPath = OutboxPath & ".bak"
         Try
-            Dim serializer As New Xml.Serialization.XmlSerializer(GetType(FenvodexReportLogOutboxDocument))
-            Dim settings = New Xml.XmlWriterSettings With {
+            Dim serializer As New System.Xml.Serialization.XmlSerializer(GetType(FenvodexReportLogOutboxDocument))
+            Dim settings = New System.Xml.XmlWriterSettings With {
                 .Encoding = New UTF8Encoding(False),
                 .Indent = True,
                 .NewLineChars = ControlChars.CrLf
             }
-            Using writer = Xml.XmlWriter.Create(temporaryPath, settings)
+            Using writer = System.Xml.XmlWriter.Create(temporaryPath, settings)
                 serializer.Serialize(writer, document)
             End Using
             If File.Exists(OutboxPath) Then
@@ -205,6 +205,31 @@ Partial Public NotInheritable Class FenvodexReportLogOutbox
             End If
         End Try
     End Sub
+
+    ''' <summary>
+    ''' A missing file gives an empty document. A file that cannot be read as this layout, or was
+    ''' written for another installation, is moved aside and an empty document is used instead.
+    ''' </summary>
+    Private Function LoadDocument() As FenvodexReportLogOutboxDocument
+        If Not File.Exists(OutboxPath) Then Return NewDocument()
+        Dim document As FenvodexReportLogOutboxDocument = Nothing
+        Try
+            Dim serializer As New System.Xml.Serialization.XmlSerializer(GetType(FenvodexReportLogOutboxDocument))
+            Using reader = System.Xml.XmlReader.Create(OutboxPath, New System.Xml.XmlReaderSettings With {.DtdProcessing = System.Xml.DtdProcessing.Prohibit, .XmlResolver = Nothing})
+                document = TryCast(serializer.Deserialize(reader), FenvodexReportLogOutboxDocument)
+            End Using
+        Catch ex As InvalidOperationException
+            ' XmlSerializer reports malformed XML as InvalidOperationException.
+        Catch ex As System.Xml.XmlException
+        End Try
+        If document Is Nothing OrElse document.Items Is Nothing OrElse document.SchemaVersion <> SchemaVersion OrElse
+           Not String.Equals(document.InstallationId, _installationId.ToString("D"), StringComparison.OrdinalIgnoreCase) Then
+            PreserveCorruptFile()
+            Return NewDocument()
+        End If
+        document.Items.RemoveAll(Function(item) item Is Nothing OrElse String.IsNullOrWhiteSpace(item.Id))
+        Return document
+    End Function
 
     Private Sub PreserveCorruptFile()
         Try

@@ -299,6 +299,28 @@ Partial Public NotInheritable Class FenvodexReportReplyInbox
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A missing file gives an empty inbox. A file that cannot be decrypted or parsed, or belongs
+    ''' to another installation, is moved aside and an empty inbox is used instead.
+    ''' </summary>
+    Private Function LoadDocument() As InboxDocument
+        If Not File.Exists(Me.InboxPath) Then Return NewDocument()
+        Dim document As InboxDocument = Nothing
+        Try
+            Dim plain = ProtectedData.Unprotect(File.ReadAllBytes(Me.InboxPath), Entropy, DataProtectionScope.CurrentUser)
+            document = JsonConvert.DeserializeObject(Of InboxDocument)(Encoding.UTF8.GetString(plain))
+        Catch ex As CryptographicException
+        Catch ex As JsonException
+        End Try
+        If document Is Nothing OrElse document.Items Is Nothing OrElse document.SchemaVersion <> 1 OrElse
+           Not String.Equals(document.InstallationId, _installationId.ToString("D"), StringComparison.OrdinalIgnoreCase) Then
+            PreserveCorruptFile()
+            Return NewDocument()
+        End If
+        document.Items.RemoveAll(Function(item) item Is Nothing)
+        Return document
+    End Function
+
     Private Function NewDocument() As InboxDocument
         ' Each new document is stamped with this installation's id in "D" form.
         Return New InboxDocument With {.InstallationId = _installationId.ToString("D")}

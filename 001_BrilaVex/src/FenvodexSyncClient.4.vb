@@ -69,7 +69,7 @@ Partial Public Class FenvodexSyncClient
                 ApplyOwnerClaimStatus(TryCast(message("ownerClaim"), JObject))
                 SetServerReady(True)
                 RaiseEvent ServerReady()
-                RaiseEvent LogEvent("Server hello: " & _connectionId)
+                RaiseEvent Log("Server hello: " & _connectionId)
 
             Case "server.ping"
                 Await SendAsync(New JObject(
@@ -79,7 +79,7 @@ Partial Public Class FenvodexSyncClient
                     New JProperty("occurredAt", NowIso())), token)
 
             Case "server.connection.replaced"
-                RaiseEvent LogEvent("Connection replaced by another AP session for this device.")
+                RaiseEvent Log("Connection replaced by another AP session for this device.")
                 ' This exception leaves HandleMessageAsync and ReceiveLoopAsync, so a replaced
                 ' connection stops receiving.
                 Throw New OperationCanceledException("connection replaced")
@@ -101,7 +101,7 @@ Partial Public Class FenvodexSyncClient
                 Try
                     Await PublishActiveAccountIdentityAfterBindingAsync(token)
                 Catch ex As Exception
-                    RaiseEvent LogEvent("Mobile account identity sync pending: " & ex.Message)
+                    RaiseEvent Log("Mobile account identity sync pending: " & ex.Message)
                 End Try
                 RaiseEvent BindingListReceived(message)
 
@@ -145,13 +145,13 @@ Partial Public Class FenvodexSyncClient
                 Dim code = message.Value(Of String)("code")
                 If String.Equals(code, "AP_OWNER_PROOF_REQUIRED", StringComparison.Ordinal) Then
                     MarkOwnerProofRejectedForConnection()
-                    RaiseEvent LogEvent("Sync host rejected the owner proof; reconnect backoff will continue.")
+                    RaiseEvent Log("Sync host rejected the owner proof; reconnect backoff will continue.")
                 Else
-                    RaiseEvent LogEvent("Server error: " & message.ToString(Newtonsoft.Json.Formatting.None))
+                    RaiseEvent Log("Server error: " & message.ToString(Newtonsoft.Json.Formatting.None))
                 End If
 
             Case Else
-                RaiseEvent LogEvent("Unhandled server message: " & typ)
+                RaiseEvent Log("Unhandled server message: " & typ)
         End Select
     End Function
 #End Region

@@ -40,20 +40,47 @@ Partial Public Class FenvodexSyncClient
             If completedTask Is statusTask.Task Then
                 Dim response = Await statusTask.Task
                 Dim status = NormalizeOwnerEmailSyncStatus(response.Value(Of String)("status"))
-                RaiseEvent LogEvent("Owner email sync status: " & status)
+                RaiseEvent Log("Owner email sync status: " & status)
             ElseIf token.IsCancellationRequested Then
-                RaiseEvent LogEvent("Owner email sync status: cancelled")
+                RaiseEvent Log("Owner email sync status: cancelled")
             Else
-                RaiseEvent LogEvent("Owner email sync status: timeout")
+                RaiseEvent Log("Owner email sync status: timeout")
             End If
         Catch ex As Exception
-            RaiseEvent LogEvent("Owner email sync status: failed")
+            RaiseEvent Log("Owner email sync status: failed")
         Finally
             ' The pending entry is removed on every path, so a late reply finds no waiter.
             SyncLock _stateLock
                 _ownerEmailSyncRequests.Remove(requestId)
             End SyncLock
         End Try
+    End Function
+
+    ''' <summary>等待同步主機就緒後完成下單機歸戶；已歸戶時只補同步 owner email。回覆逾時以同一冪等鍵重試到期限為止，其他失敗寫入 Log 後結束。</summary>
+    Public Async Function EnsureOwnerRegisteredByEmailAsync(registrationEmail As String, timeout As TimeSpan, Optional token As CancellationToken = Nothing) As Task(Of JObject)
+        Dim idempotencyKey = Guid.NewGuid()
+        Dim deadline = DateTime.UtcNow.Add(timeout)
+        Do
+            Dim failure As Exception = Nothing
+            Try
+                Dim remaining = deadline - DateTime.UtcNow
+                Await WaitForServerReadyAsync(If(remaining > TimeSpan.Zero, remaining, TimeSpan.Zero), token)
+                Dim completion = Await CompleteOwnerRegistrationAsync(registrationEmail, idempotencyKey, token)
+                If completion.Value(Of Boolean?)("alreadyVerified").GetValueOrDefault(False) Then
+                    Await SyncOwnerEmailIfMissingAsync(registrationEmail, token)
+                Else
+                    RaiseEvent Log("Owner registration completed.")
+                End If
+                Return completion
+            Catch ex As Exception
+                failure = ex
+            End Try
+            ' Only a reply timeout before the deadline is retried; the owner proof is never skipped.
+            If Not (TypeOf failure Is TimeoutException AndAlso DateTime.UtcNow < deadline AndAlso Not token.IsCancellationRequested) Then
+                RaiseEvent Log("Owner registration pending: " & failure.Message)
+                Return Nothing
+            End If
+        Loop
     End Function
 
     Private Async Function WaitForServerReadyAsync(timeout As TimeSpan, token As CancellationToken) As Task

@@ -10,7 +10,7 @@ Imports System.Text
 ' =========================================================
 ' PriroLio AP 更新測試工具（合併版）
 ' =========================================================
-Module PriroLioApUpdate
+Module CtSystemApUpdate
 
     Private Const BaseUrl As String = "https://update-prod.example"
 

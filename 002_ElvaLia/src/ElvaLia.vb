@@ -191,7 +191,10 @@ Public NotInheritable Partial Class UpdateInstaller
 
     Private Shared Function AcquireUpdateLock(installRoot As String) As FileStream
         Dim lockPath As String = Path.Combine(installRoot, "ElvaLia.lock")
-        Return New FileStream(lockPath, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.None, 1, FileOptions.DeleteOnClose)
+        Dim lockStream As New FileStream(lockPath, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.None, 1, FileOptions.DeleteOnClose)
+        ' Mono enforces FileShare only inside one process; a byte lock is also seen by other processes.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then lockStream.Lock(0, 1)
+        Return lockStream
     End Function
 
     Private Sub ApplyAll(files As List(Of PreparedUpdateFile), backupRoot As String, progress As Action(Of UpdateProgress))

@@ -159,7 +159,7 @@ Public Class Form1
         Timer_Close.Stop()
         Me.Hide()
         GV_SetNamedString(UpdateKey, "開啟中")
-        Process.Start(Dir & DownName)
+        Process.Start(Path.Combine(Application.StartupPath, DownName))
         Me.Close()
     End Sub
 
@@ -168,7 +168,7 @@ Public Class Form1
             Dim DownDir As String = Application.StartupPath & "\Backup\"
             Dim updateResult As CtSystemApUpdate.ApUpdateResult = CtSystemApUpdate.ApUpdateDownload("BrilaVex", "stable", "4.1.30", DownDir)
             If Not updateResult.Success Then
-                Call UpdateError(updateResult.Message)
+                BeginInvoke(New MethodInvoker(Sub() UpdateError(updateResult.Message)))
             Else
                 Call SetNewFileMoveOn()
             End If
@@ -247,7 +247,7 @@ Public Class Form1
             End If
 
         Catch ex As Exception
-            UpdateError("更新失敗：" & ex.Message)
+            BeginInvoke(New MethodInvoker(Sub() UpdateError("更新失敗：" & ex.Message)))
         End Try
     End Sub
     Private Function IsFileLocked(filePath As String) As Boolean
@@ -310,7 +310,7 @@ Public Class Form1
     Sub ErrorStateOpen()
         Try
             Timer_UpdateRate.Stop()
-            Process.Start(Dir & DownName)
+            Process.Start(Path.Combine(Application.StartupPath, DownName))
             GV_SetNamedString(UpdateKey, "OFF")
             SetUpdateStatus("更新完畢")
             Me.Close()
@@ -395,12 +395,12 @@ Public Class Form1
                 Dim SourceFilePath As String, NewFilePath As String
                 SourceFilePath = Application.StartupPath & "\" & DownName
                 NewFilePath = Application.StartupPath & "\Backup\" & DownName
-                Call MoveFile(NewFilePath, SourceFilePath)
+                Try : Call MoveFile(NewFilePath, SourceFilePath) : Catch ex As TypeLoadException : File.Move(NewFilePath, SourceFilePath) : End Try '無 kernel32 (Mono) 時改用 File.Move
 
                 TopMost = False
                 Me.BeginInvoke(New MethodInvoker(Sub() UpdateError()))
                 Thread.Sleep(3000)
-                Process.Start(Dir & DownName)
+                Process.Start(Path.Combine(Application.StartupPath, DownName))
             Else
                 MsgBox(String.Format("更新失敗，無法取得更新指令，請由主程式執行更新程序({0})~", NotificationPaint_Ver.Text))
             End If

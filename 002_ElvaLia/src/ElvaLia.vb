@@ -373,6 +373,15 @@ Friend NotInheritable Partial Class UpdateWaiter
             ' GetProcessById throws ArgumentException when the process is no longer running. That
             ' case counts as already exited, while a TimeoutException still propagates.
             Using parent As Process = Process.GetProcessById(parentProcessId)
+                ' Mono waits only on its own child processes (WaitForExit returns False at once), so there HasExited is polled.
+                If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                    Dim deadline As DateTime = DateTime.UtcNow.AddMilliseconds(ParentExitTimeoutMilliseconds)
+                    Do Until parent.HasExited
+                        If DateTime.UtcNow >= deadline Then Throw New TimeoutException("FenvoDex 在 30 秒內未關閉。")
+                        Threading.Thread.Sleep(250)
+                    Loop
+                    Return
+                End If
                 If Not parent.WaitForExit(ParentExitTimeoutMilliseconds) Then Throw New TimeoutException("FenvoDex 在 30 秒內未關閉。")
             End Using
         Catch ex As ArgumentException

@@ -57,7 +57,7 @@ mkdir -p "$CERTS"
 chmod 700 "$CERTS"
 if [ ! -s "$CERTS/ca.key" ] || [ ! -s "$CERTS/ca.crt" ]; then
   openssl req -x509 -newkey rsa:2048 -nodes -sha256 -days 3650 \
-    -subj "/CN=Stand-in Servers Local CA" \
+    -subj "/CN=Stand-in Servers Local CA $(openssl rand -hex 4)" \
     -addext "basicConstraints=critical,CA:TRUE" -addext "keyUsage=critical,keyCertSign,cRLSign" \
     -keyout "$CERTS/ca.key" -out "$CERTS/ca.crt" 2>/dev/null
   rm -f "$CERTS/server.crt"
@@ -84,10 +84,12 @@ if [ ! -s "$CERTS/server.pfx" ]; then
 fi
 
 # --- trust: system store (OpenSSL, .NET) and Mono's store ---
-sys_ca=/usr/local/share/ca-certificates/stand-in-servers-ca.crt
+# One file per checkout, and a CA name of its own, so two checkouts on one machine do not displace each other.
+sys_ca=/usr/local/share/ca-certificates/stand-in-servers-ca-$(printf '%s' "$HERE" | sha256sum | cut -c1-8).crt
 if ! cmp -s "$CERTS/ca.crt" "$sys_ca"; then
   cp "$CERTS/ca.crt" "$sys_ca"
   update-ca-certificates >/dev/null 2>&1
+  rm -f "$CERTS/mono-synced"
   echo "setup.sh: authority trusted system-wide"
 fi
 if need cert-sync; then

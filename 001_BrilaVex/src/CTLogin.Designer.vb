@@ -270,6 +270,7 @@ Partial Class CTLogin
         'Btn_Login
         '
         Me.Btn_Login.ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.RadioButton
+        Me.Btn_Login.CheckedState.FillColor = System.Drawing.Color.FromArgb(CType(CType(39, Byte), Integer), CType(CType(52, Byte), Integer), CType(CType(79, Byte), Integer))
         Me.Btn_Login.Checked = True
         Me.Btn_Login.Font = New System.Drawing.Font("Microsoft JhengHei UI", 10.0!)
         Me.Btn_Login.Location = New System.Drawing.Point(12, 50)
@@ -281,6 +282,7 @@ Partial Class CTLogin
         'Btn_API
         '
         Me.Btn_API.ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.RadioButton
+        Me.Btn_API.CheckedState.FillColor = System.Drawing.Color.FromArgb(CType(CType(39, Byte), Integer), CType(CType(52, Byte), Integer), CType(CType(79, Byte), Integer))
         Me.Btn_API.Font = New System.Drawing.Font("Microsoft JhengHei UI", 10.0!)
         Me.Btn_API.Location = New System.Drawing.Point(146, 50)
         Me.Btn_API.Name = "Btn_API"
@@ -291,6 +293,7 @@ Partial Class CTLogin
         'Btn_Apply
         '
         Me.Btn_Apply.ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.RadioButton
+        Me.Btn_Apply.CheckedState.FillColor = System.Drawing.Color.FromArgb(CType(CType(39, Byte), Integer), CType(CType(52, Byte), Integer), CType(CType(79, Byte), Integer))
         Me.Btn_Apply.Font = New System.Drawing.Font("Microsoft JhengHei UI", 10.0!)
         Me.Btn_Apply.Location = New System.Drawing.Point(280, 50)
         Me.Btn_Apply.Name = "Btn_Apply"
@@ -408,6 +411,7 @@ Partial Class CTLogin
         'Btn_SaveAcc
         '
         Me.Btn_SaveAcc.ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.CheckBox
+        Me.Btn_SaveAcc.CheckedState.FillColor = System.Drawing.Color.FromArgb(CType(CType(39, Byte), Integer), CType(CType(52, Byte), Integer), CType(CType(79, Byte), Integer))
         Me.Btn_SaveAcc.Location = New System.Drawing.Point(20, 252)
         Me.Btn_SaveAcc.Name = "Btn_SaveAcc"
         Me.Btn_SaveAcc.Size = New System.Drawing.Size(110, 30)
@@ -417,6 +421,7 @@ Partial Class CTLogin
         'Btn_AutoLogin
         '
         Me.Btn_AutoLogin.ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.CheckBox
+        Me.Btn_AutoLogin.CheckedState.FillColor = System.Drawing.Color.FromArgb(CType(CType(39, Byte), Integer), CType(CType(52, Byte), Integer), CType(CType(79, Byte), Integer))
         Me.Btn_AutoLogin.Location = New System.Drawing.Point(140, 252)
         Me.Btn_AutoLogin.Name = "Btn_AutoLogin"
         Me.Btn_AutoLogin.Size = New System.Drawing.Size(110, 30)

@@ -594,6 +594,7 @@ Partial Public Class CTTrading
         SafeUi(
             Sub()
                 StopBindingCodeTimeoutWatcher()
+                CTActionCenter.SetActionCenter("手機QRcode", e.Code, e.QrUrl)
             End Sub)
     End Sub
 

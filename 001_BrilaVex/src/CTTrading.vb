@@ -56,7 +56,7 @@ Partial Public Class CTTrading
     ''' gets the same instance. It must be created in the constructor or an initializer, because
     ''' SyncLock on Nothing throws ArgumentNullException.
     ''' </summary>
-    Private ReadOnly _mobileOwnerRegistrationGate As Object
+    Private ReadOnly _mobileOwnerRegistrationGate As New Object()
     Private _mobileOwnerRegistrationPendingEmail As String
     ''' <summary>
     ''' Holding a Task in a field does not await it. An exception inside it surfaces only when it is

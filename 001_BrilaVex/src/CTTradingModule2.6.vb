@@ -253,7 +253,7 @@ Partial Public Class CTTradingModule2
 
     Public Sub SetSymbByOF(Optional ForceReload As Boolean = False)
         Dim brokerName As String = CTTrading.CircleBtn_Broker.Text
-        Dim targetRows = CTTrading.GetGroupSignalDataTable.AsEnumerable().Where(Function(r) r("工作站") = brokerName).ToList()
+        Dim targetRows = CTTrading.GetGroupSignalDataTable.AsEnumerable().Where(Function(r) r("Broker").ToString() = brokerName).ToList()
         ' ForceReload skips the early exit taken when the form is shown and no group signal row
         ' uses this broker.
         If Not ForceReload AndAlso targetRows.Count = 0 AndAlso isFormShown Then Return

@@ -8,6 +8,8 @@ Public Class CTLoginTests
 
     ' 程式啟動：主表單 CTTrading 的 Load 顯示 CTLogin，CTLogin_Shown 隱藏 CTTrading
     Private Shared Function StartProgram() As CTLogin
+        ' 程式啟動守門（My/MyApplication.OnStartup）先建立安裝識別，CTLogin 連線時要用
+        FenvodexHostInstallationIdentityStore.Initialize()
         Dim forms = Global.BrilaVex.My.MyProject.Forms
         forms.CTTrading.Show()
         PumpUntil(Function() forms.CTLogin.Visible AndAlso Not forms.CTTrading.Visible, 20)
@@ -118,6 +120,8 @@ Public Class CTLoginTests
         Try
             Dim login = StartProgram()
             login.CheckBox_SkipAPI.Checked = True
+            ' 登入前已完成註冊：信箱驗證成功時寫入 Apply_Mail
+            Global.BrilaVex.My.MySettings.Default.Apply_Mail = "member@mail.example.com"
             ' CTLogin 收到 Host 的 驗證成功 並送出 ACK 後，以該訊框的欄位呼叫 LoginSuccess
             login.LoginSuccess("驗證成功|王小明|0912345678|member@mail.example.com|LitePro|正式版|2099/12/31".Split("|"c))
 
@@ -125,6 +129,27 @@ Public Class CTLoginTests
 
             Assert.True(Global.BrilaVex.My.MyProject.Forms.CTTrading.Visible)
             Assert.False(login.Visible)
+        Finally
+            EndProgram()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BrokerEvents_NameGoesToTrading_CloseTimerStartsReopen()
+        Try
+            Dim login = StartProgram()
+            ' Btn_Login.TextChanged：券商名稱同步到 CTTrading
+            login.Btn_Login.Text = "測試券商"
+            Assert.Equal("測試券商", Global.BrilaVex.My.MyProject.Forms.CTTrading.CircleBtn_Broker.Text)
+            login.Btn_Login.Text = "台新"
+            ' 略過 API：關閉時不登出券商
+            login.CheckBox_SkipAPI.Checked = True
+            login.Timer_CloseBrokerAPI.Start()
+            PumpUntil(Function() login.Timer_ReOpenBrokerAPI.Enabled, 5)
+
+            Assert.False(login.Timer_CloseBrokerAPI.Enabled)
+            Assert.True(login.Timer_ReOpenBrokerAPI.Enabled)
+            login.Timer_ReOpenBrokerAPI.Stop()
         Finally
             EndProgram()
         End Try

@@ -1,6 +1,8 @@
 Imports System.IO
 Imports System.Net
 Imports System.Net.Http
+Imports System.Net.Sockets
+Imports System.Threading
 Imports System.Windows.Forms
 Imports BrilaVex
 Imports Xunit
@@ -93,6 +95,7 @@ Public Class PopupTests
 
     <Fact>
     Public Sub Telegram_MessageReachesBotApi()
+        PopupStandIn.EnsureRunning()
         Dim chatId = CStr(New Random().Next(100000, 999999))
         AddStubChat(chatId)
         Dim text = "【測試】" & Guid.NewGuid().ToString("N")
@@ -107,7 +110,105 @@ Public Class PopupTests
 
     <Fact>
     Public Sub Telegram_UnknownChatThrowsSoRowStaysUnsent()
+        PopupStandIn.EnsureRunning()
         Telegram.bot.token = StubToken
         Assert.ThrowsAny(Of Exception)(Sub() Telegram.bot.sendMessage.send("1", "x"))
     End Sub
+
+    ' 信箱推播列 (APP=Line) 經 SendNotificationsByGmail3 以 SMTP 587 寄出 (smtp.gmail.com 指向本機替身)
+    <Fact>
+    Public Sub MailRow_DeliveredToSmtp()
+        PopupStandIn.EnsureRunning()
+        Dim mail = "popup" & Guid.NewGuid().ToString("N").Substring(0, 8) & "@gmail.com"
+        Using f As New CTNotify()
+            f.SetNotifyTable()
+            f.SetSendNotifyList_test({"Line", "nick", "app-password", mail, "True"})
+            Dim kept As String = ""
+            Using http As New HttpClient()
+                For i = 1 To 60
+                    kept = http.GetStringAsync("http://127.0.0.1/_stub/kept?service=mail").Result
+                    If kept.Contains(mail) Then Exit For
+                    Thread.Sleep(500)
+                Next
+            End Using
+            Assert.Contains(mail, kept)
+        End Using
+    End Sub
+
+    ' 推播 Token 以 DPAPI 保存 (Mono 的 ProtectedData 也可用)，讀回為原值；壞資料讀成空白
+    <Fact>
+    Public Sub NotifyToken_ProtectedThenReadBack()
+        Dim stored = NotifySecretStore.Protect("123456:token")
+        Assert.StartsWith("dpapi1:", stored)
+        Assert.Equal("123456:token", NotifySecretStore.Unprotect(stored))
+        Assert.Equal("", NotifySecretStore.Unprotect("dpapi1:!!"))
+    End Sub
+
+    ' 下單設定：開啟群組的下單設定，選商品、設倍數後儲存
+    <Fact>
+    Public Sub TradingModule2_SavesProductWithQuantity()
+        Dim saved = CTTradingUi.Run(Function(f)
+                                        Dim m = CTTradingUi.Forms.CTTradingModule2
+                                        f.SetAddSignal(False, "TXF,模組策略(TXF),2024/01/02 09:00:00,17000,1,0,0,3,0".Split(","c))
+                                        f.SetDateTableAction("選取", "模組策略(TXF)")
+                                        f.Btn_CreatGroup.Checked = True
+                                        f.TB_CreateSingleGroupName.Text = "模組群組"
+                                        f.Add_GroupData()
+                                        ' 國內商品檔 (伺服器下載或手動新增) 的一列
+                                        Dim products = CType(GetType(CTTradingModule2).GetField("dt_FProduct", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(m), DataTable)
+                                        If products.Select("ProductCode='TXF'").Length = 0 Then products.Rows.Add("1", "TAIFEX", "期交所", "TXF", "臺指期")
+                                        GetType(CTTradingModule2).GetField("lastIsDomestic", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(m, Nothing)
+                                        f.ShowModule()
+                                        m.HandleSettlementData("模組群組")
+                                        m.UpDown_ratio.Value = 3
+                                        Dim matches = m.CheckSaveSymb()
+                                        CTTradingUi.Click(m.Btn_Save)
+                                        Dim g = CType(CTTradingUi.Field(f, "dt_Group_Signal"), DataTable).Rows.Find("模組群組")
+                                        Return {g("商品").ToString(), g("倍數").ToString(), CStr(matches)}
+                                    End Function)
+        Assert.Equal({"TXF", "3", "True"}, saved)
+    End Sub
+
+    ' 儲存規則：沒有換倉清單 (下單商品與換倉商品不一致) 不得儲存
+    <Fact>
+    Public Sub TradingModule2_ProductWithoutSettlementIsRefused()
+        Using f As New CTTradingModule2()
+            f.Lab_StrategyGroupName.Text = "無換倉群組"
+            Assert.False(f.CheckSaveSymb())
+        End Using
+    End Sub
+End Class
+
+''' <summary>本檔需要伺服器替身的測試：已在 443 監聽就沿用，否則啟動 stubs/Servers。</summary>
+Friend NotInheritable Class PopupStandIn
+    Private Shared ReadOnly Gate As New Object()
+
+    Public Shared Sub EnsureRunning()
+        SyncLock Gate
+            If IsListening() Then Return
+            Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+            Do Until dir Is Nothing OrElse Directory.Exists(Path.Combine(dir.FullName, "stubs", "Servers"))
+                dir = dir.Parent
+            Loop
+            Dim server = Process.Start(New ProcessStartInfo(Path.Combine(dir.FullName, "stubs", "Servers", "bin", "Debug", "net10.0", "Servers")) With {.UseShellExecute = False})
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub()
+                                                                 If Not server.HasExited Then server.Kill()
+                                                             End Sub
+            For i = 1 To 150
+                If IsListening() Then Return
+                Thread.Sleep(200)
+            Next
+            Throw New InvalidOperationException("stubs/Servers did not start")
+        End SyncLock
+    End Sub
+
+    Private Shared Function IsListening() As Boolean
+        Try
+            Using client As New TcpClient()
+                Return client.ConnectAsync("127.0.0.1", 443).Wait(500) AndAlso client.Connected
+            End Using
+        Catch
+            Return False
+        End Try
+    End Function
 End Class

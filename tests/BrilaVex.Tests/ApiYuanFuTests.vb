@@ -1,0 +1,139 @@
+Imports System.Threading
+Imports BrilaVex
+Imports Xunit
+
+''' <summary>
+''' 台新券商視窗 API_YuanFu：登入後 CTLogin.SetOpenAPI 開啟，與模擬券商（TaishinSdk 替身）往來。
+''' 每個測試以新的帳號登入（替身中第一次使用的密碼即為該帳號密碼），庫存與權益各自獨立。
+''' </summary>
+<Collection("CTTrading")>
+Public Class ApiYuanFuTests
+
+    Private Shared Function NewLoginID() As String
+        Return "YF" & Guid.NewGuid().ToString("N").Substring(0, 8).ToUpperInvariant()
+    End Function
+
+    ' CTLogin 存的帳號密碼，經 SetOpenAPI 開啟 API_YuanFu 並登入
+    Private Shared Sub OpenAPI(id As String, pw As String)
+        CTTradingUi.Run(Function(f)
+                            With CTTradingUi.Forms.CTLogin
+                                .CheckBox_SkipAPI.Checked = False
+                                .Btn_Login.Text = "台新"
+                                .TB_Login_ID.Text = id
+                                .TB_Login_PW.Text = pw
+                                .SetOpenAPI()
+                            End With
+                            Return True
+                        End Function)
+    End Sub
+
+    Private Shared Function WaitFor(done As Func(Of CTTrading, Boolean), Optional seconds As Integer = 10) As Boolean
+        Dim deadline = DateTime.Now.AddSeconds(seconds)
+        Do
+            If CTTradingUi.Run(done) Then Return True
+            Thread.Sleep(100)
+        Loop While DateTime.Now < deadline
+        Return False
+    End Function
+
+    Private Shared Function Table(f As CTTrading, name As String) As DataTable
+        Return CType(CTTradingUi.Field(f, name), DataTable)
+    End Function
+
+    ' 本年度當月合約，例 MXFF5
+    Private Shared Function Symbol(product As String) As String
+        Return product & ChrW(AscW("A"c) + Date.Today.Month - 1) & (Date.Today.Year Mod 10).ToString()
+    End Function
+
+    ' 群組訊號列（限價）並建立其帳戶卡片
+    Private Shared Function NewGroupRow(f As CTTrading, symb As String) As DataRow
+        Dim g = Table(f, "dt_Group_Signal").NewRow()
+        g("市場") = "TF" : g("交易所") = "TAIFEX" : g("商品") = Left(symb, 3) : g("合約月份") = Date.Today.ToString("yyyyMM") : g("代碼") = symb
+        g("委託方式") = "L" : g("讓點Switch") = False : g("市價平倉Switch") = False
+        f.Add_Acc_List(g, False)
+        Return g
+    End Function
+
+    <Fact>
+    Public Sub Login_ConnectsAndListsAccount()
+        Dim id = NewLoginID()
+        OpenAPI(id, "pw1")
+        Assert.True(WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso f.Cmb_Broker_Acc.Items.Count = 1))
+        Dim result = CTTradingUi.Run(Function(f)
+                                         Dim api = CTTradingUi.Forms.API_YuanFu
+                                         Dim accLog = Table(f, "dt_Log").Select().Select(Function(r) r("訊息").ToString()).Any(Function(m) m.Contains("期貨帳號") AndAlso m.Contains(id))
+                                         Return {api.TxConn, api.GWQryConn, f.Cmb_Broker_Acc.Text <> "" AndAlso f.Cmb_Broker_Acc.Text = api.GetAccountCode(), accLog}
+                                     End Function)
+        Assert.All(result, Sub(x) Assert.True(x))
+    End Sub
+
+    <Fact>
+    Public Sub Order_FromRouter_Fills_AndCloseOutButton_Flattens()
+        OpenAPI(NewLoginID(), "pw1")
+        Assert.True(WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn))
+        Dim symb = Symbol("MXF")
+        Dim acc = CTTradingUi.Run(Function(f)
+                                      f.Btn_Start2.Checked = True
+                                      Dim g = NewGroupRow(f, symb)
+                                      ' 訊號下單：買 2 口限價 17000
+                                      f.SetSendBorkerOrder(g, CShort(2), 17000.0, False)
+                                      Return Table(f, "dt_Acc_List").Rows.Find(symb)
+                                  End Function)
+        Assert.True(WaitFor(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}' AND 狀態='成交'").Length = 1 AndAlso CInt(acc("庫存")) = 2))
+        Dim filled = CTTradingUi.Run(Function(f)
+                                         Dim o = Table(f, "dt_OrderNo").Select($"代碼='{symb}' AND 狀態='成交'")(0)
+                                         Return {o("委託方式").ToString(), CDec(o("成交價格")).ToString(), CInt(o("成交數量")).ToString(), CDec(acc("均價")).ToString()}
+                                     End Function)
+        Assert.Equal({"限價", "17000", "2", "17000"}, filled)
+
+        ' 帳戶卡片「清倉」：以範圍市價平掉全部庫存
+        CTTradingUi.Run(Function(f)
+                            f.SetSendBorkerOrder("清倉", acc)
+                            Return True
+                        End Function)
+        Assert.True(WaitFor(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}' AND 狀態='成交'").Length = 2 AndAlso CInt(acc("庫存")) = 0))
+    End Sub
+
+    <Fact>
+    Public Sub AccountMoney_ShowsBalance()
+        OpenAPI(NewLoginID(), "pw1")
+        Assert.True(WaitFor(Function(f) CTTradingUi.Forms.API_YuanFu.GWQryConn))
+        CTTradingUi.Run(Function(f)
+                            f.Lab_Acc_Money_NTD.Text = "0"
+                            CTTradingUi.Forms.API_YuanFu.GetAccountMoney()
+                            Return True
+                        End Function)
+        ' 模擬帳戶入金 1,000,000，無部位
+        Assert.True(WaitFor(Function(f) f.Lab_Acc_Money_NTD.Text = "1000000"))
+    End Sub
+
+    <Fact>
+    Public Sub Logout_Disconnects_OrdersNoLongerReachBroker()
+        OpenAPI(NewLoginID(), "pw1")
+        Assert.True(WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn))
+        Dim symb = Symbol("TMF")
+        Dim orders = CTTradingUi.Run(Function(f)
+                                         CTTradingUi.Forms.CTLogin.SetCloseAPI()
+                                         f.SetSendBorkerOrder(NewGroupRow(f, symb), CShort(1), 17000.0, False)
+                                         Return {f.GetBrokerConnectStatus(), Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().Contains("API登出"))}
+                                     End Function, 500)
+        Assert.False(orders(0))
+        Assert.True(orders(1))
+        Assert.Equal(0, CTTradingUi.Run(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}'").Length))
+    End Sub
+
+    <Fact>
+    Public Sub EmptyPassword_EndsInLoginFailure()
+        Try
+            OpenAPI(NewLoginID(), "")
+            Assert.True(WaitFor(Function(f) CTTradingUi.Forms.CTLogin.Lab_CreateError.Text = "帳號或密碼輸入錯誤，請確認後重新輸入！"))
+            Assert.False(CTTradingUi.Run(Function(f) f.GetBrokerConnectStatus() OrElse CTTradingUi.Forms.API_YuanFu.TxConn))
+        Finally
+            ' 主視窗在前景時斷線會啟動自動重連計時器；測試結束時停下
+            CTTradingUi.Run(Function(f)
+                                CTTradingUi.Forms.API_YuanFu.Timer_Disconnection.Stop()
+                                Return True
+                            End Function)
+        End Try
+    End Sub
+End Class

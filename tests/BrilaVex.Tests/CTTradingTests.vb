@@ -1,0 +1,198 @@
+Imports System.IO
+Imports System.Threading
+Imports System.Windows.Forms
+Imports BrilaVex
+Imports Xunit
+
+''' <summary>
+''' 主視窗（登入後）：一條 STA 執行緒持有 CTTrading 等預設表單，登入主機替身一律拒絕，
+''' 所以這裡直接呼叫 CTLogin 驗證成功後的流程 LoginSuccess_EXE。
+''' </summary>
+Friend NotInheritable Class CTTradingUi
+    Private Shared ReadOnly Ready As New ManualResetEventSlim()
+    Private Shared Host As Control
+    Friend Shared StartError As Exception
+    Private Shared ReadOnly Started As New Lazy(Of Boolean)(AddressOf Start)
+
+    Private Shared Function Start() As Boolean
+        Dim t As New Thread(Sub()
+                                ' 視窗程序內的例外記下來（Mono 沒有處理常式時會 Application.Exit）
+                                AddHandler Application.ThreadException, Sub(s, e) If StartError Is Nothing Then StartError = e.Exception
+                                Host = New Control()
+                                Host.CreateControl()
+                                Dim h = Host.Handle
+                                Try
+                                    ' 淨值報表檔在主視窗建立前就位（Load 時讀取 DB\UserAccReport）
+                                    Dim db = Directory.CreateDirectory(Path.Combine(Application.StartupPath, "DB")).FullName
+                                    File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", "UserAccReport"), Path.Combine(db, "UserAccReport"), True)
+                                    FenvodexHostInstallationIdentityStore.Initialize()   ' 程式啟動守門（My/MyApplication）同樣先建立安裝識別
+                                    BrilaVex.My.MySettings.Default.Apply_Mail = "test@example.com"
+                                    Forms.CTTrading.Show()
+                                    ' Load/Shown 排入的 Hide 先執行完（程式中登入前主視窗隱藏），再登入
+                                    For i = 1 To 20 : Application.DoEvents() : Thread.Sleep(10) : Next
+                                    ' 對話框在測試中不彈出：沿用 SetMessageDialog 自己的「已開啟」旗標
+                                    GetType(CTTrading).GetField("isDialogOpen", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(Forms.CTTrading, True)
+                                    ' 主機驗證成功時帶回的授權欄位（名稱、電話、信箱、類型、期限）
+                                    GetType(CTLogin).GetField("LoginInfo", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(Forms.CTLogin,
+                                        New String() {"驗證成功", "測試", "0900000000", "test@example.com", "", "月租", Date.Today.AddDays(30).ToString("yyyy/MM/dd")})
+                                    ' 券商登入（API_YuanFu）回報的帳號
+                                    Forms.CTTrading.Cmb_Broker_Acc.Items.Add("F0001")
+                                    Forms.CTTrading.Cmb_Broker_Acc.SelectedIndex = 0
+                                    Forms.CTLogin.LoginSuccess_EXE()
+                                Catch ex As Exception
+                                    If StartError Is Nothing Then StartError = ex
+                                End Try
+                                Ready.Set()
+                                Application.Run()
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.IsBackground = True
+        t.Start()
+        Ready.Wait()
+        Return True
+    End Function
+
+    Friend Shared ReadOnly Property Forms As BrilaVex.My.MyProject.MyForms
+        Get
+            Return BrilaVex.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>在 UI 執行緒執行，之後讓訊息迴圈跑 waitMs（計時器、BeginInvoke）。</summary>
+    Friend Shared Function Run(Of T)(action As Func(Of CTTrading, T), Optional waitMs As Integer = 0) As T
+        Dim ok = Started.Value
+        If StartError IsNot Nothing Then Throw New InvalidOperationException("CTTrading 啟動失敗", StartError)
+        Dim result As T = Nothing
+        Dim err As Exception = Nothing
+        Host.Invoke(CType(Sub()
+                              Try
+                                  result = action(Forms.CTTrading)
+                              Catch ex As Exception
+                                  err = ex
+                              End Try
+                          End Sub, MethodInvoker))
+        If err IsNot Nothing Then Throw New InvalidOperationException(err.Message, err)
+        If waitMs > 0 Then Thread.Sleep(waitMs)
+        Return result
+    End Function
+
+    ''' <summary>主視窗的私有欄位（資料表、旗標）。</summary>
+    Friend Shared Function Field(f As CTTrading, name As String) As Object
+        Return GetType(CTTrading).GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)
+    End Function
+
+    Friend Shared Sub Click(button As Control)
+        button.GetType().GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(button, {EventArgs.Empty})
+    End Sub
+End Class
+
+<CollectionDefinition("CTTrading", DisableParallelization:=True)>
+Public Class CTTradingCollection
+End Class
+
+<Collection("CTTrading")>
+Public Class CTTradingTests
+
+    <Fact>
+    Public Sub Pages_OpenFromMenuButtons()
+        Dim pages = CTTradingUi.Run(Function(f)
+                                        Dim seen As New List(Of String)
+                                        For Each b In {f.Btn_StrategyPage, f.Btn_LogPage, f.Btn_SetupPage, f.Btn_ProfitReport, f.Btn_HomePage}
+                                            CTTradingUi.Click(b)
+                                            seen.Add(f.TabControl_Home.SelectedTab.Name)
+                                        Next
+                                        Return seen
+                                    End Function)
+        Assert.Equal(5, pages.Distinct().Count())
+    End Sub
+
+    <Fact>
+    Public Sub StrategyFile_InSignalFolder_IsReadAndListed()
+        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "BrilaVexSignal-" & Guid.NewGuid().ToString("N"))).FullName & Path.DirectorySeparatorChar
+        File.WriteAllText(folder & "趨勢A(TXF).txt", "TXF,趨勢A(TXF),2024/01/02 09:00:00,17000,1,0,0,3,0" & vbCrLf)
+        File.WriteAllText(folder & "壞檔.txt", "TXF,壞檔")
+        CTTradingUi.Run(Function(f)
+                            f.SetAddConnectList(folder)
+                            Return True
+                        End Function, 1500)
+        Dim listed = CTTradingUi.Run(Function(f) CType(CTTradingUi.Field(f, "dt_SignalSetup"), DataTable).Rows.Find("趨勢A(TXF)") IsNot Nothing AndAlso CType(CTTradingUi.Field(f, "dt_SignalError"), DataTable).Rows.Find("壞檔") IsNot Nothing)
+        Assert.True(listed)
+    End Sub
+
+    <Fact>
+    Public Sub Group_CreatedWithSignal_AndEmptyNameRefused()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         Dim groups = CType(CTTradingUi.Field(f, "dt_Group_Signal"), DataTable)
+                                         f.SetAddSignal(False, "TXF,群組策略(TXF),2024/01/02 09:00:00,17000,1,0,0,3,0".Split(","c))
+                                         f.SetDateTableAction("選取", "群組策略(TXF)")
+                                         f.Btn_CreatGroup.Checked = True
+                                         Dim before = groups.Rows.Count
+                                         f.TB_CreateSingleGroupName.Text = "  "
+                                         f.Add_GroupData()
+                                         Dim refused = {groups.Rows.Count - before, If(f.Btn_AddStrategyMsg.Text = "群組名稱不可空白！", 1, 0)}
+                                         f.TB_CreateSingleGroupName.Text = "測試群組"
+                                         f.Add_GroupData()
+                                         Return {refused(0), refused(1), groups.Select("群組='測試群組'").Length, CType(CTTradingUi.Field(f, "dt_Strategy"), DataTable).Select("測試群組='測試群組' AND 策略='群組策略(TXF)'").Length}
+                                     End Function)
+        Assert.Equal({0, 1, 1, 1}, result)
+    End Sub
+
+    <Fact>
+    Public Sub Log_FiltersByCategory()
+        Dim counts = CTTradingUi.Run(Function(f)
+                                         f.Log_Add("異常", "測試異常訊息")
+                                         f.Log_Add("系統", "測試系統訊息")
+                                         CTTradingUi.Click(f.Btn_Log_Error)
+                                         Dim errorRows = f.BindingSource_Log.Cast(Of DataRowView).Select(Function(r) r("類別").ToString()).Distinct().ToList()
+                                         CTTradingUi.Click(f.Btn_Log_ALL)
+                                         Return {errorRows.Count, If(errorRows.FirstOrDefault(), ""), f.BindingSource_Log.Count.ToString()}
+                                     End Function)
+        Assert.Equal(1, CInt(counts(0)))
+        Assert.Equal("【異常】", counts(1))
+        Assert.True(CInt(counts(2)) >= 2)
+    End Sub
+
+    <Fact>
+    Public Sub ProfitReport_LoadsUserAccReport()
+        Dim rows = CTTradingUi.Run(Function(f)
+                                       CTTradingUi.Click(f.Btn_ProfitReport)
+                                       Return CType(CTTradingUi.Field(f, "dt_AccReport"), DataTable).Rows.Count
+                                   End Function)
+        Assert.Equal(2, rows)
+    End Sub
+
+    <Fact>
+    Public Sub MessageCentre_OpensWithBtnMsg_AndDeletes()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         f.SetAddNewMessage("2024/01/02", "09:00:00", "成交", "測試成交", "D1")
+                                         f.SetAddNewMessage("2024/01/02", "09:00:01", "成交", "測試成交2", "D2")
+                                         CTTradingUi.Click(f.Btn_Msg)
+                                         Dim shown = CTTradingUi.Forms.CTMessages.Visible
+                                         f.SetMessagesTable_Del("D1")
+                                         Return {shown, CType(CTTradingUi.Field(f, "dt_Messages"), DataTable).Rows.Find("D1") Is Nothing, CType(CTTradingUi.Field(f, "dt_Messages"), DataTable).Rows.Find("D2") IsNot Nothing}
+                                     End Function)
+        Assert.All(result, Sub(x) Assert.True(x))
+    End Sub
+
+    <Fact>
+    Public Sub Nickname_SavedAndShownInTitle_ForbiddenCharactersFiltered()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         CTTradingUi.Click(f.Btn_NickName)
+                                         Dim editing = f.Txt_NickName.Visible AndAlso Not f.Btn_NickName.Visible
+                                         f.Txt_NickName.Text = "小/明*?"
+                                         Dim filtered = f.Txt_NickName.Text
+                                         f.Txt_NickName.Focus()
+                                         SendKeysEnter(f.Txt_NickName)
+                                         Return {editing.ToString(), filtered, f.GetUserConfig("系統暱稱"), f.Text, f.Btn_NickName.Visible.ToString()}
+                                     End Function)
+        Assert.Equal("True", result(0))
+        Assert.Equal("小明", result(1))
+        Assert.Equal("小明", result(2))
+        Assert.Contains("小明", result(3))
+        Assert.Equal("True", result(4))
+    End Sub
+
+    Private Shared Sub SendKeysEnter(box As Control)
+        box.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+    End Sub
+End Class

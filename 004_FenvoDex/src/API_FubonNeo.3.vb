@@ -277,7 +277,7 @@ Partial Public Class API_FubonNeo
         Return dblValue.ToString("C", CultureInfo.GetCultureInfo("zh-TW"))
     End Function
 
-    Private Sub Timer_ReturnProfit_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer_ReturnProfit_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer_ReturnProfit.Tick
         ' The interval is re-read on every tick, so a settings change takes effect on the next
         ' tick. Example: 5 seconds gives 5000 ms. Timer.Interval rejects zero, so the setting must
         ' be at least 1.

@@ -266,7 +266,7 @@ Partial Public Class API_FubonNeo
 
     End Sub
 
-    Private Sub Timer_Disconnection_Tick(sender As Object, e As EventArgs)
+    Private Sub Timer_Disconnection_Tick(sender As Object, e As EventArgs) Handles Timer_Disconnection.Tick
         On Error Resume Next
         ' Stopped first so one tick starts only one relogin; ReLoginNew runs on the thread pool
         ' because its retry waits sleep.

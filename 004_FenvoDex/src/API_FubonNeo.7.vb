@@ -68,7 +68,7 @@ Partial Public Class API_FubonNeo
                 Return False
             End If
             Dim queryTask = Task.Run(Function() As List(Of MoneySnapshot)
-                                         Return targetAccount.GetMoneys()
+                                         Return ReadMoneySnapshot(sdk, targetAccount, selectedAccount)
                                      End Function)
             Dim remainingMs = GetRemainingAccountingMilliseconds(totalWait)
             If remainingMs <= 0 Then

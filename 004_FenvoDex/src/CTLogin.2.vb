@@ -7,7 +7,7 @@ Partial Public Class CTLogin
         End Get
     End Property
 
-    Private Sub CTLogin_Load(sender As Object, e As EventArgs)
+    Private Sub CTLogin_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             TB_Login_PW.UseSystemPasswordChar = True
             TB_PingZhengPW.UseSystemPasswordChar = True
@@ -61,7 +61,7 @@ Partial Public Class CTLogin
     Public Function GetUIDforAPI() As String
         Return UID
     End Function
-    Private Sub CTLogin_Shown(sender As Object, e As EventArgs)
+    Private Sub CTLogin_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         CTTrading.Hide()
         Btn_LoginNew.Show()
         Btn_changeBroker.Show()
@@ -69,7 +69,7 @@ Partial Public Class CTLogin
         ' The password mask is set again here as well as in Load.
         TB_Login_PW.UseSystemPasswordChar = True
     End Sub
-    Private Sub CTLogin_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub CTLogin_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         StopStartupUpdatePolicyTimeout(True)
         StopHostLoginResponseTimeout(True)
         ' The handler is detached before Dispose, and the field is set to Nothing, so a second

@@ -722,7 +722,7 @@ Partial Public Class CTLogin
                 SetProgressbar(False)
                 ' Shows the minimum version, or the target when no minimum was sent.
                 LoginFail_notDialog($"目前版本低於最低可用版本 {If(minimumVersion = "", targetVersion, minimumVersion)}，請先更新。")
-                If requiredUpdateAttempt.State <> ElvaLiaAttemptState.Ready Then
+                If requiredUpdateAttempt.State <> FenvodexRequiredUpdateAttemptState.AutomaticAttemptAvailable Then
                     CTTrading.Log_Add("系統", requiredUpdateAttempt.Message, True, True)
                 End If
                 ' Finally clears the prompt flag even if the dialog throws, and drops any deferred

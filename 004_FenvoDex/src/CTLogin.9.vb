@@ -288,7 +288,7 @@ Partial Public Class CTLogin
     ''' <summary>
     ''' Closes the named broker's connection window. Names with no matching case do nothing.
     ''' </summary>
-    Public Sub SetDelFROM(BrokerName As String, ZALREREXClose As Boolean)
+    Public Sub SetDelFROM(BrokerName As String, Optional ZALREREXClose As Boolean = True)
         ' Any exception raised while closing or disposing is caught and discarded, so callers
         ' never see a failure from this method.
         Try
@@ -339,6 +339,8 @@ Partial Public Class CTLogin
     ''' nothing.
     ''' </summary>
     Public Sub SetDLL(BorkerName As String)
+        ' kernel32 的 MoveFile 只在 Windows 上有；其他系統沒有券商元件要搬，略過。
+        Try
         Select Case (BorkerName)
             ' This broker has no files to restore.
             Case "元大"
@@ -415,6 +417,8 @@ Partial Public Class CTLogin
                 Call MoveFile(DLLPack & "\WLSecuritiesATLx64.dll", Dir & "\WLSecuritiesATLx64.dll")
 
         End Select
+        Catch ex As DllNotFoundException
+        End Try
     End Sub
 #End Region
 End Class

@@ -154,8 +154,8 @@ Public NotInheritable Class FenvodexOwnerProofStore
         Dim entropySource = Encoding.UTF8.GetBytes(entropyText)
 
         Try
-            Using sha256 = SHA256.Create()
-                Return sha256.ComputeHash(entropySource)
+            Using hasher = SHA256.Create()
+                Return hasher.ComputeHash(entropySource)
             End Using
         Finally
             ZeroByteArray(entropySource)

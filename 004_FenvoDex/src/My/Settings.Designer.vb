@@ -454,7 +454,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("台新")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("元大")>  _
         Public Property Broker_Name() As String
             Get
                 Return CType(Me("Broker_Name"),String)

@@ -27,6 +27,12 @@ Public Class ApiYuanFuTests
                         End Function)
     End Sub
 
+    ' 替身的帳號清單（帳號-ID-憑證狀態）寫進日誌後，其後的 GW 查詢連線事件也已處理
+    Private Shared Function WaitLoggedIn(id As String) As Boolean
+        Return WaitFor(Function(f) Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().Contains("期貨帳號") AndAlso r("訊息").ToString().Contains(id))) AndAlso
+               WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn)
+    End Function
+
     Private Shared Function WaitFor(done As Func(Of CTTrading, Boolean), Optional seconds As Integer = 10) As Boolean
         Dim deadline = DateTime.Now.AddSeconds(seconds)
         Do
@@ -58,22 +64,21 @@ Public Class ApiYuanFuTests
     Public Sub Login_ConnectsAndListsAccount()
         Dim id = NewLoginID()
         OpenAPI(id, "pw1")
-        Assert.True(WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso f.Cmb_Broker_Acc.Items.Count = 1))
+        Assert.True(WaitLoggedIn(id))
         Dim result = CTTradingUi.Run(Function(f)
                                          Dim api = CTTradingUi.Forms.API_YuanFu
-                                         Dim accLog = Table(f, "dt_Log").Select().Select(Function(r) r("訊息").ToString()).Any(Function(m) m.Contains("期貨帳號") AndAlso m.Contains(id))
-                                         Return {api.TxConn, api.GWQryConn, f.Cmb_Broker_Acc.Text <> "" AndAlso f.Cmb_Broker_Acc.Text = api.GetAccountCode(), accLog}
+                                         Return {api.TxConn, f.Cmb_Broker_Acc.Items.Count = 1, f.Cmb_Broker_Acc.Text <> "" AndAlso f.Cmb_Broker_Acc.Text = api.GetAccountCode()}
                                      End Function)
         Assert.All(result, Sub(x) Assert.True(x))
     End Sub
 
     <Fact>
     Public Sub Order_FromRouter_Fills_AndCloseOutButton_Flattens()
-        OpenAPI(NewLoginID(), "pw1")
-        Assert.True(WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn))
+        Dim id = NewLoginID()
+        OpenAPI(id, "pw1")
+        Assert.True(WaitLoggedIn(id))
         Dim symb = Symbol("MXF")
         Dim acc = CTTradingUi.Run(Function(f)
-                                      f.Btn_Start2.Checked = True
                                       Dim g = NewGroupRow(f, symb)
                                       ' 訊號下單：買 2 口限價 17000
                                       f.SetSendBorkerOrder(g, CShort(2), 17000.0, False)
@@ -86,18 +91,34 @@ Public Class ApiYuanFuTests
                                      End Function)
         Assert.Equal({"限價", "17000", "2", "17000"}, filled)
 
+        ' 庫存查詢（GetAccountOrder）：帳戶卡片以券商回報的庫存為準
+        CTTradingUi.Run(Function(f)
+                            acc("庫存") = 0
+                            CTTradingUi.Forms.API_YuanFu.GetAccountOrder()
+                            Return True
+                        End Function)
+        Assert.True(WaitFor(Function(f) CInt(acc("庫存")) = 2 AndAlso CDec(acc("均價")) = 17000))
+
         ' 帳戶卡片「清倉」：以範圍市價平掉全部庫存
         CTTradingUi.Run(Function(f)
                             f.SetSendBorkerOrder("清倉", acc)
                             Return True
                         End Function)
-        Assert.True(WaitFor(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}' AND 狀態='成交'").Length = 2 AndAlso CInt(acc("庫存")) = 0))
+        Assert.True(WaitFor(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}' AND 狀態='成交' AND 委託方式='範圍市價'").Length = 1 AndAlso CInt(acc("庫存")) = 0))
+
+        ' 刪單路由 → API_YuanFu.SetCancelOrder：已全部成交的委託，券商回覆無可刪口數
+        Dim cancelLog = CTTradingUi.Run(Function(f)
+                                            f.SetSendBorkerOrder_CloseOrder(Table(f, "dt_OrderNo").Select($"代碼='{symb}'")(0), CShort(0))
+                                            Return Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().Contains("刪單送單失敗!(委託已全部成交"))
+                                        End Function)
+        Assert.True(cancelLog)
     End Sub
 
     <Fact>
     Public Sub AccountMoney_ShowsBalance()
-        OpenAPI(NewLoginID(), "pw1")
-        Assert.True(WaitFor(Function(f) CTTradingUi.Forms.API_YuanFu.GWQryConn))
+        Dim id = NewLoginID()
+        OpenAPI(id, "pw1")
+        Assert.True(WaitLoggedIn(id))
         CTTradingUi.Run(Function(f)
                             f.Lab_Acc_Money_NTD.Text = "0"
                             CTTradingUi.Forms.API_YuanFu.GetAccountMoney()
@@ -109,8 +130,9 @@ Public Class ApiYuanFuTests
 
     <Fact>
     Public Sub Logout_Disconnects_OrdersNoLongerReachBroker()
-        OpenAPI(NewLoginID(), "pw1")
-        Assert.True(WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn))
+        Dim id = NewLoginID()
+        OpenAPI(id, "pw1")
+        Assert.True(WaitLoggedIn(id))
         Dim symb = Symbol("TMF")
         Dim orders = CTTradingUi.Run(Function(f)
                                          CTTradingUi.Forms.CTLogin.SetCloseAPI()
@@ -125,6 +147,10 @@ Public Class ApiYuanFuTests
     <Fact>
     Public Sub EmptyPassword_EndsInLoginFailure()
         Try
+            CTTradingUi.Run(Function(f)
+                                CTTradingUi.Forms.CTLogin.Lab_CreateError.Text = ""
+                                Return True
+                            End Function)
             OpenAPI(NewLoginID(), "")
             Assert.True(WaitFor(Function(f) CTTradingUi.Forms.CTLogin.Lab_CreateError.Text = "帳號或密碼輸入錯誤，請確認後重新輸入！"))
             Assert.False(CTTradingUi.Run(Function(f) f.GetBrokerConnectStatus() OrElse CTTradingUi.Forms.API_YuanFu.TxConn))

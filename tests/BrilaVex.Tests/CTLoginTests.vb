@@ -4,20 +4,22 @@ Imports BrilaVex
 Imports WebSocket4Net
 Imports Xunit
 
+<Collection("CTTrading")>
 Public Class CTLoginTests
 
-    ' 程式啟動：主表單 CTTrading 的 Load 顯示 CTLogin，CTLogin_Shown 隱藏 CTTrading
+    ' 程式啟動：主表單 CTTrading 的 Load 顯示 CTLogin，CTLogin_Shown 隱藏 CTTrading（在共用的 UI 執行緒上）
     Private Shared Function StartProgram() As CTLogin
-        ' 程式啟動守門（My/MyApplication.OnStartup）先建立安裝識別，CTLogin 連線時要用
-        FenvodexHostInstallationIdentityStore.Initialize()
-        Dim forms = Global.BrilaVex.My.MyProject.Forms
+        ' 共用執行緒上已登入的主視窗與登入視窗先釋放，從未登入的程式開始
+        EndProgram()
+        Dim forms = CTTradingUi.Forms
+        CTTradingUi.SkipUpdatePrompt()
         forms.CTTrading.Show()
         PumpUntil(Function() forms.CTLogin.Visible AndAlso Not forms.CTTrading.Visible, 20)
         Return forms.CTLogin
     End Function
 
     Private Shared Sub EndProgram()
-        Dim forms = Global.BrilaVex.My.MyProject.Forms
+        Dim forms = CTTradingUi.Forms
         forms.CTLogin = Nothing
         forms.CTTrading = Nothing
     End Sub
@@ -42,10 +44,12 @@ Public Class CTLoginTests
     <InlineData("王 小明", False)>
     <InlineData("王小明!", False)>
     Public Sub CheckName_RefusesBlankAndSymbols(name As String, accepted As Boolean)
-        Using login As New CTLogin()
-            Assert.Equal(accepted, login.CheckName(name))
-            If Not accepted Then Assert.NotEqual("", login.Lab_ApplyError.Text)
-        End Using
+        CTTradingUi.OnUi(Sub()
+            Using login As New CTLogin()
+                Assert.Equal(accepted, login.CheckName(name))
+                If Not accepted Then Assert.NotEqual("", login.Lab_ApplyError.Text)
+            End Using
+        End Sub)
     End Sub
 
     <Theory>
@@ -54,9 +58,11 @@ Public Class CTLoginTests
     <InlineData("member@mail", False)>
     <InlineData("mem｜ber@mail.example.com", False)>
     Public Sub CheckMail_NeedsAddressWithDomain(mail As String, accepted As Boolean)
-        Using login As New CTLogin()
-            Assert.Equal(accepted, login.CheckMail(mail))
-        End Using
+        CTTradingUi.OnUi(Sub()
+            Using login As New CTLogin()
+                Assert.Equal(accepted, login.CheckMail(mail))
+            End Using
+        End Sub)
     End Sub
 
     <Theory>
@@ -65,9 +71,11 @@ Public Class CTLoginTests
     <InlineData("09123", False)>
     <InlineData("0912-345678", False)>
     Public Sub CheckPhone_NeedsNineToTwelveDigits(phone As String, accepted As Boolean)
-        Using login As New CTLogin()
-            Assert.Equal(accepted, login.CheckPhone(phone))
-        End Using
+        CTTradingUi.OnUi(Sub()
+            Using login As New CTLogin()
+                Assert.Equal(accepted, login.CheckPhone(phone))
+            End Using
+        End Sub)
     End Sub
 
     <Fact>
@@ -83,75 +91,82 @@ Public Class CTLoginTests
 
     <Fact>
     Public Sub LoginRules_RefuseBeforeAnythingIsSent()
-        Using login As New CTLogin()
-            login.CreatMsgTable()
-            ' 帳號空白：CTLogin 自己的規則擋下
-            login.TB_Login_ID.Text = ""
-            login.TB_Login_PW.Text = "pw"
-            Assert.True(login.CheckAcountID())
-            Assert.Equal("帳號欄位不可空白", login.Lab_CreateError.Text)
-            ' 未取得 Host 更新政策前不送出登入
-            login.IsLogingRule()
-            Assert.Equal("正在確認 FenvoDex 最新版本，請稍候再登入。", login.Lab_CreateError.Text)
-            ' 未連線不送出註冊
-            login.IsApplyRule()
-            Assert.Equal("與伺服器連線中斷!", login.Lab_ApplyError.Text)
-        End Using
+        CTTradingUi.OnUi(Sub()
+            Using login As New CTLogin()
+                login.CreatMsgTable()
+                ' 帳號空白：CTLogin 自己的規則擋下
+                login.TB_Login_ID.Text = ""
+                login.TB_Login_PW.Text = "pw"
+                Assert.True(login.CheckAcountID())
+                Assert.Equal("帳號欄位不可空白", login.Lab_CreateError.Text)
+                ' 未取得 Host 更新政策前不送出登入
+                login.IsLogingRule()
+                Assert.Equal("正在確認 FenvoDex 最新版本，請稍候再登入。", login.Lab_CreateError.Text)
+                ' 未連線不送出註冊
+                login.IsApplyRule()
+                Assert.Equal("與伺服器連線中斷!", login.Lab_ApplyError.Text)
+            End Using
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub HostRefusal_ShowsMessage_LoginStays_TradingHidden()
-        Try
-            Dim login = StartProgram()
-            Assert.True(login.Visible)
+        CTTradingUi.OnUi(Sub()
+            Try
+                Dim login = StartProgram()
+                Assert.True(login.Visible)
+                ReceiveHostFrame(login, "帳號驗證失敗!")
 
-            ReceiveHostFrame(login, "帳號驗證失敗!")
-
-            Assert.Equal("帳號驗證失敗!", login.Lab_CreateError.Text)
-            Assert.True(login.Visible)
-            Assert.False(Global.BrilaVex.My.MyProject.Forms.CTTrading.Visible)
-        Finally
-            EndProgram()
-        End Try
+                Assert.Equal("帳號驗證失敗!", login.Lab_CreateError.Text)
+                Assert.True(login.Visible)
+                Assert.False(Global.BrilaVex.My.MyProject.Forms.CTTrading.Visible)
+            Finally
+                EndProgram()
+            End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub BehindLogin_LoginSuccess_ShowsTrading()
-        Try
-            Dim login = StartProgram()
-            login.CheckBox_SkipAPI.Checked = True
-            ' 登入前已完成註冊：信箱驗證成功時寫入 Apply_Mail
-            Global.BrilaVex.My.MySettings.Default.Apply_Mail = "member@mail.example.com"
-            ' CTLogin 收到 Host 的 驗證成功 並送出 ACK 後，以該訊框的欄位呼叫 LoginSuccess
-            login.LoginSuccess("驗證成功|王小明|0912345678|member@mail.example.com|LitePro|正式版|2099/12/31".Split("|"c))
+        CTTradingUi.OnUi(Sub()
+            Try
+                Dim login = StartProgram()
+                login.CheckBox_SkipAPI.Checked = True
+                ' 登入前已完成註冊：信箱驗證成功時寫入 Apply_Mail
+                Global.BrilaVex.My.MySettings.Default.Apply_Mail = "member@mail.example.com"
+                ' CTLogin 收到 Host 的 驗證成功 並送出 ACK 後，以該訊框的欄位呼叫 LoginSuccess
+                login.LoginSuccess("驗證成功|王小明|0912345678|member@mail.example.com|LitePro|正式版|2099/12/31".Split("|"c))
 
-            PumpUntil(Function() Global.BrilaVex.My.MyProject.Forms.CTTrading.Visible, 20)
+                PumpUntil(Function() Global.BrilaVex.My.MyProject.Forms.CTTrading.Visible, 20)
 
-            Assert.True(Global.BrilaVex.My.MyProject.Forms.CTTrading.Visible)
-            Assert.False(login.Visible)
-        Finally
-            EndProgram()
-        End Try
+                Assert.True(Global.BrilaVex.My.MyProject.Forms.CTTrading.Visible)
+                Assert.False(login.Visible)
+            Finally
+                EndProgram()
+            End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub BrokerEvents_NameGoesToTrading_CloseTimerStartsReopen()
-        Try
-            Dim login = StartProgram()
-            ' Btn_Login.TextChanged：券商名稱同步到 CTTrading
-            login.Btn_Login.Text = "測試券商"
-            Assert.Equal("測試券商", Global.BrilaVex.My.MyProject.Forms.CTTrading.CircleBtn_Broker.Text)
-            login.Btn_Login.Text = "台新"
-            ' 略過 API：關閉時不登出券商
-            login.CheckBox_SkipAPI.Checked = True
-            login.Timer_CloseBrokerAPI.Start()
-            PumpUntil(Function() login.Timer_ReOpenBrokerAPI.Enabled, 5)
+        CTTradingUi.OnUi(Sub()
+            Try
+                Dim login = StartProgram()
+                ' Btn_Login.TextChanged：券商名稱同步到 CTTrading
+                login.Btn_Login.Text = "測試券商"
+                Assert.Equal("測試券商", Global.BrilaVex.My.MyProject.Forms.CTTrading.CircleBtn_Broker.Text)
+                login.Btn_Login.Text = "台新"
+                ' 略過 API：關閉時不登出券商
+                login.CheckBox_SkipAPI.Checked = True
+                login.Timer_CloseBrokerAPI.Start()
+                PumpUntil(Function() login.Timer_ReOpenBrokerAPI.Enabled, 5)
 
-            Assert.False(login.Timer_CloseBrokerAPI.Enabled)
-            Assert.True(login.Timer_ReOpenBrokerAPI.Enabled)
-            login.Timer_ReOpenBrokerAPI.Stop()
-        Finally
-            EndProgram()
-        End Try
+                Assert.False(login.Timer_CloseBrokerAPI.Enabled)
+                Assert.True(login.Timer_ReOpenBrokerAPI.Enabled)
+                login.Timer_ReOpenBrokerAPI.Stop()
+            Finally
+                EndProgram()
+            End Try
+        End Sub)
     End Sub
 End Class

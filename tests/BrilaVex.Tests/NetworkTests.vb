@@ -17,7 +17,7 @@ Public Class NetworkTests
 #Region "手機綁定（同步主機替身）"
     <Fact>
     Public Sub Binding_CodeRequested_CodeArrivesFromSyncHost()
-        StubServers.EnsureRunning()
+        StandInServer.EnsureRunning()
         Dim deviceId = "test-" & Guid.NewGuid().ToString("N")
         Dim codeArrived As New TaskCompletionSource(Of FenvodexBindingCodeEventArgs)()
         Using cts As New CancellationTokenSource(TimeSpan.FromSeconds(30)),
@@ -199,7 +199,7 @@ Public Class NetworkTests
 #Region "訊號橋接器"
     <Fact>
     Public Sub Bridge_MembershipRefusedByStandIn_NoReceiverStarts()
-        StubServers.EnsureRunning()
+        StandInServer.EnsureRunning()
         Dim logs As New List(Of String)
         Dim statuses As New List(Of String)
         Dim receiverStarted = False
@@ -296,46 +296,4 @@ Public Class NetworkTests
     End Sub
 #End Region
 
-End Class
-
-''' <summary>Starts stubs/Servers once for the tests that talk to it, unless it already listens.</summary>
-Friend NotInheritable Class StubServers
-    Private Shared ReadOnly Gate As New Object()
-    Private Shared _process As Process
-
-    Public Shared Sub EnsureRunning()
-        SyncLock Gate
-            If IsListening() Then Return
-            Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-            Do Until dir Is Nothing OrElse Directory.Exists(Path.Combine(dir.FullName, "stubs", "Servers"))
-                dir = dir.Parent
-            Loop
-            If dir Is Nothing Then Throw New InvalidOperationException("stubs/Servers not found")
-            Dim exe = Path.Combine(dir.FullName, "stubs", "Servers", "bin", "Debug", "net10.0", "Servers")
-            Dim start As New ProcessStartInfo(exe) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-            start.EnvironmentVariables("STUB_SERVERS_DATA") = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "BrilaVexStubData-" & Guid.NewGuid().ToString("N"))).FullName
-            _process = Process.Start(start)
-            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub()
-                                                                 Try
-                                                                     If Not _process.HasExited Then _process.Kill()
-                                                                 Catch
-                                                                 End Try
-                                                             End Sub
-            Dim deadline = DateTime.UtcNow.AddSeconds(30)
-            Do Until IsListening()
-                If _process.HasExited OrElse DateTime.UtcNow > deadline Then Throw New InvalidOperationException("stubs/Servers did not start")
-                Thread.Sleep(200)
-            Loop
-        End SyncLock
-    End Sub
-
-    Private Shared Function IsListening() As Boolean
-        Try
-            Using client As New TcpClient()
-                Return client.ConnectAsync("127.0.0.1", 443).Wait(500) AndAlso client.Connected
-            End Using
-        Catch
-            Return False
-        End Try
-    End Function
 End Class

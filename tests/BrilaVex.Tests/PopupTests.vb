@@ -7,6 +7,7 @@ Imports System.Windows.Forms
 Imports BrilaVex
 Imports Xunit
 
+<Collection("CTTrading")>
 Public Class PopupTests
 
     Private Shared Function NewTempDir() As String
@@ -15,73 +16,83 @@ Public Class PopupTests
 
     <Fact>
     Public Sub Backup_OnceWrittenThenRestored()
-        ' 與程式相同的字串組成 DB 路徑
-        Dim db = Application.StartupPath & "\DB\"
-        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "DB"))
-        File.WriteAllText(db & "UserAccount", "v1")
-        Dim target = NewTempDir()
-        Using f As New CTBackup()
-            f.TB_OnceBackName.Text = "bk"
-            f.TB_OnceBackPath.Text = target
-            f.SetOnceBackup()
-            Assert.Equal("v1", File.ReadAllText(target & "\bk\UserAccount"))
+        CTTradingUi.OnUi(Sub()
+            ' 與程式相同的字串組成 DB 路徑
+            Dim db = Application.StartupPath & "\DB\"
+            Directory.CreateDirectory(Path.Combine(Application.StartupPath, "DB"))
+            File.WriteAllText(db & "UserAccount", "v1")
+            Dim target = NewTempDir()
+            Using f As New CTBackup()
+                f.TB_OnceBackName.Text = "bk"
+                f.TB_OnceBackPath.Text = target
+                f.SetOnceBackup()
+                Assert.Equal("v1", File.ReadAllText(target & "\bk\UserAccount"))
 
-            File.WriteAllText(db & "UserAccount", "v2")
-            f.TB_ReBackPath.Text = target & "\bk"
-            f.ReBackup()
-        End Using
-        Assert.Equal("v1", File.ReadAllText(db & "UserAccount"))
+                File.WriteAllText(db & "UserAccount", "v2")
+                f.TB_ReBackPath.Text = target & "\bk"
+                f.ReBackup()
+            End Using
+            Assert.Equal("v1", File.ReadAllText(db & "UserAccount"))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub FollowEntry_WritesItsFile()
-        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "DB"))
-        Dim target = NewTempDir()
-        Using f As New CTFollowTrading()
-            f.CreateModuleTable()
-            f.TB_FollowName.Text = "acc1"
-            f.TB_SymbName.Text = "txf"
-            f.TB_MaxQty.Text = "10"
-            f.TB_AutoBackPath.Text = target
-            Assert.True(f.CheckFunStatus())
-            f.SetUpdateExchajge()
-        End Using
-        Dim fields = File.ReadAllText(target & "\ACC1.txt").Split(","c)
-        Assert.Equal(30, fields.Length)
-        Assert.Equal({"TXF", "0", "0", "ACC1", "1", "10", "0"}, fields.Take(7).ToArray())
+        CTTradingUi.OnUi(Sub()
+            Directory.CreateDirectory(Path.Combine(Application.StartupPath, "DB"))
+            Dim target = NewTempDir()
+            Using f As New CTFollowTrading()
+                f.CreateModuleTable()
+                f.TB_FollowName.Text = "acc1"
+                f.TB_SymbName.Text = "txf"
+                f.TB_MaxQty.Text = "10"
+                f.TB_AutoBackPath.Text = target
+                Assert.True(f.CheckFunStatus())
+                f.SetUpdateExchajge()
+            End Using
+            Dim fields = File.ReadAllText(target & "\ACC1.txt").Split(","c)
+            Assert.Equal(30, fields.Length)
+            Assert.Equal({"TXF", "0", "0", "ACC1", "1", "10", "0"}, fields.Take(7).ToArray())
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub FollowEntry_EmptyMaxQtyIsRefused()
-        Using f As New CTFollowTrading()
-            f.TB_FollowName.Text = "acc1"
-            f.TB_SymbName.Text = "TXF"
-            f.TB_MaxQty.Text = ""
-            Assert.False(f.CheckFunStatus())
-            Assert.Equal("商品下單上限必須填寫", f.Label_ErrorMasg3.Text)
-        End Using
+        CTTradingUi.OnUi(Sub()
+            Using f As New CTFollowTrading()
+                f.TB_FollowName.Text = "acc1"
+                f.TB_SymbName.Text = "TXF"
+                f.TB_MaxQty.Text = ""
+                Assert.False(f.CheckFunStatus())
+                Assert.Equal("商品下單上限必須填寫", f.Label_ErrorMasg3.Text)
+            End Using
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub TradingModule2_ProportionQuantityGivesRatio()
-        Using f As New CTTradingModule2()
-            f.UpDown_RatioSTQty.Value = 4
-            f.UpDown_RatioLimitQty.Value = 1
-            f.SetOrderRatio()
-            Assert.Equal((0.25).ToString("F2"), f.TB_RatioValue.Text)
-        End Using
+        CTTradingUi.OnUi(Sub()
+            Using f As New CTTradingModule2()
+                f.UpDown_RatioSTQty.Value = 4
+                f.UpDown_RatioLimitQty.Value = 1
+                f.SetOrderRatio()
+                Assert.Equal((0.25).ToString("F2"), f.TB_RatioValue.Text)
+            End Using
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub ActionCenter_ShowsQRcodeForBindingCode()
-        Using f As New CTActionCenter()
-            f.SetQRcode("AB12CD", "")
-            Assert.Equal("AB12CD", f.lblCode.Text)
-            Dim frame = f.Panel_QRcode.Controls.OfType(Of QRFrame)().Single()
-            Dim pic = frame.Controls.OfType(Of PictureBox)().Single()
-            Assert.NotNull(pic.Image)
-            Assert.True(pic.Image.Width >= 210)
-        End Using
+        CTTradingUi.OnUi(Sub()
+            Using f As New CTActionCenter()
+                f.SetQRcode("AB12CD", "")
+                Assert.Equal("AB12CD", f.lblCode.Text)
+                Dim frame = f.Panel_QRcode.Controls.OfType(Of QRFrame)().Single()
+                Dim pic = frame.Controls.OfType(Of PictureBox)().Single()
+                Assert.NotNull(pic.Image)
+                Assert.True(pic.Image.Width >= 210)
+            End Using
+        End Sub)
     End Sub
 
     ' Telegram 替身 (api.telegram.org 指向本機)：先讓使用者對 bot 說話，chat 才存在
@@ -95,7 +106,7 @@ Public Class PopupTests
 
     <Fact>
     Public Sub Telegram_MessageReachesBotApi()
-        PopupStandIn.EnsureRunning()
+        StandInServer.EnsureRunning()
         Dim chatId = CStr(New Random().Next(100000, 999999))
         AddStubChat(chatId)
         Dim text = "【測試】" & Guid.NewGuid().ToString("N")
@@ -110,7 +121,7 @@ Public Class PopupTests
 
     <Fact>
     Public Sub Telegram_UnknownChatThrowsSoRowStaysUnsent()
-        PopupStandIn.EnsureRunning()
+        StandInServer.EnsureRunning()
         Telegram.bot.token = StubToken
         Assert.ThrowsAny(Of Exception)(Sub() Telegram.bot.sendMessage.send("1", "x"))
     End Sub
@@ -118,11 +129,15 @@ Public Class PopupTests
     ' 信箱推播列 (APP=Line) 經 SendNotificationsByGmail3 以 SMTP 587 寄出 (smtp.gmail.com 指向本機替身)
     <Fact>
     Public Sub MailRow_DeliveredToSmtp()
-        PopupStandIn.EnsureRunning()
+        StandInServer.EnsureRunning()
         Dim mail = "popup" & Guid.NewGuid().ToString("N").Substring(0, 8) & "@gmail.com"
-        Using f As New CTNotify()
+        Dim f As CTNotify = Nothing
+        CTTradingUi.OnUi(Sub()
+            f = New CTNotify()
             f.SetNotifyTable()
             f.SetSendNotifyList_test({"Line", "nick", "app-password", mail, "True"})
+        End Sub)
+        Try
             Dim kept As String = ""
             Using http As New HttpClient()
                 For i = 1 To 60
@@ -132,7 +147,9 @@ Public Class PopupTests
                 Next
             End Using
             Assert.Contains(mail, kept)
-        End Using
+        Finally
+            CTTradingUi.OnUi(Sub() f.Dispose())
+        End Try
     End Sub
 
     ' 推播 Token 以 DPAPI 保存 (Mono 的 ProtectedData 也可用)，讀回為原值；壞資料讀成空白
@@ -172,43 +189,11 @@ Public Class PopupTests
     ' 儲存規則：沒有換倉清單 (下單商品與換倉商品不一致) 不得儲存
     <Fact>
     Public Sub TradingModule2_ProductWithoutSettlementIsRefused()
-        Using f As New CTTradingModule2()
-            f.Lab_StrategyGroupName.Text = "無換倉群組"
-            Assert.False(f.CheckSaveSymb())
-        End Using
-    End Sub
-End Class
-
-''' <summary>本檔需要伺服器替身的測試：已在 443 監聽就沿用，否則啟動 stubs/Servers。</summary>
-Friend NotInheritable Class PopupStandIn
-    Private Shared ReadOnly Gate As New Object()
-
-    Public Shared Sub EnsureRunning()
-        SyncLock Gate
-            If IsListening() Then Return
-            Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-            Do Until dir Is Nothing OrElse Directory.Exists(Path.Combine(dir.FullName, "stubs", "Servers"))
-                dir = dir.Parent
-            Loop
-            Dim server = Process.Start(New ProcessStartInfo(Path.Combine(dir.FullName, "stubs", "Servers", "bin", "Debug", "net10.0", "Servers")) With {.UseShellExecute = False})
-            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub()
-                                                                 If Not server.HasExited Then server.Kill()
-                                                             End Sub
-            For i = 1 To 150
-                If IsListening() Then Return
-                Thread.Sleep(200)
-            Next
-            Throw New InvalidOperationException("stubs/Servers did not start")
-        End SyncLock
-    End Sub
-
-    Private Shared Function IsListening() As Boolean
-        Try
-            Using client As New TcpClient()
-                Return client.ConnectAsync("127.0.0.1", 443).Wait(500) AndAlso client.Connected
+        CTTradingUi.OnUi(Sub()
+            Using f As New CTTradingModule2()
+                f.Lab_StrategyGroupName.Text = "無換倉群組"
+                Assert.False(f.CheckSaveSymb())
             End Using
-        Catch
-            Return False
-        End Try
-    End Function
+        End Sub)
+    End Sub
 End Class

@@ -5,6 +5,7 @@ Imports System.Text
 ''' <summary>
 ''' The server stand-in (stubs/Servers) for one test class: built when its program is missing,
 ''' started with a releases folder of its own under the temp folder, stopped on Dispose.
+''' Tests that only need it listening call EnsureRunning instead.
 ''' Needs root and a machine where stubs/Servers/setup.sh has run (hosts, certificate).
 ''' </summary>
 Public NotInheritable Class StandInServer
@@ -47,6 +48,42 @@ Public NotInheritable Class StandInServer
             End If
         Loop
     End Sub
+
+    Private Shared ReadOnly SharedGate As New Object()
+    Private Shared SharedServer As StandInServer
+
+    ''' <summary>
+    ''' For tests that only need the stand-in listening: one that already answers on /_stub/health
+    ''' is used as it is; otherwise one is started here and stopped when the test run ends.
+    ''' </summary>
+    Public Shared Sub EnsureRunning()
+        SyncLock SharedGate
+            If SharedServer IsNot Nothing AndAlso Not SharedServer.Server.HasExited Then Return
+            If IsHealthy() Then Return
+            SharedServer = New StandInServer()
+            AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf StopShared
+            AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf StopShared
+        End SyncLock
+    End Sub
+
+    Private Shared Sub StopShared(sender As Object, e As EventArgs)
+        SyncLock SharedGate
+            If SharedServer IsNot Nothing Then SharedServer.Dispose()
+            SharedServer = Nothing
+        End SyncLock
+    End Sub
+
+    Private Shared Function IsHealthy() As Boolean
+        Try
+            Dim request = CType(WebRequest.Create(AdminUrl & "health"), HttpWebRequest)
+            request.Timeout = 3000
+            Using response = request.GetResponse(), reader As New StreamReader(response.GetResponseStream())
+                Return reader.ReadToEnd().Contains("""ok"":true")
+            End Using
+        Catch ex As WebException
+            Return False
+        End Try
+    End Function
 
     ''' <summary>Publishes one release file (POST /_stub/releases/&lt;product&gt;/&lt;channel&gt;/&lt;version&gt;/&lt;file&gt;).</summary>
     Public Sub Publish(version As String, name As String, data As Byte())

@@ -333,6 +333,14 @@ Namespace Guna.UI2.WinForms
                 If st.ImageFlip <> FlipOrientation.Normal Then flip = st.ImageFlip
             End If
             Dim g = e.Graphics
+            ' Stand-in: with blank placeholder art an image-only button would be invisible, so a faint
+            ' frame is drawn, filled on hover, press or check.
+            If _hover OrElse _pressed OrElse _checked Then
+                Using fill As New SolidBrush(Color.FromArgb(If(_pressed, 90, 50), Color.SteelBlue))
+                    g.FillRectangle(fill, ClientRectangle)
+                End Using
+            End If
+            ControlPaint.DrawBorder(g, ClientRectangle, Color.FromArgb(160, Color.Gray), ButtonBorderStyle.Solid)
             If img IsNot Nothing Then
                 Dim state = g.Save()
                 g.TranslateTransform(Width / 2.0F + off.X, Height / 2.0F + off.Y)

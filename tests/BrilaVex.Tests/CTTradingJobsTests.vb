@@ -20,14 +20,18 @@ Public Class CTTradingJobsTests
     End Function
 
     ' 新群組：訊號讀入、選取、以群組名稱建立（與 Btn_CreatGroup 相同的流程）
-    Private Shared Function NewGroup(f As CTTrading, groupName As String) As DataRow
+    Private Shared Function NewGroup(f As CTTrading, groupName As String, code As String) As DataRow
         Dim strategy = groupName & "策略(TXF)"
         f.SetAddSignal(False, ("TXF," & strategy & ",2024/01/02 09:00:00,17000,1,0,0,3,0").Split(","c))
         f.SetDateTableAction("選取", strategy)
         f.Btn_CreatGroup.Checked = True
         f.TB_CreateSingleGroupName.Text = groupName
         f.Add_GroupData()
-        Return Table(f, "dt_Group_Signal").Rows.Find(groupName)
+        ' 下單參數設定的合約（本月），並建立其帳戶卡片
+        Dim g = Table(f, "dt_Group_Signal").Rows.Find(groupName)
+        g("合約月份") = "202401" : g("代碼") = code
+        f.Add_Acc_List(g, False)
+        Return g
     End Function
 
     ' 9. 交易開關：開啟經免責聲明確認，計時器啟動並記住狀態；關閉時記住關閉；系統匣圖示
@@ -76,9 +80,8 @@ Public Class CTTradingJobsTests
     <Fact>
     Public Sub GroupList_SimulationToggle_StrategyList_ColumnVisibility()
         Dim result = CTTradingUi.Run(Function(f)
-                                         Dim g = NewGroup(f, "清單群組")
+                                         Dim g = NewGroup(f, "清單群組", "TXFA4")
                                          Dim grid = f.DataGridView_Group_Signal
-                                         Dim names = String.Join("|", grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Index & ":" & c.Name))
                                          Dim rowIndex = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(1).Value.ToString() = "清單群組").Index
                                          Dim before = CBool(g("模擬Check"))
                                          Dim raise = GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
@@ -87,18 +90,16 @@ Public Class CTTradingJobsTests
                                          raise.Invoke(grid, {New DataGridViewCellEventArgs(14, rowIndex)})
                                          Dim listShown = CTTradingUi.Forms.CTGroupStrategyList.Visible AndAlso CTTradingUi.Forms.CTGroupStrategyList.Label_GroupInfo.Text.Contains("清單群組")
                                          CTTradingUi.Forms.CTGroupStrategyList.Hide()
-                                         Return {names, toggled.ToString(), listShown.ToString()}
+                                         Return {toggled, listShown}
                                      End Function)
-        Assert.Equal("True", result(1))
-        Assert.Equal("True", result(2))
-        Assert.Equal("", result(0))
+        Assert.Equal({True, True}, result)
     End Sub
 
     ' 14. 帳戶卡片：補單 / 清倉 經確認視窗送往路由；略過券商 API 時不送單
     <Fact>
     Public Sub AccountCard_FillAndCloseOut_GoThroughConfirm_SkipApiSendsNothing()
         Dim result = CTTradingUi.Run(Function(f)
-                                         Dim g = NewGroup(f, "卡片群組")
+                                         Dim g = NewGroup(f, "卡片群組", "MXFA4")
                                          Dim acc = Table(f, "dt_Acc_List").Rows.Find(g("代碼"))
                                          acc("訊號") = 2 : acc("庫存") = 1
                                          CTTradingUi.Forms.CTLogin.CheckBox_SkipAPI.Checked = True
@@ -107,35 +108,39 @@ Public Class CTTradingJobsTests
                                          Dim center = CTTradingUi.Forms.CTActionCenter
                                          Dim asked = center.TabControlExt_ActionCenter.SelectedTab.Name
                                          CTTradingUi.Click(center.Btn_OrderSync_OK)
-                                         Dim skipped = Logged(f, "略過劵商API模式，不送委託單")
-                                         Return {asked, skipped.ToString()}
+                                         Dim skips = Function() Table(f, "dt_Log").Select().Count(Function(r) r("訊息").ToString().Contains("略過劵商API模式，不送委託單"))
+                                         Dim filled = skips()
+                                         CTTradingUi.Click(f.FlowLayoutPanel_Account_List.Controls.Find("AccCloseOrder_" & g("代碼"), True).First())
+                                         Dim askedClose = center.TabControlExt_ActionCenter.SelectedTab.Name
+                                         CTTradingUi.Click(center.Btn_OrderClose_OK)
+                                         CTTradingUi.Forms.CTLogin.CheckBox_SkipAPI.Checked = False
+                                         Return {asked, (filled >= 1).ToString(), askedClose, (skips() = filled + 1).ToString()}
                                      End Function)
-        Assert.Equal({"同步補單", "True"}, result)
+        Assert.Equal({"同步補單", "True", "同步清倉", "True"}, result)
     End Sub
 
     ' 16. 換倉：到期的群組切換到次月代碼並記錄換倉通知
     <Fact>
     Public Sub Rollover_DueGroup_SwitchesToNextContract()
         Dim result = CTTradingUi.Run(Function(f)
-                                         Dim g = NewGroup(f, "換倉群組")
+                                         Dim g = NewGroup(f, "換倉群組", "TMFA4")
                                          g("換倉日期") = Date.Today.AddDays(-1)
                                          g("換倉時間") = "13:30"
                                          g("次月合約") = "202402"
-                                         g("次月代碼") = "TXFB4"
+                                         g("次月代碼") = "TMFB4"
                                          g("市價轉倉Boolean") = False
                                          Dim old = g("代碼").ToString()
                                          f.SetChangeSettlementNew2()
-                                         Return {old, g("代碼").ToString(), Logged(f, "【換倉通知】換倉群組").ToString()}
+                                         Return {old, g("代碼").ToString(), Logged(f, "【換倉通知】換倉群組 - TMFA4").ToString(), (Table(f, "dt_Acc_List").Rows.Find("TMFB4") IsNot Nothing).ToString()}
                                      End Function)
-        Assert.Equal("TXFB4", result(1))
-        Assert.Equal("True", result(2))
+        Assert.Equal({"TMFA4", "TMFB4", "True", "True"}, result)
     End Sub
 
     ' 20. 連續下單上限：筆數內連續更新的策略被停用；筆數 1 被拒絕
     <Fact>
     Public Sub ContinuousLimit_StopsStrategy_AndRefusesCountOfOne()
         Dim result = CTTradingUi.Run(Function(f)
-                                         Dim g = NewGroup(f, "連續群組")
+                                         Dim g = NewGroup(f, "連續群組", "TXFA4")
                                          Dim strategy = "連續群組策略(TXF)"
                                          Dim keyUp = GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
                                          f.Switch_ContinuousSwitch.Checked = False

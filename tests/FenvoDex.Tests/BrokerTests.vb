@@ -3,73 +3,17 @@ Imports System.Threading
 Imports System.Windows.Forms
 Imports FenvoDex
 Imports Xunit
+Imports FenvoDex.Tests.FenvoDexUi
 
 ''' <summary>
-''' 其他八家券商視窗：一條 STA 執行緒持有 CTTrading、CTLogin 與券商視窗等預設表單；
+''' 其他八家券商視窗：CTTrading、CTLogin 與券商視窗都在共用的 UI 執行緒上（FenvoDexUi）；
 ''' 登入主機替身一律拒絕，所以由 CTLogin.ReOpenBrokerAPI（登入後開啟券商視窗的流程）開始。
 ''' </summary>
-Friend NotInheritable Class BrokerUi
-    Private Shared ReadOnly Ready As New ManualResetEventSlim()
-    Private Shared Host As Control
-    Friend Shared StartError As Exception
-
-    Shared Sub New()
-        Dim t As New Thread(Sub()
-                                Host = New Control()
-                                Host.CreateControl()
-                                Dim h = Host.Handle
-                                Try
-                                    Forms.CTTrading.Show()
-                                Catch ex As Exception
-                                    StartError = ex
-                                End Try
-                                Ready.Set()
-                                Application.Run()
-                            End Sub)
-        t.SetApartmentState(ApartmentState.STA)
-        t.IsBackground = True
-        t.Start()
-        Ready.Wait()
-    End Sub
-
-    Friend Shared ReadOnly Property Forms As FenvoDex.My.MyProject.MyForms
-        Get
-            Return FenvoDex.My.MyProject.Forms
-        End Get
-    End Property
-
-    Friend Shared Function Run(Of T)(action As Func(Of T)) As T
-        If StartError IsNot Nothing Then Throw New InvalidOperationException("CTTrading 啟動失敗", StartError)
-        Dim result As T = Nothing
-        Dim err As Exception = Nothing
-        Host.Invoke(CType(Sub()
-                              Try
-                                  result = action()
-                              Catch ex As Exception
-                                  err = ex
-                              End Try
-                          End Sub, MethodInvoker))
-        If err IsNot Nothing Then Throw New InvalidOperationException(err.Message, err)
-        Return result
-    End Function
-
-    ''' <summary>等到主視窗日誌出現含 text 的訊息（回報在背景執行緒送達，經 UI 執行緒處理）。</summary>
-    Friend Shared Function WaitLog(text As String, seconds As Integer) As Boolean
-        Dim deadline = DateTime.Now.AddSeconds(seconds)
-        Do
-            If Run(Function() LogRows().Any(Function(m) m.Contains(text))) Then Return True
-            Thread.Sleep(100)
-        Loop While DateTime.Now < deadline
-        Return False
-    End Function
-
-    Friend Shared Function LogRows() As List(Of String)
-        Dim dt = CType(GetType(CTTrading).GetField("dt_Log", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Forms.CTTrading), DataTable)
-        Return dt.Rows.Cast(Of DataRow).Select(Function(r) r("訊息").ToString()).ToList()
-    End Function
+<Collection("FenvoDexUi")>
+Public Class BrokerTests
 
     ''' <summary>切換券商並登入：CTLogin 的券商與帳密，再走 ReOpenBrokerAPI 開啟該券商視窗並登入。</summary>
-    Friend Shared Function OpenBroker(broker As String, id As String) As Form
+    Private Shared Function OpenBroker(broker As String, id As String) As Form
         Return Run(Function()
                        Forms.CTLogin.TB_Login_ID.Text = id
                        Forms.CTLogin.TB_Login_PW.Text = "pw-" & id
@@ -80,7 +24,7 @@ Friend NotInheritable Class BrokerUi
     End Function
 
     ''' <summary>路由的下單入口：SetSendOrder(列, 口數)，列只需「代碼」。</summary>
-    Friend Shared Sub SendOrder(window As Form, symbol As String, qty As Short)
+    Private Shared Sub SendOrder(window As Form, symbol As String, qty As Short)
         Run(Function()
                 Dim dt As New DataTable()
                 dt.Columns.Add("代碼")
@@ -88,14 +32,7 @@ Friend NotInheritable Class BrokerUi
                 Return True
             End Function)
     End Sub
-End Class
 
-<CollectionDefinition("Brokers", DisableParallelization:=True)>
-Public Class BrokerCollection
-End Class
-
-<Collection("Brokers")>
-Public Class BrokerTests
 
     ''' <summary>群益、元大、國票：登入列出帳號，下單成交，經各自的回覆解析更新庫存，登出。</summary>
     <Theory>
@@ -103,39 +40,39 @@ Public Class BrokerTests
     <InlineData("元大", "Y100000001", "MXFF6")>
     <InlineData("國票", "Z100000001", "TMFF6")>
     Public Sub BrokerWindow_LogsIn_OrdersFills_AndReadsPositions(broker As String, id As String, symbol As String)
-        Dim window = BrokerUi.OpenBroker(broker, id)
-        Assert.True(BrokerUi.WaitLog(broker & "[登入] 登入成功", 5))
-        Assert.True(BrokerUi.Run(Function() BrokerUi.Forms.CTTrading.Cmb_Broker_Acc.Items.Count = 1 AndAlso BrokerUi.Forms.CTTrading.Btn_Broker_Connect.Checked))
-        BrokerUi.SendOrder(window, symbol, 2)
-        BrokerUi.SendOrder(window, symbol, -1)
+        Dim window = OpenBroker(broker, id)
+        Assert.True(WaitLog(broker & "[登入] 登入成功", 5))
+        Assert.True(Run(Function() Forms.CTTrading.Cmb_Broker_Acc.Items.Count = 1 AndAlso Forms.CTTrading.Btn_Broker_Connect.Checked))
+        SendOrder(window, symbol, 2)
+        SendOrder(window, symbol, -1)
         ' 成交後 3 秒靜止再查庫存：淨口數 2 - 1 = 1
-        Assert.True(BrokerUi.WaitLog("商品代碼:" & symbol & " 淨口數:1", 15))
-        BrokerUi.Run(Function()
-                         BrokerUi.Forms.CTLogin.SetCloseAPI()
-                         Return True
-                     End Function)
-        Assert.False(BrokerUi.Run(Function() BrokerUi.Forms.CTTrading.Btn_Broker_Connect.Checked))
+        Assert.True(WaitLog("商品代碼:" & symbol & " 淨口數:1", 15))
+        Run(Function()
+                Forms.CTLogin.SetCloseAPI()
+                Return True
+            End Function)
+        Assert.False(Run(Function() Forms.CTTrading.Btn_Broker_Connect.Checked))
     End Sub
 
     ''' <summary>華南、永豐、康和、凱基、統一：登入與登出；錯誤密碼登入失敗。</summary>
     <Fact>
     Public Sub OtherBrokers_LogInAndOut()
         For Each broker In {"華南", "永豐", "康和", "凱基", "統一"}
-            BrokerUi.OpenBroker(broker, "B100000001")
-            Assert.True(BrokerUi.WaitLog(broker & "[登入] 登入成功", 5), broker)
-            BrokerUi.Run(Function()
-                             BrokerUi.Forms.CTLogin.SetCloseAPI()
-                             Return True
-                         End Function)
-            Assert.True(BrokerUi.WaitLog(broker & "API登出", 5), broker)
+            OpenBroker(broker, "B100000001")
+            Assert.True(WaitLog(broker & "[登入] 登入成功", 5), broker)
+            Run(Function()
+                    Forms.CTLogin.SetCloseAPI()
+                    Return True
+                End Function)
+            Assert.True(WaitLog(broker & "API登出", 5), broker)
         Next
-        BrokerUi.Run(Function()
-                         BrokerUi.Forms.CTLogin.TB_Login_ID.Text = "B100000001"
-                         BrokerUi.Forms.CTLogin.TB_Login_PW.Text = "wrong"
-                         BrokerUi.Forms.CTLogin.ReOpenBrokerAPI()
-                         Return True
-                     End Function)
-        Assert.True(BrokerUi.WaitLog("統一[登入] 登入失敗，帳號或密碼錯誤", 5))
+        Run(Function()
+                Forms.CTLogin.TB_Login_ID.Text = "B100000001"
+                Forms.CTLogin.TB_Login_PW.Text = "wrong"
+                Forms.CTLogin.ReOpenBrokerAPI()
+                Return True
+            End Function)
+        Assert.True(WaitLog("統一[登入] 登入失敗，帳號或密碼錯誤", 5))
     End Sub
 
     <Fact>

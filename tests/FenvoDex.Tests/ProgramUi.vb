@@ -1,0 +1,139 @@
+Imports System.IO
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+Imports System.Windows.Forms
+Imports FenvoDex
+Imports Xunit
+
+''' <summary>
+''' 全部視窗測試共用的一條 STA 執行緒（Mono 的 WinForms 只容得下一條 UI 執行緒）。
+''' 預設表單（My.Forms）每條執行緒各有一份，券商視窗讀的 CTLogin 也是 UI 執行緒上的那份，
+''' 所以 CTTrading、CTLogin 與券商視窗都只在這條執行緒上經 Forms 取得與操作。
+''' 第一次使用時先清掉上次執行在 Application.StartupPath 下留下的 DB\、Log\、ErrLog\、SignalFile\。
+''' </summary>
+Friend NotInheritable Class FenvoDexUi
+    Private Shared ReadOnly Ready As New ManualResetEventSlim()
+    Private Shared Host As Control
+    Friend Shared StartError As Exception
+    Private Shared ReadOnly Started As New Lazy(Of Boolean)(AddressOf Start)
+    Private Shared MainShown As Boolean
+
+    Private Shared Function Start() As Boolean
+        Dim t As New Thread(Sub()
+                                ' 視窗程序內的例外記下來（Mono 沒有處理常式時會 Application.Exit）
+                                AddHandler Application.ThreadException, Sub(s, e) If StartError Is Nothing Then StartError = e.Exception
+                                Host = New Control()
+                                Host.CreateControl()
+                                Dim h = Host.Handle
+                                Try
+                                    For Each name In {"DB", "Log", "ErrLog", "SignalFile"}
+                                        Dim folder = Path.Combine(Application.StartupPath, name)
+                                        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+                                    Next
+                                    FenvodexHostInstallationIdentityStore.Initialize()   ' 程式啟動守門（My/MyApplication）同樣先建立安裝識別
+                                Catch ex As Exception
+                                    StartError = ex
+                                End Try
+                                Ready.Set()
+                                Application.Run()
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.IsBackground = True
+        t.Start()
+        Ready.Wait()
+        If StartError IsNot Nothing Then Throw New InvalidOperationException("UI 執行緒啟動失敗", StartError)
+        Return True
+    End Function
+
+    ''' <summary>與程式啟動相同：主視窗 CTTrading 載入時顯示 CTLogin，之後主視窗隱藏。在 UI 執行緒上呼叫。</summary>
+    Private Shared Sub EnsureMainShown()
+        If MainShown Then Return
+        Dim db = Directory.CreateDirectory(Path.Combine(Application.StartupPath, "DB")).FullName
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", "UserAccReport"), Path.Combine(db, "UserAccReport"), True)
+        FenvoDex.My.MySettings.Default.Apply_Mail = "test@example.com"
+        ' 對話框在測試中不彈出：沿用 SetMessageDialog 自己的「已開啟」旗標
+        SetField(Forms.CTTrading, "isDialogOpen", True)
+        Forms.CTTrading.Show()
+        For i = 1 To 20 : Application.DoEvents() : Thread.Sleep(10) : Next
+        SetField(Forms.CTLogin, "isDialogOpen", True)
+        MainShown = True
+    End Sub
+
+    ''' <summary>UI 執行緒上的預設表單（只在 UI 執行緒上讀取）。</summary>
+    Friend Shared ReadOnly Property Forms As FenvoDex.My.MyProject.MyForms
+        Get
+            Return FenvoDex.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>在 UI 執行緒執行 action，例外原樣拋回。逾時（例如留下了強制回應對話框）時關閉對話框，測試失敗而不卡住整個執行。</summary>
+    Friend Shared Sub OnUi(action As Action, Optional seconds As Integer = 60)
+        Dim ok = Started.Value
+        Dim err As Exception = Nothing
+        Dim done = Host.BeginInvoke(CType(Sub()
+                                              Try
+                                                  EnsureMainShown()
+                                                  action()
+                                              Catch ex As Exception
+                                                  err = ex
+                                              End Try
+                                          End Sub, MethodInvoker))
+        If Not done.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(seconds)) Then
+            Host.BeginInvoke(CType(Sub()
+                                       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                           f.Close()
+                                       Next
+                                   End Sub, MethodInvoker))
+            done.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(10))
+            Throw New TimeoutException("UI 執行緒 " & seconds & " 秒內沒有完成（強制回應對話框？）")
+        End If
+        If err IsNot Nothing Then ExceptionDispatchInfo.Capture(err).Throw()
+    End Sub
+
+    Friend Shared Function Run(Of T)(action As Func(Of T)) As T
+        Dim result As T = Nothing
+        OnUi(Sub() result = action())
+        Return result
+    End Function
+
+    ''' <summary>每 200 ms 在 UI 執行緒上檢查一次，直到成立或逾時。</summary>
+    Friend Shared Function WaitFor(condition As Func(Of Boolean), seconds As Integer) As Boolean
+        Dim deadline = DateTime.UtcNow.AddSeconds(seconds)
+        Do
+            If Run(condition) Then Return True
+            Thread.Sleep(200)
+        Loop While DateTime.UtcNow < deadline
+        Return False
+    End Function
+
+    ''' <summary>主視窗日誌（訊息欄）；在 UI 執行緒上呼叫。</summary>
+    Friend Shared Function LogRows() As List(Of String)
+        Dim dt = CType(Field(Forms.CTTrading, "dt_Log"), DataTable)
+        Return dt.Rows.Cast(Of DataRow).Select(Function(r) r("訊息").ToString()).ToList()
+    End Function
+
+    Friend Shared Function WaitLog(text As String, seconds As Integer) As Boolean
+        Return WaitFor(Function() LogRows().Any(Function(m) m.Contains(text)), seconds)
+    End Function
+
+    Friend Shared Function LastLog(Optional count As Integer = 8) As String
+        Return Run(Function() String.Join(" / ", LogRows().Skip(Math.Max(0, LogRows().Count - count))))
+    End Function
+
+    Friend Shared Function Field(target As Object, name As String) As Object
+        Return target.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(target)
+    End Function
+
+    Friend Shared Sub SetField(target As Object, name As String, value As Object)
+        target.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(target, value)
+    End Sub
+
+    Friend Shared Sub Click(button As Control)
+        button.GetType().GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(button, {EventArgs.Empty})
+    End Sub
+End Class
+
+''' <summary>用到 UI 執行緒的測試類別，依序執行。</summary>
+<CollectionDefinition("FenvoDexUi", DisableParallelization:=True)>
+Public Class FenvoDexUiCollection
+End Class

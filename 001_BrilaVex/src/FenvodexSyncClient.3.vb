@@ -21,7 +21,11 @@ Partial Public Class FenvodexSyncClient
         If socket IsNot Nothing AndAlso socket.State = WebSocketState.Open Then
             ' CancellationToken.None is used because the loop token was already cancelled above
             ' and would abort the close.
-            Await socket.CloseAsync(WebSocketCloseStatus.NormalClosure, "AP stopped", CancellationToken.None)
+            Try
+                Await socket.CloseAsync(WebSocketCloseStatus.NormalClosure, "AP stopped", CancellationToken.None)
+            Catch ex As ObjectDisposedException
+                ' The cancelled loop may dispose the socket first; it is closed either way.
+            End Try
         End If
     End Function
 

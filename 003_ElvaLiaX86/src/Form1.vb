@@ -169,6 +169,7 @@ Public Class Form1
             Dim updateResult As CtSystemApUpdate.ApUpdateResult = CtSystemApUpdate.ApUpdateDownload("BrilaVex", "stable", "4.1.30", DownDir)
             If Not updateResult.Success Then
                 BeginInvoke(New MethodInvoker(Sub() UpdateError(updateResult.Message)))
+                Set_CT_Notice(updateResult.Message)
             Else
                 Call SetNewFileMoveOn()
             End If

@@ -282,3 +282,38 @@ Public Class BrokerApiSession
     End Sub
 #End Region
 End Class
+
+''' <summary>
+''' 只經由 BrokerApiSession 下單與回報的券商視窗（華南、永豐、康和、凱基、統一）共用的視窗；標題「券商名稱API」供下單路由尋找。
+''' </summary>
+Public Class BrokerApiForm
+    Inherits System.Windows.Forms.Form
+
+    Protected ReadOnly Session As BrokerApiSession
+
+    Protected Sub New(brokerName As String)
+        Me.Text = brokerName & "API"
+        Me.ClientSize = New Size(320, 120)
+        Session = New BrokerApiSession(Me, brokerName, New BrokerSdks.BrokerClient(brokerName))
+    End Sub
+
+    Public Sub APILogin()
+        Session.APILogin()
+    End Sub
+
+    Public Sub APILogout(sMsg As String)
+        Session.APILogout(sMsg)
+    End Sub
+
+    Public Sub SetSendOrder(GroupDt As DataRow, DifOrderQty As Short, OPrice As Double, bColse As Boolean)
+        Session.SetSendOrder(GroupDt, DifOrderQty, OPrice, bColse)
+    End Sub
+
+    Public Sub SetSendOrder(ObjectDt As DataRow, DifOrderQty As Short)
+        Session.SetSendOrder(ObjectDt, DifOrderQty)
+    End Sub
+
+    Public Sub SetCancelOrder(sOrderNo As String, sSymb As String)
+        Session.SetCancelOrder(sOrderNo, sSymb)
+    End Sub
+End Class

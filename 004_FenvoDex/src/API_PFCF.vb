@@ -2,22 +2,10 @@
 ''' 統一期貨下單接口：登入、下單、委託與成交回報、庫存與權益，經由 BrokerApiSession。
 ''' </summary>
 Public Class API_PFCF
-    Inherits System.Windows.Forms.Form
-
-    Private ReadOnly Session As BrokerApiSession
+    Inherits BrokerApiForm
 
     Public Sub New()
-        Me.Text = "統一API"
-        Me.ClientSize = New Size(320, 120)
-        Session = New BrokerApiSession(Me, "統一", New BrokerSdks.BrokerClient("統一"))
-    End Sub
-
-    Public Sub APILogin()
-        Session.APILogin()
-    End Sub
-
-    Public Sub APILogout(sMsg As String)
-        Session.APILogout(sMsg)
+        MyBase.New("統一")
     End Sub
 
     ''' <summary>
@@ -25,17 +13,5 @@ Public Class API_PFCF
     ''' </summary>
     Public Sub GetAccountData()
         If Session.Client.IsConnected Then Session.SetLoginSuccess()
-    End Sub
-
-    Public Sub SetSendOrder(GroupDt As DataRow, DifOrderQty As Short, OPrice As Double, bColse As Boolean)
-        Session.SetSendOrder(GroupDt, DifOrderQty, OPrice, bColse)
-    End Sub
-
-    Public Sub SetSendOrder(ObjectDt As DataRow, DifOrderQty As Short)
-        Session.SetSendOrder(ObjectDt, DifOrderQty)
-    End Sub
-
-    Public Sub SetCancelOrder(sOrderNo As String, sSymb As String)
-        Session.SetCancelOrder(sOrderNo, sSymb)
     End Sub
 End Class

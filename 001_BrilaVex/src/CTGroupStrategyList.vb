@@ -270,7 +270,8 @@ Public Class CTGroupStrategyList
 
             ' 更新資料
             DR("選取") = NewCondition
-            DataGridView_StrategyList.Rows(rowIndex).Cells(0).Value = NewImage
+            ' 選取Img 欄為 Byte[]：圖片先轉成位元組（Mono 的 DataGridView 不替繫結欄位轉換型別）
+            DataGridView_StrategyList.Rows(rowIndex).Cells(0).Value = New ImageConverter().ConvertTo(NewImage, GetType(Byte()))
             DR.EndEdit()
             DR.AcceptChanges()
             SetSelectField()

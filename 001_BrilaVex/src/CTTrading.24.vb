@@ -317,7 +317,8 @@ Partial Public Class CTTrading
 			' Only 1 counts as selected here; any other value flips to 1.
 			Dim Status As Boolean = (DR("選取") = 1)
 			DR("選取") = If(Status, 0, 1)
-			row.Cells(0).Value = If(Status, My.Resources.checkbox_blank_line, My.Resources.checkbox_fill)
+			' 選取Img 欄為 Byte[]：圖片先轉成位元組（Mono 的 DataGridView 不替繫結欄位轉換型別）
+			row.Cells(0).Value = New System.Drawing.ImageConverter().ConvertTo(If(Status, My.Resources.checkbox_blank_line, My.Resources.checkbox_fill), GetType(Byte()))
 			DR.EndEdit()
 			' Committed so the toggle does not remain a pending change.
 			DR.AcceptChanges()

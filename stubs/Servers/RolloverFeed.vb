@@ -3,10 +3,16 @@
 ' folders data/rollover/<revision>/OFSettlementList.json (data/rollover-beta/ for beta):
 ' GET /v1/rollover/manifest?current=X names the newest revision above X with the file's real
 ' SHA-256 and size; GET /v1/rollover/feed/<revision>/OFSettlementList.json serves it.
+' GET /v1/rollover/files/<kind> serves the product files (DataTable XML) from data/rollover-files/<kind>
+' for both hosts (fproduct, ofsettlementlist); unknown kinds answer 404.
 Public Module RolloverFeed
 
     Private Const ProductCode As String = "ofsettlementlist"
     Private Const FeedFileName As String = "OFSettlementList.json"
+
+    Public Function FilesDir() As String
+        Return Path.Combine(Program.DataDir, "rollover-files")
+    End Function
 
     Public Function FeedDir(beta As Boolean) As String
         Return Path.Combine(Program.DataDir, If(beta, "rollover-beta", "rollover"))
@@ -96,6 +102,22 @@ Public Module RolloverFeed
                     Kept.Add("rollover", New JsonObject From {{"host", host}, {"download", reqPath}, {"size", bytes.Length}})
                     ctx.Response.StatusCode = 200
                     ctx.Response.ContentType = "application/json"
+                    ctx.Response.ContentLength = bytes.Length
+                    Await ctx.Response.Body.WriteAsync(bytes, 0, bytes.Length)
+                    Return
+                End If
+            End If
+        End If
+        If HttpMethods.IsGet(ctx.Request.Method) AndAlso reqPath.StartsWith("/v1/rollover/files/", StringComparison.Ordinal) Then
+            ' The kind is one plain name (letters and digits), so no path leaves the folder.
+            Dim kind = reqPath.Substring("/v1/rollover/files/".Length)
+            If kind.Length > 0 AndAlso kind.All(Function(c) c < ChrW(128) AndAlso Char.IsLetterOrDigit(c)) Then
+                Dim file = Path.Combine(FilesDir(), kind.ToLowerInvariant())
+                If IO.File.Exists(file) Then
+                    Dim bytes = Faults.Apply(reqPath, IO.File.ReadAllBytes(file))
+                    Kept.Add("rollover", New JsonObject From {{"host", host}, {"download", reqPath}, {"size", bytes.Length}})
+                    ctx.Response.StatusCode = 200
+                    ctx.Response.ContentType = "application/xml"
                     ctx.Response.ContentLength = bytes.Length
                     Await ctx.Response.Body.WriteAsync(bytes, 0, bytes.Length)
                     Return

@@ -1,0 +1,84 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports BrilaVex
+Imports Xunit
+
+''' <summary>
+''' 下單設定（CTTradingModule2）的商品檔：Btn_UpdateSymbList 從換倉資料主機（伺服器替身）下載
+''' 國內商品檔 fproduct 與換倉明細 ofsettlementlist；下載失敗時保留原檔並記錄異常。
+''' </summary>
+<Collection("CTTrading")>
+Public Class ProductListTests
+
+    Private Shared Function ModuleTable(m As CTTradingModule2, name As String) As DataTable
+        Return CType(GetType(CTTradingModule2).GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(m), DataTable)
+    End Function
+
+    ' 更新商品檔：開啟下單設定，按下更新，國內商品與海外換倉明細由伺服器下載填入
+    <Fact>
+    Public Sub UpdateSymbList_FillsProductsFromServer()
+        StandInServer.EnsureRunning()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         Dim m = CTTradingUi.Forms.CTTradingModule2
+                                         ' 其他測試沿用同一個下單設定視窗：商品表與商品檔在結束時還原
+                                         Dim keptTables = {"dt_FProduct", "dt_OFSymbselttlenmtRowData"}.ToDictionary(Function(n) n, Function(n) ModuleTable(m, n).Copy())
+                                         Dim keptFiles = {Path.Combine(Application.StartupPath, "DB\FProduct"), Application.StartupPath & "/DB/OFSettlementList"}.ToDictionary(Function(n) n, Function(n) If(IO.File.Exists(n), IO.File.ReadAllBytes(n), Nothing))
+                                         Try
+                                             f.ShowModule()
+                                             ' 完成訊息（強制回應）出現後關閉
+                                             Dim caption As String = Nothing
+                                             Using closer As New Timer() With {.Interval = 100}
+                                                 AddHandler closer.Tick, Sub()
+                                                                             For Each d In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                                                                 caption = d.Text
+                                                                                 d.Close()
+                                                                             Next
+                                                                         End Sub
+                                                 closer.Start()
+                                                 CTTradingUi.Click(m.Btn_UpdateSymbList)
+                                             End Using
+                                             Dim products = ModuleTable(m, "dt_FProduct").Select().Select(Function(r) r("ProductCode").ToString()).ToList()
+                                             Dim settlement = ModuleTable(m, "dt_OFSymbselttlenmtRowData").Select().Select(Function(r) r("ExchangeCode").ToString() & ":" & r("ProductCode").ToString()).ToList()
+                                             Return New Object() {products, settlement, caption}
+                                         Finally
+                                             For Each kept In keptTables
+                                                 GetType(CTTradingModule2).GetField(kept.Key, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(m, kept.Value)
+                                             Next
+                                             For Each kept In keptFiles
+                                                 If kept.Value Is Nothing Then IO.File.Delete(kept.Key) Else IO.File.WriteAllBytes(kept.Key, kept.Value)
+                                             Next
+                                         End Try
+                                     End Function)
+        Dim productCodes = CType(result(0), List(Of String))
+        Assert.Contains("TXF", productCodes)
+        Assert.Contains("MXF", productCodes)
+        Assert.Contains("TMF", productCodes)
+        Assert.Contains("CME:NQ", CType(result(1), List(Of String)))
+        Assert.Contains("CBOT:MYM", CType(result(1), List(Of String)))
+        Assert.Equal("訊息", result(2))
+    End Sub
+
+    Private Const OldList As String = "<?xml version=""1.0"" standalone=""yes""?><DocumentElement><FProduct><No>1</No><ExchangeCode>TAIFEX</ExchangeCode><ExchangeName>期交所</ExchangeName><ProductCode>OLD</ProductCode><ProductName>舊</ProductName></FProduct></DocumentElement>"
+
+    ' 下載失敗（主機回應 404）：原商品檔不變、不留暫存檔，並記錄異常
+    <Fact>
+    Public Sub FailedDownload_KeepsOldFileAndLogsError()
+        StandInServer.EnsureRunning()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         Dim file = Path.Combine(Application.StartupPath, "DB\FProduct")   ' 與 GetSymbByTF 相同的路徑
+                                         Dim before = If(IO.File.Exists(file), IO.File.ReadAllBytes(file), Nothing)
+                                         Try
+                                             Directory.CreateDirectory(Path.GetDirectoryName(file))
+                                             IO.File.WriteAllText(file, OldList)
+                                             f.DownLoadFun(file, "nosuchkind")
+                                             Dim errors = CType(CTTradingUi.Field(f, "dt_Log"), DataTable).Select().Where(Function(r) r("類別").ToString() = "【異常】" AndAlso r("訊息").ToString().StartsWith("nosuchkind 下載失敗")).Count()
+                                             Return New Object() {IO.File.ReadAllText(file), IO.File.Exists(file & ".download"), errors}
+                                         Finally
+                                             If before Is Nothing Then IO.File.Delete(file) Else IO.File.WriteAllBytes(file, before)
+                                         End Try
+                                     End Function)
+        Assert.Equal(OldList, result(0))
+        Assert.False(CBool(result(1)))
+        Assert.Equal(1, CInt(result(2)))
+    End Sub
+End Class

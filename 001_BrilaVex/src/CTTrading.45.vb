@@ -120,15 +120,12 @@ Partial Public Class CTTrading
     End Sub
 
     ''' <summary>
-    ''' Runs on the UI thread. While a dialog is open, further calls are dropped rather than queued.
+    ''' Runs on the UI thread. Show blocks until the dialog is closed; isDialogOpen (callers set it to avoid piling up dialogs) is cleared only after that.
     ''' </summary>
     Public Sub SetMessageDialog(ByVal caption As String, ByVal text As String)
         If Me.InvokeRequired Then
             Me.Invoke(New Action(Of String, String)(AddressOf SetMessageDialog), caption, text)
         Else
-            If isDialogOpen Then Return
-            isDialogOpen = True
-
             With Guna2MessageDialog1
                 .Icon = Guna.UI2.WinForms.MessageDialogIcon.None
                 .Style = Guna.UI2.WinForms.MessageDialogStyle.Light

@@ -99,6 +99,7 @@ Public Class CTTradingJobsTests
     <Fact>
     Public Sub AccountCard_FillAndCloseOut_GoThroughConfirm_SkipApiSendsNothing()
         Dim result = CTTradingUi.Run(Function(f)
+                                         f.Timer_UpdateAccQty.Stop() ' a pending holdings refresh (roll-over test) would reset 庫存 inside the dialog
                                          Dim g = NewGroup(f, "卡片群組", "MXFA4")
                                          Dim acc = Table(f, "dt_Acc_List").Rows.Find(g("代碼"))
                                          acc("訊號") = 2 : acc("庫存") = 1

@@ -231,9 +231,12 @@ Public Class CTTradingSetupTests
                                          ' 交易進行中不可刪除；停止後移除勾選的策略
                                          Dim seen As New List(Of String)
                                          f.Btn_Start2.Checked = True
+                                         Dim closedBefore = CTTradingUi.Messages.Count
                                          OnModal(Sub(m) ReadAndClose(m, seen))
                                          CellClick(list.DataGridView_StrategyList, 15, strategies(1))
                                          f.Btn_Start2.Checked = False
+                                         ' the harness may close the box before this test's own closer does
+                                         If seen.Count = 0 Then seen.AddRange(CTTradingUi.Messages.Skip(closedBefore))
                                          r.Add(String.Join(",", seen) & " " & st.Rows.Find(strategies(1))("篩選群組").ToString())
                                          list.移除策略.PerformClick()
                                          r.Add("[" & st.Rows.Find(strategies(0))("篩選群組").ToString() & "]")
@@ -326,17 +329,11 @@ Public Class CTTradingSetupTests
                                              CTTradingUi.Click(star)
                                              r.Add(star.Value.ToString())
                                          Next
-                                         ' 說明視窗：主視窗的訊息框（測試中平常不彈出，這裡讓它出現並關閉）
-                                         Dim flag = GetType(CTTrading).GetField("isDialogOpen", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-                                         Try
-                                             For Each help In {f.Guna2ImageButton27, f.Guna2ImageButton23, f.Guna2ImageButton14, f.Guna2ImageButton28, f.Guna2ImageButton29}
-                                                 flag.SetValue(f, False)
-                                                 OnModal(Sub(m) ReadAndClose(m, seen))
-                                                 CTTradingUi.Click(help)
-                                             Next
-                                         Finally
-                                             flag.SetValue(f, True)
-                                         End Try
+                                         ' 說明視窗：主視窗的訊息框出現後讀取並關閉
+                                         For Each help In {f.Guna2ImageButton27, f.Guna2ImageButton23, f.Guna2ImageButton14, f.Guna2ImageButton28, f.Guna2ImageButton29}
+                                             OnModal(Sub(m) ReadAndClose(m, seen))
+                                             CTTradingUi.Click(help)
+                                         Next
                                          Return r
                                      End Function)
         Assert.Equal({"ONTrueONTrueTrueTrue", "OFFFalseOFFFalseFalseFalse帳戶明細", "4", "1", "5"}, result)

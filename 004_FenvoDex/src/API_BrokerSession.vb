@@ -284,24 +284,24 @@ Public Class BrokerApiSession
 End Class
 
 ''' <summary>
-''' 只經由 BrokerApiSession 下單與回報的券商視窗（華南、永豐、康和、凱基、統一）共用的視窗；標題「券商名稱API」供下單路由尋找。
+''' 經由 BrokerApiSession 下單與回報的八個券商視窗共用的視窗；標題「券商名稱API」供下單路由尋找。
 ''' </summary>
 Public Class BrokerApiForm
     Inherits System.Windows.Forms.Form
 
     Protected ReadOnly Session As BrokerApiSession
 
-    Protected Sub New(brokerName As String)
+    Protected Sub New(brokerName As String, Optional client As BrokerSdks.BrokerClient = Nothing, Optional useClientReports As Boolean = True)
         Me.Text = brokerName & "API"
         Me.ClientSize = New Size(320, 120)
-        Session = New BrokerApiSession(Me, brokerName, New BrokerSdks.BrokerClient(brokerName))
+        Session = New BrokerApiSession(Me, brokerName, If(client, New BrokerSdks.BrokerClient(brokerName)), useClientReports)
     End Sub
 
-    Public Sub APILogin()
+    Public Overridable Sub APILogin()
         Session.APILogin()
     End Sub
 
-    Public Sub APILogout(sMsg As String)
+    Public Overridable Sub APILogout(sMsg As String)
         Session.APILogout(sMsg)
     End Sub
 

@@ -4,10 +4,9 @@
 ''' CapitalReplyRecoveryPolicy 重新連線，重連不成要求重新啟動 AP 時受 CapitalReplyRestartLimitStore（30 分鐘 2 次）限制。
 ''' </summary>
 Public Class API_Capital
-    Inherits System.Windows.Forms.Form
+    Inherits BrokerApiForm
 
-    Private ReadOnly Session As BrokerApiSession
-    Private WithEvents Sdk As New BrokerSdks.CapitalClient
+    Private WithEvents Sdk As BrokerSdks.CapitalClient
     Private ReadOnly OITracker As New CapitalOpenInterestRefreshTracker
     Private OIQueryStarted As Long
     Private WithEvents Timer_OpenInterest As New Timer With {.Interval = 500}
@@ -15,13 +14,12 @@ Public Class API_Capital
     Private WithEvents Timer_Recovery As New Timer
 
     Public Sub New()
-        Me.Text = "群益API"
-        Me.ClientSize = New Size(320, 120)
-        Session = New BrokerApiSession(Me, "群益", Sdk)
+        MyBase.New("群益", New BrokerSdks.CapitalClient)
+        Sdk = CType(Session.Client, BrokerSdks.CapitalClient)
         Session.RefreshPositions = AddressOf GetAccountOrder
     End Sub
 
-    Public Sub APILogin()
+    Public Overrides Sub APILogin()
         RecoveryPolicy.BeginLogin()
         If Session.APILogin() Then
             SetRecoveryDecision(RecoveryPolicy.RecordComplete())
@@ -30,22 +28,10 @@ Public Class API_Capital
         End If
     End Sub
 
-    Public Sub APILogout(sMsg As String)
+    Public Overrides Sub APILogout(sMsg As String)
         Timer_Recovery.Stop()
         SetRecoveryDecision(RecoveryPolicy.BeginSelfDisconnect())
         Session.APILogout(sMsg)
-    End Sub
-
-    Public Sub SetSendOrder(GroupDt As DataRow, DifOrderQty As Short, OPrice As Double, bColse As Boolean)
-        Session.SetSendOrder(GroupDt, DifOrderQty, OPrice, bColse)
-    End Sub
-
-    Public Sub SetSendOrder(ObjectDt As DataRow, DifOrderQty As Short)
-        Session.SetSendOrder(ObjectDt, DifOrderQty)
-    End Sub
-
-    Public Sub SetCancelOrder(sOrderNo As String, sSymb As String)
-        Session.SetCancelOrder(sOrderNo, sSymb)
     End Sub
 
 #Region "未平倉查詢"

@@ -3,39 +3,17 @@
 ''' 各一段（"|" 分隔的 key=value），由 YuantaOpenInterestRefreshTracker 收齊後才更新庫存。
 ''' </summary>
 Public Class API_Yuanta
-    Inherits System.Windows.Forms.Form
+    Inherits BrokerApiForm
 
-    Private ReadOnly Session As BrokerApiSession
-    Private WithEvents Sdk As New BrokerSdks.YuantaClient
+    Private WithEvents Sdk As BrokerSdks.YuantaClient
     Private ReadOnly OITracker As New YuantaOpenInterestRefreshTracker
     Private OIQueryStarted As Long
     Private WithEvents Timer_OpenInterest As New Timer With {.Interval = 500}
 
     Public Sub New()
-        Me.Text = "元大API"
-        Me.ClientSize = New Size(320, 120)
-        Session = New BrokerApiSession(Me, "元大", Sdk)
+        MyBase.New("元大", New BrokerSdks.YuantaClient)
+        Sdk = CType(Session.Client, BrokerSdks.YuantaClient)
         Session.RefreshPositions = AddressOf GetAccountOrder
-    End Sub
-
-    Public Sub APILogin()
-        Session.APILogin()
-    End Sub
-
-    Public Sub APILogout(sMsg As String)
-        Session.APILogout(sMsg)
-    End Sub
-
-    Public Sub SetSendOrder(GroupDt As DataRow, DifOrderQty As Short, OPrice As Double, bColse As Boolean)
-        Session.SetSendOrder(GroupDt, DifOrderQty, OPrice, bColse)
-    End Sub
-
-    Public Sub SetSendOrder(ObjectDt As DataRow, DifOrderQty As Short)
-        Session.SetSendOrder(ObjectDt, DifOrderQty)
-    End Sub
-
-    Public Sub SetCancelOrder(sOrderNo As String, sSymb As String)
-        Session.SetCancelOrder(sOrderNo, sSymb)
     End Sub
 
 #Region "未平倉查詢"

@@ -9,10 +9,9 @@ Imports FenvoDex.ZALREREXOrderAPItoFenvoDex
 ''' 庫存與權益由對帳單查詢的 AccountingReplyCallback 逐筆送回。
 ''' </summary>
 Public Class API_ZALREREX
-    Inherits System.Windows.Forms.Form
+    Inherits BrokerApiForm
 
-    Private ReadOnly Session As BrokerApiSession
-    Private WithEvents Sdk As New BrokerSdks.ZALREREXClient
+    Private WithEvents Sdk As BrokerSdks.ZALREREXClient
     Private WithEvents OrdMgr As New OrderManager("國票")
     Private ReadOnly OnCommodity As CommodityCallback = AddressOf SetCommodity
     Private ReadOnly OnAccountingReply As AccountingReplyCallback = AddressOf SetAccountingReply
@@ -21,20 +20,15 @@ Public Class API_ZALREREX
     Private OIQueryStarted As Long
 
     Public Sub New()
-        Me.Text = "國票API"
-        Me.ClientSize = New Size(320, 120)
-        Session = New BrokerApiSession(Me, "國票", Sdk, False)
+        MyBase.New("國票", New BrokerSdks.ZALREREXClient, False)
+        Sdk = CType(Session.Client, BrokerSdks.ZALREREXClient)
         Session.RefreshPositions = AddressOf GetAccountOrder
         Session.RefreshMoney = AddressOf GetAccountMoney
         Sdk.RegisterCallbacks(OnCommodity, OnAccountingReply)
     End Sub
 
-    Public Sub APILogin()
+    Public Overrides Sub APILogin()
         If Session.APILogin() Then Sdk.RequestCommodities()
-    End Sub
-
-    Public Sub APILogout(sMsg As String)
-        Session.APILogout(sMsg)
     End Sub
 
     ''' <summary>
@@ -49,18 +43,6 @@ Public Class API_ZALREREX
         Else
             Session.SetLoginStatus(False, "[登入] 委託連線未建立")
         End If
-    End Sub
-
-    Public Sub SetSendOrder(GroupDt As DataRow, DifOrderQty As Short, OPrice As Double, bColse As Boolean)
-        Session.SetSendOrder(GroupDt, DifOrderQty, OPrice, bColse)
-    End Sub
-
-    Public Sub SetSendOrder(ObjectDt As DataRow, DifOrderQty As Short)
-        Session.SetSendOrder(ObjectDt, DifOrderQty)
-    End Sub
-
-    Public Sub SetCancelOrder(sOrderNo As String, sSymb As String)
-        Session.SetCancelOrder(sOrderNo, sSymb)
     End Sub
 
 #Region "委託與成交回報"

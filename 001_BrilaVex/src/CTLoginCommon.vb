@@ -139,11 +139,11 @@ Partial Public Class CTLogin
     ''' <summary>
     ''' 異常回報|mail|UUID|券商|訊息: CTTrading.Log_Add's 異常 rows marked ToCT. It runs on the
     ''' logging thread, so it reads settings rather than controls; nothing goes out before the
-    ''' host has acknowledged the log-in.
+    ''' host has acknowledged the log-in, nor while the 診斷 switch (Setup_Diagnosis_Switch) is off.
     ''' </summary>
     Public Sub SetErrorReturn(Msg As String)
         Try
-            If Not HostLoginAcknowledged OrElse Not GetWebSocketStatus() Then Return
+            If Not My.Settings.Setup_Diagnosis_Switch OrElse Not HostLoginAcknowledged OrElse Not GetWebSocketStatus() Then Return
             websocket.Send(String.Join("|", New String() {
                 "異常回報",
                 My.Settings.Apply_Mail,

@@ -216,7 +216,7 @@ Partial Public Class CTTrading
     End Sub
 
     '''Application ThreadeException 攔截全域未處理的例外錯誤
-    Private Sub Application_ThreadeException(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
+    Friend Sub Application_ThreadeException(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
         ' The application exits only when writing the log itself throws. Otherwise execution
         ' continues after logging.
         Try
@@ -231,7 +231,7 @@ Partial Public Class CTTrading
     End Sub
 
     ''' CurrentDomain UnhandledException 攔截全域未處理的例外錯誤
-    Private Sub CurrentDomain_UnhandledException(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs)
+    Friend Sub CurrentDomain_UnhandledException(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs)
         Try
             ' If ExceptionObject is not an Exception, CType throws and the catch exits the
             ' application.

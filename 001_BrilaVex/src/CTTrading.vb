@@ -76,7 +76,7 @@ Partial Public Class CTTrading
     Private Const MobileBindingEntryLeft As Integer = 42
     Private Const MobileBindingEntryRight As Integer = 282
     Private Const MobileBindingEntryHorizontalPadding As Integer = 24
-    Private ReadOnly _mobileBindingRemovalTracker As FenvodexBindingRemovalTracker
+    Private ReadOnly _mobileBindingRemovalTracker As New FenvodexBindingRemovalTracker()
     Private _mobileBindingManagerButton As Guna2Button
     Private _mobileBindingManagerForm As FenvodexMobileBindingManagerForm
     Private _mobileBindingRefreshTask As Task

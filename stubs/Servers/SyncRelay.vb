@@ -130,7 +130,7 @@ Public Module SyncRelay
                 Case "binding.list.requested"
                     replies.Add(New JsonObject From {
                         {"type", "binding.list"}, {"requestId", S(msg, "requestId")}, {"deviceId", conn.DeviceId},
-                        {"canRemove", True}, {"bindings", d("bindings").DeepClone()}
+                        {"canRemove", True}, {"bindings", New JsonArray(d("bindings").AsArray().Where(Function(b) S(b, "status") = "active").Select(Function(b) b.DeepClone()).ToArray())}
                     })
 
                 Case "binding.remove.requested"

@@ -37,6 +37,9 @@ Namespace My
                 ' created.
                 Return False
             End Try
+            ' 主視窗的全域例外處理：未處理的例外寫入 ErrLog，程式繼續執行
+            AddHandler System.Windows.Forms.Application.ThreadException, AddressOf Forms.CTTrading.Application_ThreadeException
+            AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf Forms.CTTrading.CurrentDomain_UnhandledException
             Return MyBase.OnStartup(eventArgs)
         End Function
     End Class

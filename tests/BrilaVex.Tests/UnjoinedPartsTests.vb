@@ -121,8 +121,17 @@ Public Class UnjoinedPartsTests
                             End Try
                             Return True
                         End Function)
-        Assert.True(Wait(Function() count() = before + 1, 10), "錯誤紀錄沒有寫入")
-        Assert.True(CTTradingUi.Run(Function(f) Not f.IsDisposed AndAlso Application.OpenForms.Cast(Of Form)().Contains(f)))
+        Try
+            Assert.True(Wait(Function() count() = before + 1, 10), "錯誤紀錄沒有寫入")
+            Assert.True(CTTradingUi.Run(Function(f) Not f.IsDisposed AndAlso Application.OpenForms.Cast(Of Form)().Contains(f)))
+        Finally
+            ' 測試主機結束時中止 UI 執行緒，不再寫入錯誤紀錄
+            CTTradingUi.Run(Function(f)
+                                RemoveHandler Application.ThreadException, AddressOf f.Application_ThreadeException
+                                RemoveHandler AppDomain.CurrentDomain.UnhandledException, AddressOf f.CurrentDomain_UnhandledException
+                                Return True
+                            End Function)
+        End Try
     End Sub
 
     ' 3. 診斷開關關閉時不送異常回報，開啟時送出

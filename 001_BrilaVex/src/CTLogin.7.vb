@@ -251,6 +251,8 @@ Partial Public Class CTLogin
         CTTrading.Timer_CheckBrokerSymbCode.Start()
         CTTrading.Timer_Runing.Start()
         CTTrading.StartBridgeReceiving()
+        CTTrading.ScheduleNext830()
+        CTTrading.ScheduleNext0800()
         CTTrading.ToAPP_all()
     End Sub
 

@@ -541,4 +541,71 @@ Partial Public Class CTTrading
                 SetUpdateAccFun($"【{CheckAndReLogin()} 進行部位二次確認，使用{CircleBtn_Broker.Text} API取得當前部位】")
         End Select
     End Sub
+
+#Region "每日 08:00 / 08:30 排程"
+    Private Timer_Next0800 As System.Windows.Forms.Timer
+    Private Timer_Next830 As System.Windows.Forms.Timer
+
+    ''' <summary>
+    ''' 從 now 到下一個 hh:mm 的毫秒數；剛好在那一刻或已過則排到明天。
+    ''' </summary>
+    Friend Shared Function GetMillisecondsUntilNext(now As DateTime, hour As Integer, minute As Integer) As Integer
+        Dim target As DateTime = now.Date.AddHours(hour).AddMinutes(minute)
+        If target <= now Then target = target.AddDays(1)
+        Return CInt(Math.Max(1.0, Math.Ceiling((target - now).TotalMilliseconds)))
+    End Function
+
+    ''' <summary>
+    ''' 每天 08:00 關閉並重新開啟券商 API（CTLogin 的 Timer_CloseBrokerAPI → Timer_ReOpenBrokerAPI）。
+    ''' </summary>
+    Public Sub ScheduleNext0800()
+        If Timer_Next0800 Is Nothing Then
+            Timer_Next0800 = New System.Windows.Forms.Timer()
+            AddHandler Timer_Next0800.Tick, AddressOf Timer_Next0800_Tick
+        End If
+        Timer_Next0800.Stop()
+        Timer_Next0800.Interval = GetMillisecondsUntilNext(DateTime.Now, 8, 0)
+        Timer_Next0800.Start()
+    End Sub
+
+    Private Sub Timer_Next0800_Tick(sender As Object, e As EventArgs)
+        Timer_Next0800.Stop()
+        Try
+            If Me.Visible AndAlso Not CTLogin.CheckBox_SkipAPI.Checked Then
+                Log_Add("系統", $"08:00 重新登入券商 API（{CheckAndReLogin()}）", False, False)
+                CTLogin.Timer_CloseBrokerAPI.Start()
+            End If
+        Catch ex As Exception
+            Log_Add("異常", "08:00 重新登入券商 API 失敗，" & ex.Message, False, False)
+        Finally
+            ScheduleNext0800()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 每天 08:30（日盤開盤前）重新取得帳戶庫存。
+    ''' </summary>
+    Public Sub ScheduleNext830()
+        If Timer_Next830 Is Nothing Then
+            Timer_Next830 = New System.Windows.Forms.Timer()
+            AddHandler Timer_Next830.Tick, AddressOf Timer_Next830_Tick
+        End If
+        Timer_Next830.Stop()
+        Timer_Next830.Interval = GetMillisecondsUntilNext(DateTime.Now, 8, 30)
+        Timer_Next830.Start()
+    End Sub
+
+    Private Sub Timer_Next830_Tick(sender As Object, e As EventArgs)
+        Timer_Next830.Stop()
+        Try
+            If Me.Visible AndAlso Not CTLogin.CheckBox_SkipAPI.Checked Then
+                UpdateAcc("08:30 開盤前重新取得帳戶庫存")
+            End If
+        Catch ex As Exception
+            Log_Add("異常", "08:30 重新取得庫存失敗，" & ex.Message, False, False)
+        Finally
+            ScheduleNext830()
+        End Try
+    End Sub
+#End Region
 End Class

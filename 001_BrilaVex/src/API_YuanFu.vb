@@ -399,7 +399,7 @@ Public Class API_YuanFu
     End Sub
 
     Public Sub SetLoginStatus(bSuccess As Boolean, sMsg As String)
-        ' Profit polling (every 30 s) runs only while the connection is reported good.
+        ' Profit polling (every Broker_APISeconds s) runs only while the connection is reported good.
         Timer_ReturnProfit.Enabled = bSuccess
         If sMsg <> "False" Then
             CTTrading.Log_Add(If(bSuccess = True, "系統", "異常"), BrokerName + sMsg, False, False)
@@ -882,6 +882,8 @@ Public Class API_YuanFu
         End If
     End Sub
     Private Sub Timer_ReturnProfit_Tick(sender As Object, e As EventArgs) Handles Timer_ReturnProfit.Tick
+        ' 每次觸發時依設定秒數更新間隔，下一次觸發生效
+        If Timer_ReturnProfit.Interval <> My.Settings.Broker_APISeconds * 1000 Then Timer_ReturnProfit.Interval = My.Settings.Broker_APISeconds * 1000
         ' No profit query is enqueued while the market is considered closed by GetHoliday.
         If GetHoliday() Then
             Exit Sub

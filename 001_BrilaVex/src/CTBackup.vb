@@ -85,12 +85,12 @@ Public Class CTBackup
             ' A missing source file is skipped silently. A failing copy jumps to the Catch, so the
             ' files after it are not copied in this run.
             If My.Computer.FileSystem.FileExists(DBpath & "UserAccount") Then My.Computer.FileSystem.CopyFile(DBpath & "UserAccount", My.Settings.Backup_Auto_Path & "\UserAccount", True)
-            If My.Computer.FileSystem.FileExists(DBpath & "UserModule") Then My.Computer.FileSystem.CopyFile(DBpath & "UserModule", My.Settings.Backup_Auto_Path & "\UserModule", True)
-            If My.Computer.FileSystem.FileExists(DBpath & "UserMoneyManagement") Then My.Computer.FileSystem.CopyFile(DBpath & "UserMoneyManagement", My.Settings.Backup_Auto_Path & "\UserMoneyManagement", True)
+            If My.Computer.FileSystem.FileExists(DBpath & "GroupSignalNew") Then My.Computer.FileSystem.CopyFile(DBpath & "GroupSignalNew", My.Settings.Backup_Auto_Path & "\GroupSignalNew", True)
+            If My.Computer.FileSystem.FileExists(DBpath & "UserStrategy") Then My.Computer.FileSystem.CopyFile(DBpath & "UserStrategy", My.Settings.Backup_Auto_Path & "\UserStrategy", True)
             If My.Computer.FileSystem.FileExists(DBpath & "UserNotify") Then My.Computer.FileSystem.CopyFile(DBpath & "UserNotify", My.Settings.Backup_Auto_Path & "\UserNotify", True)
             If My.Computer.FileSystem.FileExists(DBpath & "UserOrderNO") Then My.Computer.FileSystem.CopyFile(DBpath & "UserOrderNO", My.Settings.Backup_Auto_Path & "\UserOrderNO", True)
-            If My.Computer.FileSystem.FileExists(DBpath & "UserSettlement") Then My.Computer.FileSystem.CopyFile(DBpath & "UserSettlement", My.Settings.Backup_Auto_Path & "\UserSettlement", True)
-            If My.Computer.FileSystem.FileExists(DBpath & "UserSignal") Then My.Computer.FileSystem.CopyFile(DBpath & "UserSignal", My.Settings.Backup_Auto_Path & "\UserSignal", True)
+            If My.Computer.FileSystem.FileExists(DBpath & "UserSettlementNew") Then My.Computer.FileSystem.CopyFile(DBpath & "UserSettlementNew", My.Settings.Backup_Auto_Path & "\UserSettlementNew", True)
+            If My.Computer.FileSystem.FileExists(DBpath & "UserConfig") Then My.Computer.FileSystem.CopyFile(DBpath & "UserConfig", My.Settings.Backup_Auto_Path & "\UserConfig", True)
 
             CTTrading.Log_Add("系統", "已完成自動備份程序", False, True)
         Catch ex As Exception
@@ -145,12 +145,12 @@ Public Class CTBackup
             ' "D:\Bak\0501\UserAccount". DBpath already ends in "\", while a folder from
             ' FolderBrowserDialog does not, hence the extra "\".
             If My.Computer.FileSystem.FileExists(DBpath & "UserAccount") Then My.Computer.FileSystem.CopyFile(DBpath & "UserAccount", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\UserAccount", True)
-            If My.Computer.FileSystem.FileExists(DBpath & "UserModule") Then My.Computer.FileSystem.CopyFile(DBpath & "UserModule", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\UserModule", True)
-            If My.Computer.FileSystem.FileExists(DBpath & "UserMoneyManagement") Then My.Computer.FileSystem.CopyFile(DBpath & "UserMoneyManagement", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\UserMoneyManagement", True)
+            If My.Computer.FileSystem.FileExists(DBpath & "GroupSignalNew") Then My.Computer.FileSystem.CopyFile(DBpath & "GroupSignalNew", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\GroupSignalNew", True)
+            If My.Computer.FileSystem.FileExists(DBpath & "UserStrategy") Then My.Computer.FileSystem.CopyFile(DBpath & "UserStrategy", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\UserStrategy", True)
             If My.Computer.FileSystem.FileExists(DBpath & "UserNotify") Then My.Computer.FileSystem.CopyFile(DBpath & "UserNotify", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\UserNotify", True)
             If My.Computer.FileSystem.FileExists(DBpath & "UserOrderNO") Then My.Computer.FileSystem.CopyFile(DBpath & "UserOrderNO", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\UserOrderNO", True)
-            If My.Computer.FileSystem.FileExists(DBpath & "UserSettlement") Then My.Computer.FileSystem.CopyFile(DBpath & "UserSettlement", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\UserSettlement", True)
-            If My.Computer.FileSystem.FileExists(DBpath & "UserSignal") Then My.Computer.FileSystem.CopyFile(DBpath & "UserSignal", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\UserSignal", True)
+            If My.Computer.FileSystem.FileExists(DBpath & "UserSettlementNew") Then My.Computer.FileSystem.CopyFile(DBpath & "UserSettlementNew", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\UserSettlementNew", True)
+            If My.Computer.FileSystem.FileExists(DBpath & "UserConfig") Then My.Computer.FileSystem.CopyFile(DBpath & "UserConfig", TB_OnceBackPath.Text & "\" & TB_OnceBackName.Text & "\UserConfig", True)
 
             SetOnceBackMsg(True, "單次資料備份成功")
             CTTrading.Log_Add("系統", "單次資料備份成功", True, True)
@@ -217,12 +217,12 @@ Public Class CTBackup
                 ' Each file present in the backup folder overwrites the one in DB. A file absent
                 ' from the backup leaves the current DB file as it is.
                 If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\UserAccount") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\UserAccount", DBpath & "UserAccount", True)
-                If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\UserModule") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\UserModule", DBpath & "UserModule", True)
-                If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\UserMoneyManagement") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\UserMoneyManagement", DBpath & "UserMoneyManagement", True)
+                If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\GroupSignalNew") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\GroupSignalNew", DBpath & "GroupSignalNew", True)
+                If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\UserStrategy") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\UserStrategy", DBpath & "UserStrategy", True)
                 If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\UserNotify") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\UserNotify", DBpath & "UserNotify", True)
                 If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\UserOrderNO") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\UserOrderNO", DBpath & "UserOrderNO", True)
-                If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\UserSettlement") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\UserSettlement", DBpath & "UserSettlement", True)
-                If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\UserSignal") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\UserSignal", DBpath & "UserSignal", True)
+                If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\UserSettlementNew") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\UserSettlementNew", DBpath & "UserSettlementNew", True)
+                If My.Computer.FileSystem.FileExists(TB_ReBackPath.Text & "\UserConfig") Then My.Computer.FileSystem.CopyFile(TB_ReBackPath.Text & "\UserConfig", DBpath & "UserConfig", True)
 
                 ' This is reached only after every copy succeeded. A failed copy goes to the
                 ' Catch, which skips the reload, the close and the action-center entry.

@@ -118,6 +118,7 @@ Public Class CTFollowTrading
         ' Select() with no filter returns only current rows, so rows marked deleted no longer
         ' count.
         CTTrading.Btn_eToro.Visible = dt_FollowList.Select().Count > 0
+        If dt_FollowList.Select().Count > 0 Then Timer_CheckFollow.Start()     '跟單清單使用中，輸出帳戶庫存
     End Sub
 #Region "按下新增按鈕"
     Private Sub Btn_Add_Click(sender As Object, e As EventArgs) Handles Btn_DownUp.Click

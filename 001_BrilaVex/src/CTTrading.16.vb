@@ -288,6 +288,7 @@ Partial Public Class CTTrading
         ' rows.
         Timer_OrderNotSyncToNotice.Stop()
         SetOrderNotSyncToNotice()
+        DoubleCheck_AccOrderQty()       '部位確認後更新跟單輸出檔
     End Sub
 
     Private Sub Timer_OrderNotSyncToNotice2_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer_OrderNotSyncToNotice2.Tick

@@ -360,7 +360,7 @@ Partial Public Class CTTrading
         End Try
     End Sub
 
-    Private Sub Btn_CopyWebHookRRL_Click(sender As Object, e As EventArgs) Handles Btn_CopyWebHookRRL.Click
+    Friend Sub Btn_CopyWebHookRRL_Click(sender As Object, e As EventArgs) Handles Btn_CopyWebHookRRL.Click
         Try
             ' Any server setting other than "sv1" selects the second relay.
             Dim webhook = If(My.Settings.tradingview_server = "sv1", "https://relay1.example/webhook", "https://relay2.example/webhook?mode=ultra_fast")

@@ -6,7 +6,7 @@ Partial Public Class CTTrading
 #Region "策略檔輸出"
     ''' <summary>
     ''' 九欄位策略資料（商品,策略,進場日期,進場均價,當前部位,目前損益,AccInv,最大口數,績效值）寫入訊號資料夾的 策略.txt，
-    ''' 策略讀取器讀的是最後一行。
+    ''' 檔案只存一筆（覆寫）：讀取器關閉時整個檔案讀作一筆九欄位資料。
     ''' </summary>
     Public Sub ChengeOutTxT(ByVal OutTxt As String)
         Try
@@ -14,7 +14,7 @@ Partial Public Class CTTrading
             If Fields.Length < 9 OrElse Fields(1) = "" Then Exit Sub
             Dim file = IO.Path.Combine(My.Settings.AddStrategy_Path, Fields(1) & ".txt")
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(file))
-            IO.File.AppendAllText(file, OutTxt & vbCrLf, System.Text.Encoding.UTF8)
+            IO.File.WriteAllText(file, OutTxt & vbCrLf, System.Text.Encoding.UTF8)
         Catch ex As Exception
             Log_Add("異常", $"策略檔寫入失敗:{ex.Message}", False, False)
         End Try
@@ -24,7 +24,7 @@ Partial Public Class CTTrading
     Public Sub SetIniSetup(ByVal Status As Boolean)
         Tb_StName.Text = ""
         Tb_StSymb.Text = ""
-        UpDown_OrderQty.Value = UpDown_OrderQty.Minimum
+        UpDown_OrderQty.Value = 1
         UpDown_OrderMax.Value = UpDown_OrderMax.Minimum
         Btn_CreateTVsignal.Enabled = True
     End Sub

@@ -10,6 +10,9 @@ Public Class CTTradingViewErrorSignal
         ' 初始化原始資料
         dt_ErrorList = CTTrading.GetErrorStrategyDate()
         BindingSource_ErrorList.DataSource = dt_ErrorList
+        ' Mono 的 DataGridView 在來源換表後不重新對應欄位：重新繫結，欄位才顯示值
+        DataGridView_StrategyList.DataSource = Nothing
+        DataGridView_StrategyList.DataSource = BindingSource_ErrorList
     End Sub
     Private Sub CTTradingViewErrorSignal_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ShownStatus = True

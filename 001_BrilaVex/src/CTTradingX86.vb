@@ -90,8 +90,8 @@ Partial Public Class CTTrading
             .Columns.Add(New DataColumn("損益", GetType(Decimal), "(當日損益/起始餘額)*100"))
             ' Zero-profit days get -1, the same as losing days.
             .Columns.Add(New DataColumn("勝負", GetType(Int16), "IIF(當日損益>0,1,-1)"))
-            ' Example: flags +1, +1, -1 give (3 - 1) / 3 ≈ 0.667.
-            .Columns.Add(New DataColumn("勝率", GetType(Decimal), "(Count(勝負)-Sum(勝負))/Count(勝負)"))
+            ' Wins are (Count + Sum) / 2. Example: flags +1, +1, -1 give (3 + 1) / (2 * 3) ≈ 0.667.
+            .Columns.Add(New DataColumn("勝率", GetType(Decimal), "(Count(勝負)+Sum(勝負))/(2*Count(勝負))"))
             ' Expression Substring is 1-based. Position 12 of "yyyy/MM/dd HH:mm:ss" is the first
             ' hour digit, so this starts at the time part.
             .Columns.Add(New DataColumn("時間轉換", GetType(String), "Substring(紀錄日期,12,10)"))

@@ -3,7 +3,9 @@
 ' relay1/relay2.example, web sockets ws://relay-a.example and ws://relay-b.example).
 ' The bridge membership is an entitlement check: its stand-in refuses every request.
 ' The TradingView relay passes each alert posted to a webhook on to the clients connected on the
-' same side (a: hooks-a, relay1, relay-a; b: hooks-b, relay2, relay-b).
+' same side (a: hooks-a, relay1, relay-a; b: hooks-b, relay2, relay-b). An alert in the client's
+' own template (Qty, Price, CtMsg "mail|strategy|product|time|…") is translated to the fields the
+' client reads (entry_qty, entry_price, mail, strategy_name, symb_name, msg_str).
 Imports System.Collections.Concurrent
 Imports System.Net.WebSockets
 
@@ -135,6 +137,7 @@ Public Module Relays
         End If
 
         For Each alert In alerts
+            ToClientFields(alert)
             Dim key = side & "|" & If(alert("strategy_name")?.ToString(), "") & "|" & If(alert("symb_name")?.ToString(), "")
             Dim order As Long
             SyncLock OrderGate
@@ -155,6 +158,25 @@ Public Module Relays
         Next
         Await Http.WriteJson(ctx, 200, New JsonObject From {{"ok", True}, {"alerts", alerts.Count}, {"delivered", delivered}})
     End Function
+
+    ''' <summary>
+    ''' The client's alert template carries Qty, Price and CtMsg; CtMsg's "|" fields give the mail,
+    ''' the strategy and the product, and the whole CtMsg is the client's msg_str. Fields already
+    ''' present are kept.
+    ''' </summary>
+    Private Sub ToClientFields(alert As JsonObject)
+        Dim ctMsg = alert("CtMsg")?.ToString()
+        If ctMsg Is Nothing Then Return
+        Dim parts = ctMsg.Split("|"c)
+        Dim mapped As New Dictionary(Of String, String) From {
+            {"entry_qty", alert("Qty")?.ToString()}, {"entry_price", alert("Price")?.ToString()},
+            {"mail", parts(0).Trim()}, {"strategy_name", If(parts.Length > 1, parts(1).Trim(), "")},
+            {"symb_name", If(parts.Length > 2, parts(2).Trim(), "")}, {"msg_str", ctMsg}
+        }
+        For Each pair In mapped
+            If alert(pair.Key) Is Nothing AndAlso pair.Value IsNot Nothing Then alert(pair.Key) = pair.Value
+        Next
+    End Sub
 
     Public ReadOnly Property TradingViewClients As JsonArray
         Get

@@ -40,6 +40,12 @@ Public Class TradingViewSetupTests
         For i = 1 To 10 : Application.DoEvents() : Next
     End Sub
 
+    ' 淨值報表回到登入時的測試資料（TV同步確定時程式會重置報表），再走程式讀淨值檔的流程
+    Private Shared Sub RestoreReport(f As CTTrading)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", "UserAccReport"), Path.Combine(Application.StartupPath, "DB", "UserAccReport"), True)
+        f.CreateAccReportTable()
+    End Sub
+
     Private Shared Sub CellClick(grid As DataGridView, column As Integer, key As String)
         Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(4).Value) = key)
         GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, {New DataGridViewCellEventArgs(column, row.Index)})
@@ -115,6 +121,7 @@ Public Class TradingViewSetupTests
                                          For i = 1 To 20 : Application.DoEvents() : Thread.Sleep(10) : Next
                                          Dim info = f.GetStrategyInfo2(name & "(TXF)", folder)
                                          r.Add(If(info = "", "", info.Split(","c)(4)))
+                                         RestoreReport(f)
                                          Return r
                                      End Function)
         Assert.Equal({"1", "3"}, result)
@@ -124,7 +131,6 @@ Public Class TradingViewSetupTests
     <Fact>
     Public Sub ProfitReport_WinRate_ThreeWinsOfFive()
         Dim report = CTTradingUi.Run(Function(f) Path.Combine(Application.StartupPath, "DB", "UserAccReport"))
-        Dim saved = File.ReadAllText(report)
         Dim days = {100, -50, 80, 30, -20}
         Dim xml As New Text.StringBuilder("<?xml version=""1.0"" standalone=""yes""?><DocumentElement>")
         For i = 0 To days.Length - 1
@@ -140,9 +146,8 @@ Public Class TradingViewSetupTests
                                        End Function)
             Assert.Equal(0.6D, CDec(rate))
         Finally
-            File.WriteAllText(report, saved)
             CTTradingUi.Run(Function(f)
-                                f.CreateAccReportTable()
+                                RestoreReport(f)
                                 Return True
                             End Function)
         End Try

@@ -262,7 +262,8 @@ Partial Public Class CTLogin
                                                           If(required, "error", "warning"), displayDurationSeconds,
                                                           required, manualVersionCheckComplete,
                                                           selfRestartUpdateComplete, version)
-        If userChoice = DialogResult.Yes Then
+        ' 立即更新 回傳 Retry，倒數結束回傳 OK；關閉或稍後再說（Cancel）視為拒絕。
+        If userChoice = DialogResult.Retry OrElse userChoice = DialogResult.OK Then
             Dim startFailureMessage As String = String.Empty
             If CTTrading.TryStartOfficialUpdater(version, RequiredMinimumVersion, required, incompleteUpdateAttempt, startFailureMessage) Then
                 ' The updater owns replacement and restart from here.  Do not let the old

@@ -185,7 +185,8 @@ Partial Public Class CTLogin
             Dim userChoice As DialogResult = SetMessageDialog(If(hasNewVersion, "發現新版本 ", "版本資訊 ") & latestVersion,
                                                               CTTrading.TB_Version_Msg.Text, "info", 0, False, False,
                                                               hasNewVersion, latestVersion)
-            If userChoice = DialogResult.Retry AndAlso hasNewVersion Then
+            ' 立即更新：001 的對話框回傳 Retry，004 的回傳 OK（此版本說明沒有倒數）
+            If (userChoice = DialogResult.Retry OrElse userChoice = DialogResult.OK) AndAlso hasNewVersion Then
                 Dim startFailureMessage As String = String.Empty
                 If Not CTTrading.TryStartOfficialUpdater(latestVersion, String.Empty, False, False, startFailureMessage) Then
                     SetMessageDialog("更新程式無法啟動", If(String.IsNullOrWhiteSpace(startFailureMessage), "請確認正式更新程式存在後再重試。", startFailureMessage), "error")

@@ -31,7 +31,7 @@ Partial Public Class CTLogin
         End If
 
         Dim promptResult As DialogResult = SetMessageDialog(message, updateNotes, If(required, "error", "warning"), importanceLevel, required, canAutomaticallyAttempt, updaterStillRunning, version)
-        If promptResult = DialogResult.Yes Then
+        If promptResult = DialogResult.OK Then
             Dim updaterStartError As String = String.Empty
             If CTTrading.TryStartOfficialUpdater(version, RequiredMinimumVersion, required, previousAttemptIncomplete, updaterStartError) Then
                 Return False

@@ -27,7 +27,8 @@ Public Module UpdateService
     End Function
 
     ''' <summary>
-    ''' The newest release above current; UP_TO_DATE when the newest is not above it,
+    ''' The newest release above current; UP_TO_DATE when the newest is not above it
+    ''' (its files still listed, for a reinstall),
     ''' NO_ACTIVE_RELEASE when the product/channel has no release folder.
     ''' </summary>
     Public Function Check(host As String, product As String, channel As String, current As String) As JsonObject
@@ -68,14 +69,6 @@ Public Module UpdateService
         answer("version") = Path.GetFileName(newestDir)
         Dim notesPath = Path.Combine(channelDir, Path.GetFileName(newestDir) & ".notes.txt")
         If File.Exists(notesPath) Then answer("release_notes") = File.ReadAllText(notesPath)
-        If newest <= currentVersion Then
-            answer("update") = False
-            answer("reason") = "UP_TO_DATE"
-            Return answer
-        End If
-
-        answer("update") = True
-        answer("reason") = "UPDATE_AVAILABLE"
         Dim files As New JsonArray()
         For Each f In Directory.GetFiles(newestDir, "*", SearchOption.AllDirectories).OrderBy(Function(x) x, StringComparer.Ordinal)
             Dim relative = Path.GetRelativePath(newestDir, f).Replace(Path.DirectorySeparatorChar, "/"c)
@@ -91,6 +84,14 @@ Public Module UpdateService
             })
         Next
         answer("files") = files
+        If newest <= currentVersion Then
+            answer("update") = False
+            answer("reason") = "UP_TO_DATE"
+            Return answer
+        End If
+
+        answer("update") = True
+        answer("reason") = "UPDATE_AVAILABLE"
         Return answer
     End Function
 

@@ -1,7 +1,8 @@
 ' Stand-in for the verification host (wss://host.verify-service.example/legacy/ws and
 ' wss://verify-host.example/legacy/ws) and for the report-log upload host it hands tickets for
 ' (logs.futuresdesk.example, host.example); not the real service. It is a sign-in and licence
-' service: it answers the update-policy query from data/stub.ini, REFUSES every log-in and
+' service: it answers the update-policy query from data/stub.ini to a client older than its
+' latestVersion (and nothing to any other), REFUSES every log-in and
 ' re-verification with 帳號驗證失敗! and never sends a success frame; registration is refused;
 ' e-mail codes are real (kept as mail, checked on confirm); problem reports get a ticket on the
 ' log stand-in, which keeps the uploaded text.
@@ -104,6 +105,10 @@ Public Module VerifyHost
             Case "當前版本_下單機LitePro"
                 keptFrame("version") = If(fields.Length > 1, fields(1), "")
                 Kept.Add("verify", keptFrame)
+                ' The host compares versions: a policy goes only to a client older than latestVersion.
+                Dim reported = UpdateService.ParseVersion(keptFrame("version").ToString())
+                Dim latest = UpdateService.ParseVersion(StubConfig.Get_("verify", "latestVersion", "4.1.45"))
+                If reported Is Nothing OrElse latest Is Nothing OrElse reported >= latest Then Return Nothing
                 Return "CTPro更新政策|" & BuildPolicy().ToJsonString(Http.JsonWriteOptions)
 
             Case "下單機登入LitePro", "下單機重新驗證LitePro"

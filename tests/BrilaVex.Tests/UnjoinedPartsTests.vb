@@ -129,6 +129,13 @@ Public Class UnjoinedPartsTests
             CTTradingUi.Run(Function(f)
                                 RemoveHandler Application.ThreadException, AddressOf f.Application_ThreadeException
                                 RemoveHandler AppDomain.CurrentDomain.UnhandledException, AddressOf f.CurrentDomain_UnhandledException
+                                ' OnStartup 取得的單一執行個體鎖放掉，StartupGuardTests 的第二次取鎖才不會被本程序已持有的鎖放行
+                                For Each name In {"HeldMutex", "HeldLockFile"}
+                                    Dim field = GetType(FenvodexSingleInstanceGuard).GetField(name, Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)
+                                    TryCast(field.GetValue(Nothing), Threading.Mutex)?.ReleaseMutex()
+                                    TryCast(field.GetValue(Nothing), IDisposable)?.Dispose()
+                                    field.SetValue(Nothing, Nothing)
+                                Next
                                 Return True
                             End Function)
         End Try

@@ -668,8 +668,8 @@ Public Class API_YuanFu
     Public Property TxConn As Boolean
     Public Property GWQryConn As Boolean
     ''' <summary>
-    ''' Order reports are re-raised on the UI thread because they update trading grids. Status "2"
-    ''' and "11" (success or failure of a new order) go through SetUpdateOrderNO. Status "6", "71"
+    ''' Order reports are re-raised on the UI thread because they update trading grids. Status "2",
+    ''' "3" and "11" (success, resting or failure of a new order) go through SetUpdateOrderNO. Status "6", "71"
     ''' and "72" (cancel, partial fill, fill) go through SetUpdateOrderbyNO. Any other status is
     ''' logged and otherwise ignored.
     ''' </summary>
@@ -714,7 +714,7 @@ Public Class API_YuanFu
             CTTrading.Log_Add("API", $"{BrokerName}期貨交易即時結果回報!({reMessage})", False, False)
             '【Case】1. 送單成功，2. 改單成功，3. (刪單成功)  'API須留定委託Map，判斷為改單則會要更新Map內容用，有需要連線模組才要。
             Select Case OrderStatus
-                Case "2", "11"
+                Case "2", "3", "11"
                     CTTrading.SetUpdateOrderNO(reStatus, SymbID, rePriType, reBSType, OrderID, rePrice, reBS, 0, CumQty, reMessage.ToString)
                 Case "6", "71", "72"
                     CTTrading.SetUpdateOrderbyNO(reStatus, SymbID, OrderID, DealPrice, reBS, reMessage.ToString)
@@ -755,6 +755,8 @@ Public Class API_YuanFu
         Select Case value
             Case "2"
                 Return "成功"
+            Case "3"
+                Return "預掛"
             Case "6"
                 Return "刪單"
             Case "71"

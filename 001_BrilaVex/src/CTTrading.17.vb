@@ -221,9 +221,8 @@ Partial Public Class CTTrading
 
 
     Private Sub Timer_Create_Check_Tick(sender As Object, e As EventArgs) Handles Timer_Create_Check.Tick
-        ' The timer stops on every tick, so each start gives one pass. While Settlementing, the
-        ' pass is skipped, not deferred.
-        Timer_Create_Check.Stop()
+        ' The timer keeps ticking while 建置 rows remain (SetDelCreateNO stops it when none is
+        ' left), so a row that gets no report is dropped once it is old enough.
         If Settlementing Then Exit Sub
         SetDelCreateNO()
     End Sub

@@ -67,10 +67,8 @@ Partial Public Class CTTrading
 
         If isTWExchange Then
             ' Lambda 回傳 Action(Of DataRow, Int16, Boolean)，並轉成 Action(Of DataRow, Int16, String)
-            Return Sub(x, y, z) GetBrokerAPIHandler_SendOrder_CloseOrder(apiHandler, x, y, CBool(z))
+            Return Sub(x, y, z) GetBrokerAPIHandler_SendOrder_CloseOrder(apiHandler, x, y, If(CircleBtn_Broker.Text = "元大", CBool(z), z))
         Else
-            ' On the TF path the string goes through CBool. Anything other than a Boolean text
-            ' throws here, and the caller catches it and logs 刪單失敗.
             Return Sub(x, y, z) GetBrokerAPIHandler_SendOrder_CloseOrder(apiHandler, x, y, z)
         End If
     End Function

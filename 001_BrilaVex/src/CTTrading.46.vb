@@ -72,11 +72,13 @@ Partial Public Class CTTrading
 
 #Region "下單路由"
     ''' <summary>
-    ''' 訊號下單：經 GetBrokerAPIHandler 交給券商視窗（BrilaVex 為 API_YuanFu）。
+    ''' 訊號下單：先寫【訊號】日誌，建置委託單（ROD 檢查依群組設定），再經 GetBrokerAPIHandler 交給券商視窗（BrilaVex 為 API_YuanFu）。
     ''' </summary>
     Public Sub SetSendBorkerOrder(GroupDt As DataRow, DifOrderQty As Int16, OPrice As Double, CloseStatus As Boolean)
+        SetSendNewOrderMsg(0, "")
         Dim BrokerAPI As Object = GetBrokerOrderAPI()
         If BrokerAPI Is Nothing Then Exit Sub
+        SetAddOrderNO(GroupDt, False, False, False)
         BrokerAPI.SetSendOrder(GroupDt, DifOrderQty, OPrice, CloseStatus)
     End Sub
 
@@ -86,11 +88,12 @@ Partial Public Class CTTrading
     Public Sub SetSendBorkerOrder(StatusName As String, AccDr As DataRow)
         Dim DifQty As Int16 = If(StatusName = "清倉", -CInt(AccDr("庫存")), CInt(AccDr("訊號")) - CInt(AccDr("庫存")))
         If DifQty = 0 Then
-            Log_Add("系統", "【交易商品 : " & AccDr("代碼") & "】【" & StatusName & "】訊號與庫存一致，不送委託單", False, False)
+            Log_Add("系統", "【交易商品 : " & AccDr("代碼") & "】【" & StatusName & "】" & If(StatusName = "清倉", "庫存為 0", "訊號與庫存一致") & "，不送委託單", False, False)
             Exit Sub
         End If
         Dim BrokerAPI As Object = GetBrokerOrderAPI()
         If BrokerAPI Is Nothing Then Exit Sub
+        SetAddOrderNO_byCloseSync(AccDr, "CT", StatusName = "清倉", False, StatusName = "補單")
         BrokerAPI.SetSendOrder(AccDr, DifQty)
     End Sub
 
@@ -100,6 +103,7 @@ Partial Public Class CTTrading
     Sub SetSendBorkerOrder_Change(NewOrder As Boolean, GroupDr As DataRow, DifQty As Int16)
         Dim BrokerAPI As Object = GetBrokerOrderAPI()
         If BrokerAPI Is Nothing OrElse DifQty = 0 Then Exit Sub
+        SetAddOrderNO_bySetlemet(GroupDr("代碼").ToString(), GroupDr, "CT", False, True, False)
         BrokerAPI.SetSendOrder(GroupDr, DifQty)
     End Sub
 
@@ -112,6 +116,7 @@ Partial Public Class CTTrading
         Dim dt As New DataTable("ChangeOrder")
         dt.Columns.Add("代碼", Type.GetType("System.String"))
         Dim dr As DataRow = dt.Rows.Add(If(NewOrder, SettlementDr("新倉代碼"), SettlementDr("舊倉代碼")))
+        SetAddOrderNO_bySetlemetNew(NewOrder, SettlementDr, "CT", False, True, False)
         BrokerAPI.SetSendOrder(dr, DifQty)
     End Sub
 
@@ -124,6 +129,7 @@ Partial Public Class CTTrading
         If OrderNoDr("買賣別").ToString().StartsWith("S") OrElse OrderNoDr("買賣別").ToString() = "賣" Then DifQty = -DifQty
         Dim BrokerAPI As Object = GetBrokerOrderAPI()
         If BrokerAPI Is Nothing Then Exit Sub
+        SetAddOrderNO_byCloseSync(OrderNoDr, "CT", False, False, False)
         BrokerAPI.SetSendOrder(OrderNoDr, DifQty)
     End Sub
 

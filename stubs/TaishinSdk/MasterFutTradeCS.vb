@@ -1,6 +1,8 @@
 ' Stand-in for the 台新 futures SDK, namespace MasterFutTradeCS (the trading API object and its data): a stand-in,
-' not the broker's library. A small simulated broker in memory: log-in with the given ID/password, orders kept
-' and filled (limit at their price, market at the last price it keeps per symbol), positions and money from fills.
+' not the broker's library. A small simulated broker in memory: log-in with the given ID/password (two accounts
+' per ID), orders kept and filled (limit at their price, market at the last price it keeps per symbol, starting from
+' the product's reference price in ReferencePrices.txt beside this assembly), positions and money from fills.
+' A limit order that is not marketable against the last price rests until a trade reaches its price or it is cancelled.
 ' Events are posted to the SynchronizationContext of the thread that called Connect (the UI thread), in order.
 Imports System.Globalization
 Imports System.Threading
@@ -14,7 +16,7 @@ Namespace MasterFutTradeCS
         skWebSocket
     End Enum
 
-    ' 期貨即時回報: OrderStatus "2" 新單成功, "11" 新單失敗, "6" 刪單, "71" 部分成交, "72" 成交
+    ' 期貨即時回報: OrderStatus "2" 新單成功, "3" 新單成功預掛(未成交), "11" 新單失敗, "6" 刪單, "71" 部分成交, "72" 成交
     Public Class TReportData
         Public Property AccNo7 As String = ""
         Public Property OrderID As String = ""
@@ -29,7 +31,7 @@ Namespace MasterFutTradeCS
         Public Property PriType As OrderTypeEnum
         Public Property TimeInForce As TimeInForceEnum
         Public Property OrderPrice As Double
-        Public Property OrderQty As Integer        ' 新單回報: 委託口數; 成交回報: 本次成交口數
+        Public Property OrderQty As Integer        ' 新單回報: 委託口數; 成交、刪單回報: 累計成交口數
         Public Property OriginalQty As Integer
         Public Property CumQty As Integer
         Public Property DelQty As Integer
@@ -69,28 +71,30 @@ Namespace MasterFutTradeCS
 
         Private fContext As SynchronizationContext
         Private fQueue As Task = Task.FromResult(0)
-        Private fUser As SimBroker.User
+        Private fUsers As List(Of SimBroker.User)
         Private ReadOnly fLock As New Object
 
         Public Sub Connect(aID As String, aPassword As String, aServerKind As TServerKind, aDemoMode As Boolean)
             fContext = SynchronizationContext.Current
-            Dim user As SimBroker.User = Nothing
-            Dim err As String = SimBroker.LogIn(aID, aPassword, user)
+            Dim users As List(Of SimBroker.User) = Nothing
+            Dim err As String = SimBroker.LogIn(aID, aPassword, users)
             If err <> "" Then
                 SyncLock fLock
-                    fUser = Nothing
+                    fUsers = Nothing
                 End SyncLock
                 Raise(Sub() RaiseEvent OnSystemEvent("[Login] Auth Failed: error Msg=" & err))
                 Raise(Sub() RaiseEvent OnTxConnEvent(Me, False))
                 Exit Sub
             End If
             SyncLock fLock
-                fUser = user
+                fUsers = users
             End SyncLock
             Dim lss As New TAccLSS
-            lss.Add(user.Acc)
+            For Each u In users
+                lss.Add(u.Acc)
+            Next
             Raise(Sub() RaiseEvent OnAnnouncementEvent($"{If(aDemoMode, "模擬", "正式")}環境({aServerKind}) {Date.Now:yyyy/MM/dd}：委託於本機模擬撮合"))
-            Raise(Sub() RaiseEvent OnSystemEvent($"[Login] {user.ID} 登入成功"))
+            Raise(Sub() RaiseEvent OnSystemEvent($"[Login] {users(0).ID} 登入成功"))
             Raise(Sub() RaiseEvent OnTxConnEvent(Me, True))
             Raise(Sub() RaiseEvent OnAccListEvent(Me, lss))
             Raise(Sub() RaiseEvent OnGWQryConnEvent(Me, True))
@@ -99,7 +103,7 @@ Namespace MasterFutTradeCS
         ' 主動斷線: 不再受理委託與查詢 (不發事件，由呼叫端自行處理狀態)
         Public Sub Disconnect()
             SyncLock fLock
-                fUser = Nothing
+                fUsers = Nothing
             End SyncLock
         End Sub
 
@@ -120,23 +124,29 @@ Namespace MasterFutTradeCS
                 aErrMsg = "限價單價格錯誤"
                 Return False
             End If
-            Dim reports As List(Of TReportData) = SimBroker.Execute(user, aOrder, product, month, aOrderNo)
-            For Each rep In reports
-                Dim r As TReportData = rep
-                If r.OrderStatus = "72" Then
-                    Task.Delay(200).ContinueWith(Sub(t) Raise(Sub() RaiseEvent OnResultReportEvent(r)))
-                Else
-                    Raise(Sub() RaiseEvent OnResultReportEvent(r))
-                End If
+            For Each rep In SimBroker.Execute(user, aOrder, product, month, aOrderNo, Me)
+                rep.Key.Deliver(rep.Value)
             Next
             Return True
         End Function
 
-        ' 委託皆於送出時全部成交，沒有可刪的委託
+        ' 回報送到委託所屬的 API 物件 (預掛單可能由其他委託的成交觸發)
+        Friend Sub Deliver(r As TReportData)
+            If r.OrderStatus = "71" OrElse r.OrderStatus = "72" Then
+                Task.Delay(200).ContinueWith(Sub(t) Raise(Sub() RaiseEvent OnResultReportEvent(r)))
+            Else
+                Raise(Sub() RaiseEvent OnResultReportEvent(r))
+            End If
+        End Sub
+
+        ' 只有預掛中的委託可刪 (刪去未成交口數)
         Public Function SendDelOrder(aCancel As CancelOrderMessage, aAcc As TAccData, aUserDefine As String, ByRef aRetMsg As String) As Boolean
-            If CheckAcc(aAcc, aRetMsg) Is Nothing Then Return False
-            aRetMsg = SimBroker.WhyNotWorking(aCancel.OrderID)
-            Return False
+            Dim user = CheckAcc(aAcc, aRetMsg)
+            If user Is Nothing Then Return False
+            Dim rep As TReportData = SimBroker.Cancel(user, aCancel.OrderID, aRetMsg)
+            If rep Is Nothing Then Return False
+            Deliver(rep)
+            Return True
         End Function
 
         Public Function SendChgOrder(aReplace As ReplaceOrderMessage, aAcc As TAccData, aUserDefine As String, ByRef aErrMsg As String) As Boolean
@@ -146,12 +156,13 @@ Namespace MasterFutTradeCS
         End Function
 
         Public Function SendGWQry(aQryKind As TQryKind, aAccNo7 As String, ByRef aErrMsg As String) As Boolean
-            Dim user = GetUser()
-            If user Is Nothing Then
+            Dim users = GetUsers()
+            If users Is Nothing Then
                 aErrMsg = "GW查詢未連線"
                 Return False
             End If
-            If user.Acc.AccNo7 <> aAccNo7 Then
+            Dim user = users.FirstOrDefault(Function(u) u.Acc.AccNo7 = aAccNo7)
+            If user Is Nothing Then
                 Raise(Sub() RaiseEvent OnGWQryResFailEvent(Me, aAccNo7, aQryKind, "查無此帳號"))
                 Return True
             End If
@@ -170,12 +181,12 @@ Namespace MasterFutTradeCS
         End Function
 
         Public Function SendGWQry_ComBest(aQryKind As TQryKind, aAccNo As String, aIncMon As String, ByRef aErrMsg As String) As Boolean
-            Dim user = GetUser()
-            If user Is Nothing Then
+            Dim users = GetUsers()
+            If users Is Nothing Then
                 aErrMsg = "GW查詢未連線"
                 Return False
             End If
-            If user.Acc.AccNo <> aAccNo Then
+            If Not users.Any(Function(u) u.Acc.AccNo = aAccNo) Then
                 Raise(Sub() RaiseEvent OnGWQryResFailEvent(Me, aAccNo, aQryKind, "查無此帳號"))
                 Return True
             End If
@@ -194,31 +205,34 @@ Namespace MasterFutTradeCS
 
         ' 回補: 重送當日全部回報
         Public Sub DoRecover()
-            Dim user = GetUser()
-            If user Is Nothing Then
+            Dim users = GetUsers()
+            If users Is Nothing Then
                 Raise(Sub() RaiseEvent OnRecoverEvent(Me, False, "未連線"))
                 Exit Sub
             End If
-            For Each rep In SimBroker.GetReports(user)
-                Dim r As TReportData = rep
-                Raise(Sub() RaiseEvent OnResultReportEvent(r))
+            For Each user In users
+                For Each rep In SimBroker.GetReports(user)
+                    Dim r As TReportData = rep
+                    Raise(Sub() RaiseEvent OnResultReportEvent(r))
+                Next
             Next
             Raise(Sub() RaiseEvent OnRecoverEvent(Me, True, ""))
         End Sub
 
-        Private Function GetUser() As SimBroker.User
+        Private Function GetUsers() As List(Of SimBroker.User)
             SyncLock fLock
-                Return fUser
+                Return fUsers
             End SyncLock
         End Function
 
         Private Function CheckAcc(aAcc As TAccData, ByRef aErrMsg As String) As SimBroker.User
-            Dim user = GetUser()
-            If user Is Nothing Then
+            Dim users = GetUsers()
+            If users Is Nothing Then
                 aErrMsg = "交易未連線"
                 Return Nothing
             End If
-            If aAcc Is Nothing OrElse aAcc.AccNo7 <> user.Acc.AccNo7 Then
+            Dim user = If(aAcc Is Nothing, Nothing, users.FirstOrDefault(Function(u) u.Acc.AccNo7 = aAcc.AccNo7))
+            If user Is Nothing Then
                 aErrMsg = "查無此帳號"
                 Return Nothing
             End If
@@ -268,28 +282,62 @@ Namespace MasterFutTradeCS
         Private Const StartDeposit As Double = 1000000      ' 模擬帳戶開戶入金
         Private Const MarginRate As Double = 0.1            ' 原始保證金: 部位價值的 10%
         Private Shared ReadOnly Gate As New Object
-        Private Shared ReadOnly Users As New Dictionary(Of String, User)(StringComparer.OrdinalIgnoreCase)
+        Private Shared ReadOnly Users As New Dictionary(Of String, List(Of User))(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly LastPrice As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
+        Private Shared ReadOnly RefPrice As Dictionary(Of String, Double) = LoadRefPrices()
         Private Shared ReadOnly OrderIDs As New HashSet(Of String)
+        Private Shared ReadOnly Working As New List(Of WorkingOrder)
         Private Shared OrderSeq As Integer
 
-        ' 第一次登入的密碼即為此帳號的密碼，之後須相同
-        Friend Shared Function LogIn(id As String, pw As String, ByRef user As User) As String
+        ' 預掛中的限價單
+        Private Class WorkingOrder
+            Public Owner As MasterFutTradeAPI
+            Public User As User
+            Public Order As NewOrderMessage
+            Public Report As TReportData      ' 新單回報，成交與刪單回報由此帶出
+            Public Key As String
+            Public Sign As Integer
+            Public CumQty As Integer
+        End Class
+
+        ' 每個 ID 兩個帳號；第一次登入的密碼即為此 ID 的密碼，之後須相同
+        Friend Shared Function LogIn(id As String, pw As String, ByRef accounts As List(Of User)) As String
             If String.IsNullOrWhiteSpace(id) OrElse String.IsNullOrEmpty(pw) Then Return "帳號或密碼輸入錯誤，請確認後重新輸入！"
             id = id.Trim()
             SyncLock Gate
-                If Not Users.TryGetValue(id, user) Then
-                    Dim accNo7 As String = MakeAccNo7(id)
-                    user = New User With {.ID = id, .Password = pw,
-                        .Acc = New TAccData With {.AccNo7 = accNo7, .AccNo = "F021000" & accNo7, .CName = id,
-                                                  .DisplayText = $"{accNo7}-{id}-Server憑證檢核成功!"}}
-                    Users(id) = user
-                ElseIf user.Password <> pw Then
-                    user = Nothing
+                If Not Users.TryGetValue(id, accounts) Then
+                    Dim first As String = MakeAccNo7(id)
+                    accounts = New List(Of User)
+                    For Each accNo7 In {first, ((CLng(first) + 1) Mod 10000000).ToString("0000000")}
+                        accounts.Add(New User With {.ID = id, .Password = pw,
+                            .Acc = New TAccData With {.AccNo7 = accNo7, .AccNo = "F021000" & accNo7, .CName = id,
+                                                      .DisplayText = $"{accNo7}-{id}-Server憑證檢核成功!"}})
+                    Next
+                    Users(id) = accounts
+                ElseIf accounts(0).Password <> pw Then
+                    accounts = Nothing
                     Return "帳號或密碼輸入錯誤，請確認後重新輸入！"
                 End If
             End SyncLock
             Return ""
+        End Function
+
+        ' 各商品的參考價 (ReferencePrices.txt: 商品=價格)：尚無成交時的市價
+        Private Shared Function LoadRefPrices() As Dictionary(Of String, Double)
+            Dim d As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
+            Try
+                Dim file As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SimBroker).Assembly.Location), "ReferencePrices.txt")
+                If Not IO.File.Exists(file) Then file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ReferencePrices.txt")
+                If Not IO.File.Exists(file) Then Return d
+                For Each line In IO.File.ReadAllLines(file)
+                    Dim kv = line.Split("#"c)(0).Split("="c)
+                    Dim v As Double
+                    If kv.Length = 2 AndAlso Double.TryParse(kv(1).Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, v) Then d(kv(0).Trim()) = v
+                Next
+            Catch ex As Exception
+                Trace.WriteLine("TaishinSdk stand-in: reference prices not read: " & ex.Message)
+            End Try
+            Return d
         End Function
 
         ' 帳號取 ID 內的數字，不足 7 碼以 ID 的雜湊補齊
@@ -340,9 +388,9 @@ Namespace MasterFutTradeCS
             Return product & ChrW(AscW("A"c) + CInt(month.Substring(4, 2)) - 1) & month.Substring(3, 1)
         End Function
 
-        ' 收單並撮合: 回傳新單回報與成交回報 (或失敗回報)
-        Friend Shared Function Execute(user As User, o As NewOrderMessage, product As String, month As String, ByRef orderNo As String) As List(Of TReportData)
-            Dim list As New List(Of TReportData)
+        ' 收單並撮合: 回傳各回報與其所屬 API 物件 (新單、成交或失敗回報，及因此到價的預掛單成交回報)
+        Friend Shared Function Execute(user As User, o As NewOrderMessage, product As String, month As String, ByRef orderNo As String, owner As MasterFutTradeAPI) As List(Of KeyValuePair(Of MasterFutTradeAPI, TReportData))
+            Dim list As New List(Of KeyValuePair(Of MasterFutTradeAPI, TReportData))
             SyncLock Gate
                 OrderSeq += 1
                 orderNo = "Y" & OrderSeq.ToString("0000")
@@ -359,11 +407,13 @@ Namespace MasterFutTradeCS
                     .OriginalQty = o.OrderQty, .OrderTime = orderTime, .SegMkt = If(o.TradingSessionID = TradingSessionIDEnum.tsNight, "N", "D"),
                     .UserDefine = o.AccountFlag}
 
-                ' 撮合價: 限價為委託價; 市價為此商品最後成交價，無則以庫存均價
+                ' 撮合價: 限價為委託價; 市價為此商品最後成交價，無則以商品參考價，再無則以庫存均價
                 Dim price As Double = o.Price
+                Dim last As Double
+                If Not LastPrice.TryGetValue(key, last) AndAlso Not RefPrice.TryGetValue(product, last) Then last = If(pos Is Nothing, 0, pos.AvgPrice)
                 Dim reason As String = ""
                 If o.OrderType <> OrderTypeEnum.otLimit Then
-                    If Not LastPrice.TryGetValue(key, price) Then price = If(pos Is Nothing, 0, pos.AvgPrice)
+                    price = last
                     If price <= 0 Then reason = "無市價可撮合，請改用限價單"
                 End If
                 If o.PositionEffect = PositionEffectEnum.peClose AndAlso (held * sign >= 0 OrElse o.OrderQty > Math.Abs(held)) Then
@@ -371,43 +421,88 @@ Namespace MasterFutTradeCS
                 End If
                 If reason <> "" Then
                     rep.OrderStatus = "11" : rep.DealPrice = "0" : rep.Message = reason
-                    list.Add(rep) : user.Reports.Add(rep)
+                    list.Add(New KeyValuePair(Of MasterFutTradeAPI, TReportData)(owner, rep)) : user.Reports.Add(rep)
                     Return list
                 End If
 
-                rep.OrderStatus = "2" : rep.DealPrice = o.Price.ToString(CultureInfo.InvariantCulture) : rep.Message = "委託成功"
-                list.Add(rep) : user.Reports.Add(rep)
+                ' 限價買價低於市價、賣價高於市價: 預掛
+                Dim rests As Boolean = o.OrderType = OrderTypeEnum.otLimit AndAlso last > 0 AndAlso (o.Price - last) * sign < 0
+                rep.OrderStatus = If(rests, "3", "2") : rep.DealPrice = o.Price.ToString(CultureInfo.InvariantCulture) : rep.Message = If(rests, "委託預掛", "委託成功")
+                list.Add(New KeyValuePair(Of MasterFutTradeAPI, TReportData)(owner, rep)) : user.Reports.Add(rep)
+                If rests Then
+                    Working.Add(New WorkingOrder With {.Owner = owner, .User = user, .Order = o, .Report = rep, .Key = key, .Sign = sign})
+                    Return list
+                End If
 
-                ' 成交: 先沖銷反向部位，剩餘口數新倉
-                If pos Is Nothing Then
-                    pos = New Position With {.Product = product, .Month = month}
-                    user.Positions(key) = pos
-                End If
-                Dim q As Integer = o.OrderQty
-                If pos.Qty * sign < 0 Then
-                    Dim closeQ As Integer = Math.Min(Math.Abs(pos.Qty), q)
-                    user.Realized += (price - pos.AvgPrice) * closeQ * Math.Sign(pos.Qty) * Multiplier(product)
-                    pos.Qty += sign * closeQ
-                    q -= closeQ
-                    If pos.Qty = 0 Then pos.AvgPrice = 0
-                End If
-                If q > 0 Then
-                    pos.AvgPrice = (pos.AvgPrice * Math.Abs(pos.Qty) + price * q) / (Math.Abs(pos.Qty) + q)
-                    pos.Qty += sign * q
-                End If
-                If pos.Qty = 0 Then user.Positions.Remove(key)
+                Fill(user, key, product, month, sign, o.OrderQty, price)
                 LastPrice(key) = price
+                list.Add(New KeyValuePair(Of MasterFutTradeAPI, TReportData)(owner, FillReport(rep, "72", o.OrderQty, price)))
+                user.Reports.Add(list.Last().Value)
 
-                Dim fill As New TReportData With {.AccNo7 = rep.AccNo7, .OrderID = orderNo, .OrderStatus = "72", .Market = o.Market,
-                    .Symbol = product, .Month = month, .CallPut = EventTypeEnum.evtNone, .BSType = o.Side, .PositionEffect = o.PositionEffect,
-                    .PriType = o.OrderType, .TimeInForce = o.TimeInForce, .OrderPrice = o.Price, .OrderQty = o.OrderQty,
-                    .OriginalQty = o.OrderQty, .CumQty = o.OrderQty, .DealPrice = price.ToString(CultureInfo.InvariantCulture),
-                    .OrderTime = orderTime, .DealTime = Date.Now.ToString("HHmmssfff"), .SegMkt = rep.SegMkt, .UserDefine = rep.UserDefine,
-                    .Message = "成交"}
-                list.Add(fill) : user.Reports.Add(fill)
+                ' 成交價到價的預掛單 (買價不低於、賣價不高於成交價)，依本筆成交口數撮合
+                Dim left As Integer = o.OrderQty
+                For Each w In Working.Where(Function(x) x.Key = key AndAlso (x.Order.Price - price) * x.Sign >= 0).ToList()
+                    If left <= 0 Then Exit For
+                    Dim wq As Integer = Math.Min(left, w.Order.OrderQty - w.CumQty)
+                    left -= wq
+                    w.CumQty += wq
+                    Fill(w.User, key, product, month, w.Sign, wq, w.Order.Price)
+                    If w.CumQty = w.Order.OrderQty Then Working.Remove(w)
+                    Dim wRep As TReportData = FillReport(w.Report, If(w.CumQty = w.Order.OrderQty, "72", "71"), w.CumQty, w.Order.Price)
+                    list.Add(New KeyValuePair(Of MasterFutTradeAPI, TReportData)(w.Owner, wRep)) : w.User.Reports.Add(wRep)
+                Next
             End SyncLock
             Return list
         End Function
+
+        ' 成交回報: 由新單回報帶出，OrderQty 與 CumQty 為累計成交口數
+        Private Shared Function FillReport(rep As TReportData, status As String, cumQty As Integer, price As Double) As TReportData
+            Return New TReportData With {.AccNo7 = rep.AccNo7, .OrderID = rep.OrderID, .OrderStatus = status, .Market = rep.Market,
+                    .Symbol = rep.Symbol, .Month = rep.Month, .CallPut = EventTypeEnum.evtNone, .BSType = rep.BSType, .PositionEffect = rep.PositionEffect,
+                    .PriType = rep.PriType, .TimeInForce = rep.TimeInForce, .OrderPrice = rep.OrderPrice, .OrderQty = cumQty,
+                    .OriginalQty = rep.OriginalQty, .CumQty = cumQty, .DealPrice = price.ToString(CultureInfo.InvariantCulture),
+                    .OrderTime = rep.OrderTime, .DealTime = Date.Now.ToString("HHmmssfff"), .SegMkt = rep.SegMkt, .UserDefine = rep.UserDefine,
+                    .Message = If(status = "72", "成交", "部分成交")}
+        End Function
+
+        ' 刪單: 預掛中的委託刪去未成交口數；其他委託回傳 Nothing 與原因
+        Friend Shared Function Cancel(user As User, orderID As String, ByRef msg As String) As TReportData
+            SyncLock Gate
+                Dim w As WorkingOrder = Working.FirstOrDefault(Function(x) x.User Is user AndAlso x.Report.OrderID = If(orderID, "").Trim())
+                If w Is Nothing Then
+                    msg = WhyNotWorking(orderID)
+                    Return Nothing
+                End If
+                Working.Remove(w)
+                Dim rep As TReportData = FillReport(w.Report, "6", w.CumQty, If(w.CumQty > 0, w.Order.Price, 0))
+                rep.DelQty = w.Order.OrderQty - w.CumQty
+                rep.Message = "刪單成功"
+                user.Reports.Add(rep)
+                msg = rep.Message
+                Return rep
+            End SyncLock
+        End Function
+
+        ' 成交: 先沖銷反向部位，剩餘口數新倉
+        Private Shared Sub Fill(user As User, key As String, product As String, month As String, sign As Integer, q As Integer, price As Double)
+            Dim pos As Position = Nothing
+            If Not user.Positions.TryGetValue(key, pos) Then
+                pos = New Position With {.Product = product, .Month = month}
+                user.Positions(key) = pos
+            End If
+            If pos.Qty * sign < 0 Then
+                Dim closeQ As Integer = Math.Min(Math.Abs(pos.Qty), q)
+                user.Realized += (price - pos.AvgPrice) * closeQ * Math.Sign(pos.Qty) * Multiplier(product)
+                pos.Qty += sign * closeQ
+                q -= closeQ
+                If pos.Qty = 0 Then pos.AvgPrice = 0
+            End If
+            If q > 0 Then
+                pos.AvgPrice = (pos.AvgPrice * Math.Abs(pos.Qty) + price * q) / (Math.Abs(pos.Qty) + q)
+                pos.Qty += sign * q
+            End If
+            If pos.Qty = 0 Then user.Positions.Remove(key)
+        End Sub
 
         Friend Shared Function WhyNotWorking(orderID As String) As String
             SyncLock Gate

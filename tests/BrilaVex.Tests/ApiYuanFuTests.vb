@@ -67,7 +67,7 @@ Public Class ApiYuanFuTests
         Assert.True(WaitLoggedIn(id))
         Dim result = CTTradingUi.Run(Function(f)
                                          Dim api = CTTradingUi.Forms.API_YuanFu
-                                         Return {api.TxConn, f.Cmb_Broker_Acc.Items.Count = 1, f.Cmb_Broker_Acc.Text <> "" AndAlso f.Cmb_Broker_Acc.Text = api.GetAccountCode()}
+                                         Return {api.TxConn, f.Cmb_Broker_Acc.Items.Count = 2, f.Cmb_Broker_Acc.Text <> "" AndAlso f.Cmb_Broker_Acc.Text = api.GetAccountCode()}
                                      End Function)
         Assert.All(result, Sub(x) Assert.True(x))
     End Sub

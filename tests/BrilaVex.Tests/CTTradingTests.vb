@@ -70,7 +70,8 @@ Public Class CTTradingTests
     Public Sub ProfitReport_LoadsUserAccReport()
         Dim rows = CTTradingUi.Run(Function(f)
                                        CTTradingUi.Click(f.Btn_ProfitReport)
-                                       Return CType(CTTradingUi.Field(f, "dt_AccReport"), DataTable).Rows.Count
+                                       ' 券商權益回報（其他測試的台新登入）會加上今天的一列；只數檔案載入的日子
+                                       Return CType(CTTradingUi.Field(f, "dt_AccReport"), DataTable).Rows.Cast(Of DataRow)().Count(Function(r) CDate(r("日期")) < Date.Today)
                                    End Function)
         Assert.Equal(2, rows)
     End Sub

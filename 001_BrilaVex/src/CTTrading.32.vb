@@ -168,12 +168,15 @@ Partial Public Class CTTrading
 
         Select Case CircleBtn_Broker.Text
             Case "台新"
-                ' The inventory read is queued ahead of the profit/loss read. Only 台新 queues
-                ' anything.
+                ' The inventory read is queued ahead of the profit/loss read.
                 API_YuanFu.EnqueueReadRequest("ReadInventory", AddressOf API_YuanFu.GetAccountOrder)
                 API_YuanFu.EnqueueReadRequest("ReadProfitLoss", AddressOf API_YuanFu.GetAccountMoney)
 
 
+            Case Else
+                ' FenvoDex 其他券商：請目前券商視窗重新讀取庫存（富邦 GetAccountOrder，其他券商視窗 RefreshPositions）
+                Dim BrokerAPI As Object = GetBrokerAPIHandler(CircleBtn_Broker.Text)
+                If BrokerAPI IsNot API_YuanFu Then CallByName(BrokerAPI, If(CircleBtn_Broker.Text = "富邦", "GetAccountOrder", "RefreshPositions"), CallType.Method)
         End Select
     End Sub
 

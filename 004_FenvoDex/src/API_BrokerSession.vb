@@ -67,7 +67,12 @@ Public Class BrokerApiSession
         CTTrading.Log_Add("API", $"{BrokerName}執行登入 {sID}", False, False)
         Dim sErr As String
         Try
-            sErr = Client.Login(sID, sPW)
+            If TypeOf Client Is BrokerSdks.ZALREREXClient Then
+                ' 國票：登入時一併送出憑證頁的憑證路徑與密碼
+                sErr = CType(Client, BrokerSdks.ZALREREXClient).Login(sID, sPW, CTLogin.TB_PingZhengPath.Text, CTLogin.TB_PingZhengPW.Text)
+            Else
+                sErr = Client.Login(sID, sPW)
+            End If
         Catch ex As Exception
             sErr = ex.Message
         End Try
@@ -76,6 +81,7 @@ Public Class BrokerApiSession
             Return False
         End If
         SetAccountInfo(Client.Accounts)
+        CTTrading.SetPositionOwnerSwitch(BrokerName, AccountCode)
         SetLoginStatus(True, "[登入] 登入成功")
         SetLoginSuccess()
         Return True
@@ -148,6 +154,7 @@ Public Class BrokerApiSession
     ''' 訊號下單：價格規則同富邦（讓點、市價平倉），價格 0 以市價送出。
     ''' </summary>
     Public Sub SetSendOrder(GroupDt As DataRow, DifOrderQty As Short, OPrice As Double, bColse As Boolean)
+        If Not CTTrading.GetPositionOwnerUsable(BrokerName, GroupDt, Sub() SetSendOrder(GroupDt, DifOrderQty, OPrice, bColse)) Then Return
         Dim nPrice As Double = CDbl(GetPrice(GroupDt, DifOrderQty, OPrice, bColse))
         SendOrder(GroupDt("代碼").ToString, DifOrderQty, nPrice, If(nPrice = 0, "MKT", "LMT"))
     End Sub
@@ -156,6 +163,7 @@ Public Class BrokerApiSession
     ''' 補單、清倉、換倉：一律市價。
     ''' </summary>
     Public Sub SetSendOrder(ObjectDt As DataRow, DifOrderQty As Short)
+        If Not CTTrading.GetPositionOwnerUsable(BrokerName, ObjectDt, Sub() SetSendOrder(ObjectDt, DifOrderQty)) Then Return
         SendOrder(ObjectDt("代碼").ToString, DifOrderQty, 0, "MKT")
     End Sub
 
@@ -315,5 +323,12 @@ Public Class BrokerApiForm
 
     Public Sub SetCancelOrder(sOrderNo As String, sSymb As String)
         Session.SetCancelOrder(sOrderNo, sSymb)
+    End Sub
+
+    ''' <summary>
+    ''' 更新庫存（CTTrading.Restart_Acc_Qty）：重新讀取庫存。
+    ''' </summary>
+    Public Sub RefreshPositions()
+        Session.RefreshPositions.Invoke()
     End Sub
 End Class

@@ -226,6 +226,7 @@ Partial Public Class API_FubonNeo
                 .SelectedIndex = If(index >= 0, index, 0)
 
                 SetAccountCode(.Text)
+                CTTrading.SetPositionOwnerSwitch(Me.BrokerName, AccountCode)
                 ' The four values come from the last account in the loop, not the selected one.
                 Call CTTrading.Log_Add("API", Me.BrokerName & "[登入] 帳戶登入，" & $"Name: {sBrokerID}, BranchNo: {sBrokerage}, Account: {sAccount}, AccountType: {sAccountType}")
             End With
@@ -406,6 +407,7 @@ Partial Public Class API_FubonNeo
                 Call CTTrading.Log_Add("異常", Me.BrokerName & "目前券商尚未連線，取消本次委託。", False, True)
                 Return
             End If
+            If Not CTTrading.GetPositionOwnerUsable(Me.BrokerName, GroupDt, Sub() SetSendOrder(GroupDt, DifOrderQty, OPrice, bColse)) Then Return
 
             ' The selected combo index is used directly as an index into accounts.data.
             ' GetAccountInfo fills the combo in the same order, and it must not be -1.
@@ -440,6 +442,7 @@ Partial Public Class API_FubonNeo
                 Call CTTrading.Log_Add("異常", Me.BrokerName & "目前券商尚未連線，取消本次委託。", False, True)
                 Return
             End If
+            If Not CTTrading.GetPositionOwnerUsable(Me.BrokerName, ObjectDt, Sub() SetSendOrder(ObjectDt, DifOrderQty)) Then Return
 
             Dim nIndex As Integer = CTTrading.Cmb_Broker_Acc.SelectedIndex
             Dim fromAcc As Object = accounts.data(nIndex)

@@ -65,7 +65,7 @@ Partial Public Class API_FubonNeo
         Me.Opacity = 0R
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
-        Me.Text = "富邦 API"
+        Me.Text = "富邦API"
         Me.ResumeLayout(False)
     End Sub
 

@@ -205,7 +205,8 @@ Partial Public Class CTLogin
         ' were.
         My.Settings.Login_ID = If(Btn_SaveAcc.Checked, TB_Login_ID.Text, "")
         My.Settings.Login_PW = If(Btn_SaveAcc.Checked, TB_Login_PW.Text, "")
-        CTTrading.SetUserConfig("自動登入", Btn_AutoLogin.Checked)
+        ' 關閉程式時主視窗可能已先關閉：此時不再取用 CTTrading（取用會重新建立主視窗）
+        If Application.OpenForms.OfType(Of CTTrading).Any Then CTTrading.SetUserConfig("自動登入", Btn_AutoLogin.Checked)
         My.Settings.Login_AutoLogin = Btn_AutoLogin.Checked
 
         My.Settings.Broker_Name = Btn_Login.Text

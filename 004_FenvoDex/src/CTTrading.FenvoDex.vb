@@ -23,6 +23,65 @@ Partial Public Class CTTrading
     ''' 券商切換後的部位歸屬（群益、富邦、元大需確認國內／海外部位屬於目前帳號）。
     ''' </summary>
     Friend ReadOnly PositionOwnerGuard As New PositionOwnershipGuard()
+    ' 部位歸屬確認前暫緩的委託（券商、市場、確認後送出）
+    Private ReadOnly PositionOwnerWaitingOrders As New List(Of Tuple(Of String, String, Action))
+    Private PositionOwnerRetryTicket As PositionOwnerRetryTicket
+    ' 每秒檢查一次，重新確認的間隔（RetryInterval）與次數（MaxRetryAttempts）由 PositionOwnerGuard 決定
+    Private WithEvents Timer_PositionOwnerRetry As New System.Windows.Forms.Timer With {.Interval = 1000}
+
+    ''' <summary>
+    ''' 券商登入後開始切換：群益、富邦、元大的部位待確認，歸屬為登入的帳號；前一次切換暫緩的委託不再送出。
+    ''' </summary>
+    Public Sub SetPositionOwnerSwitch(brokerName As String, accountCode As String)
+        Try
+            PositionOwnerGuard.AssignOwner(PositionOwnerGuard.BeginSwitch(brokerName, Date.Now), accountCode)
+            PositionOwnerWaitingOrders.Clear()
+            PositionOwnerRetryTicket = Nothing
+            Timer_PositionOwnerRetry.Enabled = PositionOwnerGuard.IsRetryActive
+        Catch ex As Exception
+            Log_Add("異常", "部位歸屬切換失敗，" & ex.Message, False, False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 券商視窗送單前呼叫：該市場部位歸屬未確認時委託暫緩（確認後以 sendOrder 送出），通知每次切換只顯示一次。
+    ''' </summary>
+    Public Function GetPositionOwnerUsable(brokerName As String, orderRow As DataRow, sendOrder As Action) As Boolean
+        Dim market As String = PositionOwnershipGuard.NormalizeMarket(If(orderRow.Table.Columns.Contains("市場"), orderRow("市場"), Nothing))
+        If PositionOwnerGuard.IsMarketUsable(brokerName, market) Then Return True
+        PositionOwnerWaitingOrders.Add(Tuple.Create(brokerName, market, sendOrder))
+        If PositionOwnerGuard.TryMarkNotice(brokerName & market) Then
+            Log_Add("異常", $"{brokerName} 部位歸屬尚未確認（{market}），委託暫緩，確認後送出", True, False)
+        End If
+        Return False
+    End Function
+
+    Private Function GetPositionOwnerMarkets() As List(Of Object)
+        Dim markets = dt_Acc_List.Rows.Cast(Of DataRow).Select(Function(dr) dr("市場")).ToList()
+        markets.AddRange(PositionOwnerWaitingOrders.Select(Function(o) CObj(o.Item2)))
+        Return markets
+    End Function
+
+    Private Sub Timer_PositionOwnerRetry_Tick(sender As Object, e As EventArgs) Handles Timer_PositionOwnerRetry.Tick
+        Try
+            If PositionOwnerRetryTicket IsNot Nothing Then
+                If PositionOwnerGuard.CompleteRetry(PositionOwnerRetryTicket, Date.Now, GetPositionOwnerMarkets()) = PositionOwnerRetryOutcome.Exhausted Then
+                    Log_Add("異常", $"部位歸屬重新確認 {PositionOwnershipGuard.MaxRetryAttempts} 次仍未完成，委託持續暫緩", True, False)
+                End If
+                PositionOwnerRetryTicket = Nothing
+            End If
+            If Not PositionOwnerGuard.IsRetryActive Then
+                Timer_PositionOwnerRetry.Stop()
+                Exit Sub
+            End If
+            PositionOwnerRetryTicket = PositionOwnerGuard.TryBeginRetry(Date.Now, GetPositionOwnerMarkets())
+            If PositionOwnerRetryTicket Is Nothing Then Exit Sub
+            Log_Add("系統", $"部位歸屬第 {PositionOwnerRetryTicket.Attempt} 次重新確認，重新讀取庫存", False, False)
+            Restart_Acc_Qty(False)
+        Catch ex As Exception
+            Log_Add("異常", "部位歸屬重新確認失敗，" & ex.Message, False, False)
+        End Try
+    End Sub
 
     ''' <summary>
     ''' 券商查到目前帳號的庫存後呼叫；只有切換中且帳號相符時才會把國內／海外標為已確認。
@@ -31,6 +90,11 @@ Partial Public Class CTTrading
         Try
             If PositionOwnerGuard.Confirm(brokerName, accountCode, domestic, overseas) Then
                 Log_Add("API", $"{brokerName} 帳號 {accountCode} 部位歸屬已確認（國內:{PositionOwnerGuard.IsDomesticConfirmed}，海外:{PositionOwnerGuard.IsOverseasConfirmed}）", False, False)
+                ' 已確認市場的暫緩委託送出
+                For Each order In PositionOwnerWaitingOrders.Where(Function(o) PositionOwnerGuard.IsMarketUsable(o.Item1, o.Item2)).ToList()
+                    PositionOwnerWaitingOrders.Remove(order)
+                    order.Item3.Invoke()
+                Next
             End If
         Catch ex As Exception
             Log_Add("異常", "部位歸屬確認失敗，" & ex.Message, False, False)

@@ -1,5 +1,5 @@
 ' Stand-in for the broker SDKs of FenvoDex's other eight brokers: the position-query replies of 群益 and 元大 and the
-' callback interface of 國票. A stand-in, not a broker's library. Replies are computed from the simulated broker's
+' callback interface of 國票 (whose log-in opens the given .pfx certificate with the given password). A stand-in, not a broker's library. Replies are computed from the simulated broker's
 ' fills (BrokerClient.vb) and written in the text formats that FenvoDex's reply parsers read; they arrive on a pool thread.
 Imports System.Globalization
 Imports System.Text
@@ -116,6 +116,18 @@ Namespace BrokerSdks
             AddHandler OrderReport, AddressOf ToOrderDsv
             AddHandler FillReport, AddressOf ToDealDsv
         End Sub
+
+        ' 國票登入須附憑證: 以所給密碼開啟 .pfx, 開不了時拒絕登入
+        Public Overloads Function Login(id As String, password As String, certPath As String, certPassword As String) As String
+            If String.IsNullOrWhiteSpace(certPath) OrElse Not IO.File.Exists(certPath) Then Return "憑證檔案不存在：" & certPath
+            Try
+                Using cert As New Security.Cryptography.X509Certificates.X509Certificate2(certPath, certPassword)
+                End Using
+            Catch ex As Exception
+                Return "憑證無法開啟(密碼或格式錯誤)"
+            End Try
+            Return Login(id, password)
+        End Function
 
         ' commodityCallback: (exchange, commodityType, category, commodityID, commodityName, tickAmount, tickPoint,
         ' denominator, priceMultipler, eTime, cTime, underlying, currency)

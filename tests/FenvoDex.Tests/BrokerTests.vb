@@ -17,6 +17,8 @@ Public Class BrokerTests
         Return Run(Function()
                        Forms.CTLogin.TB_Login_ID.Text = id
                        Forms.CTLogin.TB_Login_PW.Text = "pw-" & id
+                       Forms.CTLogin.TB_PingZhengPath.Text = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", "Z100000001.pfx")   ' 國票登入附憑證
+                       Forms.CTLogin.TB_PingZhengPW.Text = "cert-1234"
                        Forms.CTLogin.Btn_Login.Text = broker
                        Forms.CTLogin.ReOpenBrokerAPI()
                        Return Application.OpenForms.Cast(Of Form).First(Function(f) f.Text = broker & "API")

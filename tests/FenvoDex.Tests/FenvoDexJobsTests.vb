@@ -1,0 +1,133 @@
+Imports System.IO
+Imports System.Net
+Imports System.Windows.Forms
+Imports FenvoDex
+Imports Xunit
+Imports FenvoDex.Tests.FenvoDexUi
+
+''' <summary>
+''' FenvoDex 的工作：富邦經路由下單、國票憑證登入、SMS 驗證碼、更新庫存、群益部位歸屬確認前的委託暫緩、關閉時儲存設定。
+''' 驗證主機替身一律拒絕登入，所以由 CTLogin 在驗證成功後執行的 LoginSuccess / ReOpenBrokerAPI 開始。
+''' </summary>
+<Collection("FenvoDexUi")>
+Public Class FenvoDexJobsTests
+
+    ''' <summary>CTLogin 的券商與帳密（含憑證頁），再走 ReOpenBrokerAPI 開啟該券商視窗並登入。</summary>
+    Private Shared Function OpenBroker(broker As String, id As String, Optional certPw As String = "cert-1234") As Form
+        Return Run(Function() LogInBroker(broker, id, certPw))
+    End Function
+
+    ''' <summary>同 OpenBroker，在 UI 執行緒上呼叫。</summary>
+    Private Shared Function LogInBroker(broker As String, id As String, certPw As String) As Form
+        Forms.CTLogin.TB_Login_ID.Text = id
+        Forms.CTLogin.TB_Login_PW.Text = "pw-" & id
+        Forms.CTLogin.TB_PingZhengPath.Text = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", "Z100000001.pfx")
+        Forms.CTLogin.TB_PingZhengPW.Text = certPw
+        Forms.CTLogin.Btn_Login.Text = broker
+        Forms.CTLogin.ReOpenBrokerAPI()
+        Return Application.OpenForms.Cast(Of Form).First(Function(f) f.Text = broker & "API")
+    End Function
+
+    Private Shared Function OrderRow(symbol As String) As DataRow
+        Dim dt As New DataTable()
+        For Each c In {"代碼", "委託方式", "市價平倉Switch", "讓點Switch", "讓點", "當沖減半Switch"}
+            dt.Columns.Add(c)
+        Next
+        Return dt.Rows.Add(symbol, "L", False, False, 0, False)
+    End Function
+
+    <Fact>
+    Public Sub Fubon_StrategyOrderGoesThroughTheRouterAndFills()
+        Dim certDir = Directory.CreateDirectory(Path.Combine(Path.GetPathRoot(Path.GetTempPath()), "CAFubon", "F123456789")).FullName
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", "F123456789.pfx"), Path.Combine(certDir, "F123456789.pfx"), True)
+        Run(Function()
+                Click(Forms.CTLogin.Btn_FubonNeo)
+                Forms.CTLogin.TB_Login_ID.Text = "F123456789"
+                Forms.CTLogin.TB_Login_PW.Text = "pw-1234"
+                Forms.CTLogin.CheckBox_SkipAPI.Checked = False
+                Forms.CTLogin.Pn_Login.Visible = False
+                Forms.CTLogin.LoginSuccess(New String() {"驗證成功", "測試", "0900000000", "t@example.com", "x", "一般", "2099/12/31"})
+                Return True
+            End Function)
+        Assert.True(WaitFor(Function() Forms.CTTrading.GetBrokerConnectStatus() AndAlso Forms.CTTrading.CircleBtn_Broker.Text = "富邦", 30), LastLog(20))
+        ' 策略部位變動的下單入口（CTTrading.SetQtyChange 呼叫的路由）
+        Run(Function()
+                Forms.CTTrading.SetSendBorkerOrder(OrderRow("TXFG6"), 1S, 20000.0R, False)
+                Return True
+            End Function)
+        Assert.True(WaitLog("【交易商品 : TXFG6】【委託成交】", 20), LastLog(30))
+    End Sub
+
+    <Fact>
+    Public Sub Concord_Certificate_WrongPasswordRefused_RightOneLogsIn()
+        OpenBroker("國票", "Z200000001", "wrong")
+        Assert.True(WaitLog("國票[登入] 登入失敗，憑證無法開啟", 5), LastLog(10))
+        OpenBroker("國票", "Z200000001")
+        Assert.True(WaitLog("國票[登入] 登入成功", 5), LastLog(10))
+        Run(Function()
+                Forms.CTLogin.SetCloseAPI()
+                Return True
+            End Function)
+    End Sub
+
+    <Fact>
+    Public Sub Yuanta_UpdateAccount_ShowsTheBrokerHolding()
+        Dim window = OpenBroker("元大", "Y200000001")
+        Assert.True(WaitLog("元大[登入] 登入成功", 5))
+        Run(Function()
+                ' 帳戶卡片：群組設定加入商品時建立（Add_Acc_List）
+                Dim product As New DataTable()
+                For Each c In {"市場", "商品", "交易所", "合約月份", "代碼"}
+                    product.Columns.Add(c)
+                Next
+                Forms.CTTrading.Add_Acc_List(product.Rows.Add("TF", "MXF", "TAIFEX", "202607", "MXFG6"), False)
+                CallByName(window, "SetSendOrder", CallType.Method, OrderRow("MXFG6"), 1S)
+                Return True
+            End Function)
+        Assert.True(WaitLog("商品代碼:MXFG6 淨口數:1", 15), LastLog(20))
+        Dim holding = Function() CType(Field(Forms.CTTrading, "dt_Acc_List"), DataTable).Select("代碼='MXFG6'").Select(Function(r) CInt(r("庫存"))).FirstOrDefault()
+        ' 更新庫存：先歸零，再由元大視窗重新讀取
+        Assert.Equal(0, Run(Function()
+                                Click(Forms.CTTrading.Btn_Update_Acc)
+                                Return holding()
+                            End Function))
+        Assert.True(WaitFor(Function() holding() = 1, 15), LastLog(20))
+        Run(Function()
+                Forms.CTLogin.SetCloseAPI()
+                Return True
+            End Function)
+    End Sub
+
+    <Fact>
+    Public Sub Capital_OrdersWaitUntilPositionsAreConfirmed()
+        Dim sent = Run(Function()
+                           Dim window = LogInBroker("群益", "C200000001", "")
+                           CallByName(window, "SetSendOrder", CallType.Method, OrderRow("TXFG6"), 1S)
+                           Return LogRows().Any(Function(m) m.Contains("群益新單送單"))
+                       End Function)
+        Assert.False(sent)
+        Assert.True(WaitLog("群益 部位歸屬尚未確認", 1), LastLog(10))
+        Assert.True(WaitLog("部位歸屬已確認", 10), LastLog(10))
+        Assert.True(WaitLog("群益新單送單", 10), LastLog(10))
+        Run(Function()
+                Forms.CTLogin.SetCloseAPI()
+                Return True
+            End Function)
+    End Sub
+
+    <Fact>
+    Public Sub PhoneCode_ReachesTheSmsGateway()
+        StandInServer.EnsureRunning()
+        Dim phone = "09" & (DateTime.Now.Ticks Mod 100000000).ToString("00000000")
+        Run(Function()
+                Forms.CTLogin.TB_Apply_Phone.Text = phone
+                Click(Forms.CTLogin.Btn_SendCode_Phone)
+                Return True
+            End Function)
+        Assert.True(WaitFor(Function()
+                                Using client As New WebClient()
+                                    Return client.DownloadString("http://127.0.0.1/_stub/kept?service=sms").Contains(phone.Substring(2))
+                                End Using
+                            End Function, 20))
+    End Sub
+End Class

@@ -130,4 +130,58 @@ Public Class FenvoDexJobsTests
                                 End Using
                             End Function, 20))
     End Sub
+
+    ''' <summary>
+    ''' 關閉程式：另一個 AppDomain 從 FenvoDex.exe 的進入點啟動（資料夾為測試輸出的副本），登入畫面勾選自動登入後按關閉；
+    ''' 程式結束而不重建主視窗，設定保存，下次啟動自動登入計時器啟動。
+    ''' </summary>
+    <Fact>
+    Public Sub Closing_EndsCleanlyAndKeepsTheSettings()
+        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "fdx-close-" & Guid.NewGuid().ToString("N"))).FullName
+        For Each f In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+            File.Copy(f, Path.Combine(folder, Path.GetFileName(f)))
+        Next
+        Dim domain = AppDomain.CreateDomain("FenvoDexClose", Nothing, New AppDomainSetup With {.ApplicationBase = folder})
+        Try
+            Dim program = CType(domain.CreateInstanceFromAndUnwrap(GetType(ProgramRun).Assembly.Location, GetType(ProgramRun).FullName), ProgramRun)
+            Assert.Equal("ended", program.StartAndClose(Path.Combine(folder, "FenvoDex.exe"), True))
+            Assert.Equal("ended autologin=True", program.StartAndClose(Path.Combine(folder, "FenvoDex.exe"), False))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Sub
+End Class
+
+''' <summary>在另一個 AppDomain 執行 FenvoDex.exe 的進入點，程式的 CTLogin 顯示後按它的關閉鈕。</summary>
+Public Class ProgramRun
+    Inherits MarshalByRefObject
+
+    Public Function StartAndClose(exe As String, checkAutoLogin As Boolean) As String
+        Dim result As String = "ended"
+        Dim err As Exception = Nothing
+        Dim t As New Threading.Thread(Sub()
+                                          Dim ui As New Windows.Forms.Timer With {.Interval = 500}
+                                          AddHandler ui.Tick, Sub()
+                                                                  Dim login = Application.OpenForms.OfType(Of CTLogin)().FirstOrDefault()
+                                                                  If login Is Nothing OrElse Not login.Visible Then Return
+                                                                  ui.Stop()
+                                                                  If checkAutoLogin Then
+                                                                      login.Btn_AutoLogin.Checked = True
+                                                                  Else
+                                                                      result &= " autologin=" & login.Timer_AutoLogin.Enabled
+                                                                  End If
+                                                                  FenvoDexUi.Click(login.Btn_Close)
+                                                              End Sub
+                                          ui.Start()
+                                          Try
+                                              AppDomain.CurrentDomain.ExecuteAssembly(exe)
+                                          Catch ex As Exception
+                                              err = ex
+                                          End Try
+                                      End Sub)
+        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.Start()
+        If Not t.Join(TimeSpan.FromSeconds(60)) Then Return "still running"
+        Return If(err Is Nothing, result, err.ToString())
+    End Function
 End Class

@@ -49,7 +49,7 @@ Public Class FenvoDexJobsTests
                 Forms.CTLogin.LoginSuccess(New String() {"驗證成功", "測試", "0900000000", "t@example.com", "x", "一般", "2099/12/31"})
                 Return True
             End Function)
-        Assert.True(WaitFor(Function() Forms.CTTrading.GetBrokerConnectStatus() AndAlso Forms.CTTrading.CircleBtn_Broker.Text = "富邦", 30), LastLog(20))
+        Assert.True(WaitFor(Function() Forms.CTTrading.CircleBtn_Broker.Text = "富邦" AndAlso Forms.API_FubonNeo.GetAccountCode() <> "", 30), LastLog(20))
         ' 策略部位變動的下單入口（CTTrading.SetQtyChange 呼叫的路由）
         Run(Function()
                 Forms.CTTrading.SetSendBorkerOrder(OrderRow("TXFG6"), 1S, 20000.0R, False)
@@ -75,19 +75,18 @@ Public Class FenvoDexJobsTests
         Dim window = OpenBroker("元大", "Y200000001")
         Assert.True(WaitLog("元大[登入] 登入成功", 5))
         Run(Function()
-                ' 帳戶卡片：群組設定加入商品時建立（Add_Acc_List）
-                Dim product As New DataTable()
-                For Each c In {"市場", "商品", "交易所", "合約月份", "代碼"}
-                    product.Columns.Add(c)
-                Next
-                Forms.CTTrading.Add_Acc_List(product.Rows.Add("TF", "MXF", "TAIFEX", "202607", "MXFG6"), False)
                 CallByName(window, "SetSendOrder", CallType.Method, OrderRow("MXFG6"), 1S)
                 Return True
             End Function)
         Assert.True(WaitLog("商品代碼:MXFG6 淨口數:1", 15), LastLog(20))
         Dim holding = Function() CType(Field(Forms.CTTrading, "dt_Acc_List"), DataTable).Select("代碼='MXFG6'").Select(Function(r) CInt(r("庫存"))).FirstOrDefault()
-        ' 更新庫存：先歸零，再由元大視窗重新讀取
         Assert.Equal(0, Run(Function()
+                                ' 帳戶卡片（群組設定加入商品時由 Add_Acc_List 建立），再按更新庫存：先歸零，再由元大視窗重新讀取
+                                Dim product As New DataTable()
+                                For Each c In {"市場", "商品", "交易所", "合約月份", "代碼"}
+                                    product.Columns.Add(c)
+                                Next
+                                Forms.CTTrading.Add_Acc_List(product.Rows.Add("TF", "MXF", "TAIFEX", "202607", "MXFG6"), False)
                                 Click(Forms.CTTrading.Btn_Update_Acc)
                                 Return holding()
                             End Function))

@@ -1,6 +1,7 @@
 ' Stand-in for the broker SDKs of FenvoDex's other eight brokers: the position-query replies of 群益 and 元大 and the
-' callback interface of 國票 (whose log-in opens the given .pfx certificate with the given password). A stand-in, not a broker's library. Replies are computed from the simulated broker's
-' fills (BrokerClient.vb) and written in the text formats that FenvoDex's reply parsers read; they arrive on a pool thread.
+' callback interface and certificate log-in of 國票 (the .pfx must open with the given password). A stand-in, not a
+' broker's library. Replies are computed from the simulated broker's fills (BrokerClient.vb) and written in the text
+' formats that FenvoDex's reply parsers read; they arrive on a pool thread.
 Imports System.Globalization
 Imports System.Text
 

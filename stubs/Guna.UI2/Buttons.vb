@@ -77,13 +77,6 @@ Namespace Guna.UI2.WinForms
             Set(value As Boolean)
                 If _checked = value Then Return
                 _checked = value
-                ' Radio buttons: checking one unchecks the other radio buttons of the same parent.
-                If value AndAlso ButtonMode = ButtonMode.RadioButton AndAlso Parent IsNot Nothing Then
-                    For Each c As Control In Parent.Controls
-                        Dim b = TryCast(c, Guna2ButtonBase)
-                        If b IsNot Nothing AndAlso b IsNot Me AndAlso b.ButtonMode = ButtonMode.RadioButton Then b.Checked = False
-                    Next
-                End If
                 Invalidate()
                 OnCheckedChanged(EventArgs.Empty)
             End Set
@@ -96,6 +89,14 @@ Namespace Guna.UI2.WinForms
         Protected Overrides Sub OnClick(e As EventArgs)
             Select Case ButtonMode
                 Case ButtonMode.RadioButton
+                    ' Radio buttons: the user's click unchecks the other radio buttons of the same parent;
+                    ' Checked set in code leaves them as they are.
+                    If Parent IsNot Nothing Then
+                        For Each c As Control In Parent.Controls
+                            Dim b = TryCast(c, Guna2ButtonBase)
+                            If b IsNot Nothing AndAlso b IsNot Me AndAlso b.ButtonMode = ButtonMode.RadioButton Then b.Checked = False
+                        Next
+                    End If
                     Checked = True
                 Case ButtonMode.ToggleButton, ButtonMode.ToogleButton, ButtonMode.CheckBox
                     Checked = Not Checked
@@ -174,6 +175,17 @@ Namespace Guna.UI2.WinForms
                 End Using
                 If BorderThickness > 0 Then
                     Using p As New Pen(border, BorderThickness)
+                        If IsRound() Then g.DrawEllipse(p, r) Else g.DrawRectangle(p, r)
+                    End Using
+                ElseIf fill1.A = 0 AndAlso String.IsNullOrEmpty(Text) Then
+                    ' Stand-in: an image-only button on a transparent fill would be invisible with blank
+                    ' placeholder art, so it gets the same faint frame as Guna2ImageButton.
+                    If st IsNot Nothing OrElse _pressed Then
+                        Using fill As New SolidBrush(Color.FromArgb(If(_pressed, 90, 50), Color.SteelBlue))
+                            If IsRound() Then g.FillEllipse(fill, r) Else g.FillRectangle(fill, r)
+                        End Using
+                    End If
+                    Using p As New Pen(Color.FromArgb(160, Color.Gray))
                         If IsRound() Then g.DrawEllipse(p, r) Else g.DrawRectangle(p, r)
                     End Using
                 End If
@@ -349,6 +361,12 @@ Namespace Guna.UI2.WinForms
                 If flip = FlipOrientation.Vertical Then g.ScaleTransform(1, -1)
                 g.DrawImage(img, New Rectangle(-sz.Width \ 2, -sz.Height \ 2, sz.Width, sz.Height))
                 g.Restore(state)
+            End If
+            ' Stand-in: a Text set on an image button is drawn over the image, so buttons whose art is a
+            ' blank placeholder can be told apart.
+            If Not String.IsNullOrEmpty(Text) Then
+                TextRenderer.DrawText(g, Text, Font, ClientRectangle, ForeColor,
+                                      TextFormatFlags.VerticalCenter Or TextFormatFlags.HorizontalCenter Or TextFormatFlags.WordBreak)
             End If
             Guna2NotificationPaint.PaintBadges(Me, g)
         End Sub

@@ -292,7 +292,7 @@ Namespace Guna.UI2.WinForms
         End Sub
     End Class
 
-    ' Ring of dots turning while it runs (AutoStart starts it when it is shown).
+    ' Ring of dots turning while it runs (AutoStart starts it when it is shown, and stops it when cleared).
     Public Class Guna2WinProgressIndicator
         Inherits Control
 
@@ -310,11 +310,38 @@ Namespace Guna.UI2.WinForms
         End Sub
 
         Public Property AnimationSpeed As Integer = 100
-        Public Property AutoStart As Boolean
         Public Property CircleSize As Single = 1.0F
         Public Property NumberOfCircles As Integer = 5
         Public Property ProgressColor As Color = Color.FromArgb(94, 148, 255)
         Public Property UseTransparentBackground As Boolean
+
+        ' Setting AutoStart starts or stops the ring at once.
+        Private _autoStart As Boolean
+        Public Property AutoStart As Boolean
+            Get
+                Return _autoStart
+            End Get
+            Set(value As Boolean)
+                _autoStart = value
+                _timer.Interval = Math.Max(10, AnimationSpeed)
+                _timer.Enabled = value AndAlso Visible
+                Invalidate()
+            End Set
+        End Property
+
+        ' UseTransparentBackground: the controls beneath it (later in the parent's z-order) show through.
+        Protected Overrides Sub OnPaintBackground(e As PaintEventArgs)
+            MyBase.OnPaintBackground(e)
+            If Not UseTransparentBackground OrElse Parent Is Nothing Then Return
+            For i = Parent.Controls.Count - 1 To Parent.Controls.GetChildIndex(Me) + 1 Step -1
+                Dim c = Parent.Controls(i)
+                If Not c.Visible OrElse Not c.Bounds.IntersectsWith(Bounds) OrElse c.Width <= 0 OrElse c.Height <= 0 Then Continue For
+                Using bmp As New Bitmap(c.Width, c.Height)
+                    c.DrawToBitmap(bmp, New Rectangle(Point.Empty, c.Size))
+                    e.Graphics.DrawImage(bmp, c.Left - Left, c.Top - Top)
+                End Using
+            Next
+        End Sub
 
         Protected Overrides Sub OnVisibleChanged(e As EventArgs)
             MyBase.OnVisibleChanged(e)
@@ -329,6 +356,8 @@ Namespace Guna.UI2.WinForms
         End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            ' A stopped ring draws no dots.
+            If Not _timer.Enabled Then Return
             Dim g = e.Graphics
             g.SmoothingMode = SmoothingMode.AntiAlias
             Dim n = Math.Max(1, NumberOfCircles)

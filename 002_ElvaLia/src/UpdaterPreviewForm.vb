@@ -610,11 +610,15 @@ Public Class UpdaterPreviewForm
         Dim format As StringFormat = CType(BaseFormat.Clone(), StringFormat)
         Dim charactersFitted As Integer
         Dim linesFilled As Integer
+        Dim measured As SizeF
         Try
             format.FormatFlags = format.FormatFlags And Not StringFormatFlags.NoWrap
             ' The 10000 height makes the measure effectively unbounded, so linesFilled counts
             ' every line the text would need.
-            g.MeasureString(value, textFont, New SizeF(maxWidth, 10000.0F), format, charactersFitted, linesFilled)
+            measured = g.MeasureString(value, textFont, New SizeF(maxWidth, 10000.0F), format, charactersFitted, linesFilled)
+            ' A drawn line can need more than GetHeight (LineLimit then draws none), so the line
+            ' height is the measured height per line when that is taller.
+            If linesFilled > 0 Then lineHeight = Math.Max(lineHeight, measured.Height / linesFilled)
         Finally
             If format IsNot Nothing Then
                 DirectCast(format, IDisposable).Dispose()

@@ -381,6 +381,43 @@ Namespace Guna.UI2.WinForms
         Inherits DataGridView
 
         Public ReadOnly Property ThemeStyle As New DataGridViewThemeStyle()
+
+        ' Mono's button-down moves the current cell and may scroll the grid (even to a cell already in
+        ' view); its CellContentClick then comes at the button-up from the cell under the pointer, the
+        ' next column or row or none. As in WinForms the click belongs to the cell pressed, so the
+        ' button-up's point is moved with that cell.
+        Private _pressedCell As New Point(-1, -1)
+        Private _pressedArea As Rectangle
+
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            Dim hit = HitTest(e.X, e.Y)
+            _pressedCell = New Point(hit.ColumnIndex, hit.RowIndex)
+            _pressedArea = If(hit.Type = DataGridViewHitTestType.Cell, GetCellDisplayRectangle(hit.ColumnIndex, hit.RowIndex, False), Rectangle.Empty)
+            MyBase.OnMouseDown(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
+            If Not _pressedArea.IsEmpty AndAlso _pressedCell.X < Columns.Count AndAlso _pressedCell.Y < Rows.Count Then
+                Dim area = GetCellDisplayRectangle(_pressedCell.X, _pressedCell.Y, False)
+                If Not area.IsEmpty Then e = New MouseEventArgs(e.Button, e.Clicks, e.X + area.X - _pressedArea.X, e.Y + area.Y - _pressedArea.Y, e.Delta)
+            End If
+            _pressedArea = Rectangle.Empty
+            MyBase.OnMouseClick(e)
+        End Sub
+
+        ' Stand-in: image cells hold blank placeholder art, so each gets a faint frame to be seen and
+        ' clicked; a cell without a usable image (Mono would draw its red X) shows only the frame.
+        Protected Overrides Sub OnCellPainting(e As DataGridViewCellPaintingEventArgs)
+            MyBase.OnCellPainting(e)
+            If e.Handled OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Not TypeOf Columns(e.ColumnIndex) Is DataGridViewImageColumn Then Return
+            Dim usable = TypeOf e.FormattedValue Is Image AndAlso e.FormattedValue IsNot Columns(e.ColumnIndex).CellTemplate.DefaultNewRowValue
+            e.Paint(e.ClipBounds, If(usable, DataGridViewPaintParts.All, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground))
+            Dim side = Math.Max(4, Math.Min(e.CellBounds.Width, e.CellBounds.Height) - 10)
+            Using p As New Pen(Color.FromArgb(160, Color.Gray))
+                e.Graphics.DrawRectangle(p, e.CellBounds.X + (e.CellBounds.Width - side) \ 2, e.CellBounds.Y + (e.CellBounds.Height - side) \ 2, side, side)
+            End Using
+            e.Handled = True
+        End Sub
     End Class
 
     Public Class Guna2ContextMenuStrip

@@ -1,4 +1,5 @@
 Imports System.Threading
+Imports System.Windows.Forms
 Imports BrilaVex
 Imports Xunit
 
@@ -37,5 +38,41 @@ Public Class MonoScreensTests
         If CTTradingUi.Run(Function(f) CTTradingUi.Forms.API_YuanFu.GetHoliday()) Then Return ' 休市時段不輪詢
         ' 不呼叫任何查詢：下一個輪詢週期（30 秒）自行帶回模擬帳戶的權益
         Assert.True(WaitFor(Function(f) f.Lab_Acc_Money_NTD.Text = "1000000", 50))
+    End Sub
+    ' 滑鼠在格子上按下、放開（Mono 由視窗訊息依序呼叫的 OnMouseDown、OnMouseClick、OnMouseUp）
+    Private Shared Sub Press(grid As DataGridView, column As Integer, row As Integer)
+        Dim r = grid.GetCellDisplayRectangle(column, row, False)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+        For Each m In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            GetType(DataGridView).GetMethod(m, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, {e})
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ' 群組表第二列（非目前列）的「設」：開啟該列群組的下單參數
+    <Fact>
+    Public Sub GroupGrid_SetOnSecondRow_OpensThatRowsParameters()
+        Dim opened = CTTradingUi.Run(Function(f)
+                                         For Each g In {"點擊甲", "點擊乙"}
+                                             f.SetAddSignal(False, ("TXF," & g & "(TXF),2024/01/02 09:00:00,17000,1,0,0,3,0").Split(","c))
+                                             f.SetSelectField_Release()
+                                             f.SetDateTableAction("選取", g & "(TXF)")
+                                             f.Btn_CreatGroup.Checked = True
+                                             f.TB_CreateSingleGroupName.Text = g
+                                             f.Add_GroupData()
+                                         Next
+                                         CTTradingUi.Click(f.Btn_HomePage)
+                                         Application.DoEvents()
+                                         Dim grid = f.DataGridView_Group_Signal
+                                         Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = "點擊乙").Index
+                                         grid.CurrentCell = grid.Rows(If(row = 0, 1, 0)).Cells(1)
+                                         Press(grid, 15, row)
+                                         Dim m2 = CTTradingUi.Forms.CTTradingModule2
+                                         Dim result = m2.Visible & m2.Lab_StrategyGroupName.Text
+                                         m2.Hide() : CTTradingUi.Forms.CTOpacityScreen.Hide()
+                                         For Each a In Application.OpenForms.OfType(Of CTActionCenter)().ToList() : a.Hide() : Next
+                                         Return result
+                                     End Function)
+        Assert.Equal("True點擊乙", opened)
     End Sub
 End Class

@@ -70,7 +70,8 @@ Public Class CTTradingTests
     Public Sub ProfitReport_LoadsUserAccReport()
         Dim rows = CTTradingUi.Run(Function(f)
                                        CTTradingUi.Click(f.Btn_ProfitReport)
-                                       Return CType(CTTradingUi.Field(f, "dt_AccReport"), DataTable).Rows.Count
+                                       ' 今天的列由權益更新（券商的權益輪詢）加入，不是報表檔裡的
+                                       Return CType(CTTradingUi.Field(f, "dt_AccReport"), DataTable).Select().Count(Function(r) CDate(r("日期")) < Date.Today)
                                    End Function)
         Assert.Equal(2, rows)
     End Sub

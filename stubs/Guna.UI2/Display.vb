@@ -292,7 +292,7 @@ Namespace Guna.UI2.WinForms
         End Sub
     End Class
 
-    ' Ring of dots turning while it runs (AutoStart starts it when it is shown).
+    ' Ring of dots turning while it runs (AutoStart starts it when it is shown, and stops it when cleared).
     Public Class Guna2WinProgressIndicator
         Inherits Control
 
@@ -310,11 +310,38 @@ Namespace Guna.UI2.WinForms
         End Sub
 
         Public Property AnimationSpeed As Integer = 100
-        Public Property AutoStart As Boolean
         Public Property CircleSize As Single = 1.0F
         Public Property NumberOfCircles As Integer = 5
         Public Property ProgressColor As Color = Color.FromArgb(94, 148, 255)
         Public Property UseTransparentBackground As Boolean
+
+        ' Setting AutoStart starts or stops the ring at once.
+        Private _autoStart As Boolean
+        Public Property AutoStart As Boolean
+            Get
+                Return _autoStart
+            End Get
+            Set(value As Boolean)
+                _autoStart = value
+                _timer.Interval = Math.Max(10, AnimationSpeed)
+                _timer.Enabled = value AndAlso Visible
+                Invalidate()
+            End Set
+        End Property
+
+        ' UseTransparentBackground: the controls beneath it (later in the parent's z-order) show through.
+        Protected Overrides Sub OnPaintBackground(e As PaintEventArgs)
+            MyBase.OnPaintBackground(e)
+            If Not UseTransparentBackground OrElse Parent Is Nothing Then Return
+            For i = Parent.Controls.Count - 1 To Parent.Controls.GetChildIndex(Me) + 1 Step -1
+                Dim c = Parent.Controls(i)
+                If Not c.Visible OrElse Not c.Bounds.IntersectsWith(Bounds) OrElse c.Width <= 0 OrElse c.Height <= 0 Then Continue For
+                Using bmp As New Bitmap(c.Width, c.Height)
+                    c.DrawToBitmap(bmp, New Rectangle(Point.Empty, c.Size))
+                    e.Graphics.DrawImage(bmp, c.Left - Left, c.Top - Top)
+                End Using
+            Next
+        End Sub
 
         Protected Overrides Sub OnVisibleChanged(e As EventArgs)
             MyBase.OnVisibleChanged(e)
@@ -329,6 +356,8 @@ Namespace Guna.UI2.WinForms
         End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            ' A stopped ring draws no dots.
+            If Not _timer.Enabled Then Return
             Dim g = e.Graphics
             g.SmoothingMode = SmoothingMode.AntiAlias
             Dim n = Math.Max(1, NumberOfCircles)
@@ -352,6 +381,43 @@ Namespace Guna.UI2.WinForms
         Inherits DataGridView
 
         Public ReadOnly Property ThemeStyle As New DataGridViewThemeStyle()
+
+        ' Mono's button-down moves the current cell and may scroll the grid (even to a cell already in
+        ' view); its CellContentClick then comes at the button-up from the cell under the pointer, the
+        ' next column or row or none. As in WinForms the click belongs to the cell pressed, so the
+        ' button-up's point is moved with that cell.
+        Private _pressedCell As New Point(-1, -1)
+        Private _pressedArea As Rectangle
+
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            Dim hit = HitTest(e.X, e.Y)
+            _pressedCell = New Point(hit.ColumnIndex, hit.RowIndex)
+            _pressedArea = If(hit.Type = DataGridViewHitTestType.Cell, GetCellDisplayRectangle(hit.ColumnIndex, hit.RowIndex, False), Rectangle.Empty)
+            MyBase.OnMouseDown(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
+            If Not _pressedArea.IsEmpty AndAlso _pressedCell.X < Columns.Count AndAlso _pressedCell.Y < Rows.Count Then
+                Dim area = GetCellDisplayRectangle(_pressedCell.X, _pressedCell.Y, False)
+                If Not area.IsEmpty Then e = New MouseEventArgs(e.Button, e.Clicks, e.X + area.X - _pressedArea.X, e.Y + area.Y - _pressedArea.Y, e.Delta)
+            End If
+            _pressedArea = Rectangle.Empty
+            MyBase.OnMouseClick(e)
+        End Sub
+
+        ' Stand-in: image cells hold blank placeholder art, so each gets a faint frame to be seen and
+        ' clicked; a cell without a usable image (Mono would draw its red X) shows only the frame.
+        Protected Overrides Sub OnCellPainting(e As DataGridViewCellPaintingEventArgs)
+            MyBase.OnCellPainting(e)
+            If e.Handled OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Not TypeOf Columns(e.ColumnIndex) Is DataGridViewImageColumn Then Return
+            Dim usable = TypeOf e.FormattedValue Is Image AndAlso e.FormattedValue IsNot Columns(e.ColumnIndex).CellTemplate.DefaultNewRowValue
+            e.Paint(e.ClipBounds, If(usable, DataGridViewPaintParts.All, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground))
+            Dim side = Math.Max(4, Math.Min(e.CellBounds.Width, e.CellBounds.Height) - 10)
+            Using p As New Pen(Color.FromArgb(160, Color.Gray))
+                e.Graphics.DrawRectangle(p, e.CellBounds.X + (e.CellBounds.Width - side) \ 2, e.CellBounds.Y + (e.CellBounds.Height - side) \ 2, side, side)
+            End Using
+            e.Handled = True
+        End Sub
     End Class
 
     Public Class Guna2ContextMenuStrip

@@ -13,33 +13,10 @@ Public Class ApiYuanFuTests
         Return "YF" & Guid.NewGuid().ToString("N").Substring(0, 8).ToUpperInvariant()
     End Function
 
-    ' CTLogin 存的帳號密碼，經 SetOpenAPI 開啟 API_YuanFu 並登入
-    Private Shared Sub OpenAPI(id As String, pw As String)
-        CTTradingUi.Run(Function(f)
-                            With CTTradingUi.Forms.CTLogin
-                                .CheckBox_SkipAPI.Checked = False
-                                .Btn_Login.Text = "台新"
-                                .TB_Login_ID.Text = id
-                                .TB_Login_PW.Text = pw
-                                .SetOpenAPI()
-                            End With
-                            Return True
-                        End Function)
-    End Sub
-
     ' 替身的帳號清單（帳號-ID-憑證狀態）寫進日誌後，其後的 GW 查詢連線事件也已處理
     Private Shared Function WaitLoggedIn(id As String) As Boolean
-        Return WaitFor(Function(f) Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().Contains("期貨帳號") AndAlso r("訊息").ToString().Contains(id))) AndAlso
-               WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn)
-    End Function
-
-    Private Shared Function WaitFor(done As Func(Of CTTrading, Boolean), Optional seconds As Integer = 10) As Boolean
-        Dim deadline = DateTime.Now.AddSeconds(seconds)
-        Do
-            If CTTradingUi.Run(done) Then Return True
-            Thread.Sleep(100)
-        Loop While DateTime.Now < deadline
-        Return False
+        Return CTTradingUi.WaitFor(Function(f) Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().Contains("期貨帳號") AndAlso r("訊息").ToString().Contains(id))) AndAlso
+               CTTradingUi.WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn)
     End Function
 
     Private Shared Function Table(f As CTTrading, name As String) As DataTable
@@ -63,7 +40,7 @@ Public Class ApiYuanFuTests
     <Fact>
     Public Sub Login_ConnectsAndListsAccount()
         Dim id = NewLoginID()
-        OpenAPI(id, "pw1")
+        CTTradingUi.OpenTaishin(id, "pw1")
         Assert.True(WaitLoggedIn(id))
         Dim result = CTTradingUi.Run(Function(f)
                                          Dim api = CTTradingUi.Forms.API_YuanFu
@@ -75,7 +52,7 @@ Public Class ApiYuanFuTests
     <Fact>
     Public Sub Order_FromRouter_Fills_AndCloseOutButton_Flattens()
         Dim id = NewLoginID()
-        OpenAPI(id, "pw1")
+        CTTradingUi.OpenTaishin(id, "pw1")
         Assert.True(WaitLoggedIn(id))
         Dim symb = Symbol("MXF")
         Dim acc = CTTradingUi.Run(Function(f)
@@ -84,7 +61,7 @@ Public Class ApiYuanFuTests
                                       f.SetSendBorkerOrder(g, CShort(2), 17000.0, False)
                                       Return Table(f, "dt_Acc_List").Rows.Find(symb)
                                   End Function)
-        Assert.True(WaitFor(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}' AND 狀態='成交'").Length = 1 AndAlso CInt(acc("庫存")) = 2))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}' AND 狀態='成交'").Length = 1 AndAlso CInt(acc("庫存")) = 2))
         Dim filled = CTTradingUi.Run(Function(f)
                                          Dim o = Table(f, "dt_OrderNo").Select($"代碼='{symb}' AND 狀態='成交'")(0)
                                          Return {o("委託方式").ToString(), CDec(o("成交價格")).ToString(), CInt(o("成交數量")).ToString(), CDec(acc("均價")).ToString()}
@@ -97,14 +74,14 @@ Public Class ApiYuanFuTests
                             CTTradingUi.Forms.API_YuanFu.GetAccountOrder()
                             Return True
                         End Function)
-        Assert.True(WaitFor(Function(f) CInt(acc("庫存")) = 2 AndAlso CDec(acc("均價")) = 17000))
+        Assert.True(CTTradingUi.WaitFor(Function(f) CInt(acc("庫存")) = 2 AndAlso CDec(acc("均價")) = 17000))
 
         ' 帳戶卡片「清倉」：以範圍市價平掉全部庫存
         CTTradingUi.Run(Function(f)
                             f.SetSendBorkerOrder("清倉", acc)
                             Return True
                         End Function)
-        Assert.True(WaitFor(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}' AND 狀態='成交' AND 委託方式='範圍市價'").Length = 1 AndAlso CInt(acc("庫存")) = 0))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}' AND 狀態='成交' AND 委託方式='範圍市價'").Length = 1 AndAlso CInt(acc("庫存")) = 0))
 
         ' 刪單路由 → API_YuanFu.SetCancelOrder：已全部成交的委託，券商回覆無可刪口數
         Dim cancelLog = CTTradingUi.Run(Function(f)
@@ -117,7 +94,7 @@ Public Class ApiYuanFuTests
     <Fact>
     Public Sub AccountMoney_ShowsBalance()
         Dim id = NewLoginID()
-        OpenAPI(id, "pw1")
+        CTTradingUi.OpenTaishin(id, "pw1")
         Assert.True(WaitLoggedIn(id))
         CTTradingUi.Run(Function(f)
                             f.Lab_Acc_Money_NTD.Text = "0"
@@ -125,13 +102,13 @@ Public Class ApiYuanFuTests
                             Return True
                         End Function)
         ' 模擬帳戶入金 1,000,000，無部位
-        Assert.True(WaitFor(Function(f) f.Lab_Acc_Money_NTD.Text = "1000000"))
+        Assert.True(CTTradingUi.WaitFor(Function(f) f.Lab_Acc_Money_NTD.Text = "1000000"))
     End Sub
 
     <Fact>
     Public Sub Logout_Disconnects_OrdersNoLongerReachBroker()
         Dim id = NewLoginID()
-        OpenAPI(id, "pw1")
+        CTTradingUi.OpenTaishin(id, "pw1")
         Assert.True(WaitLoggedIn(id))
         Dim symb = Symbol("TMF")
         Dim orders = CTTradingUi.Run(Function(f)
@@ -151,8 +128,8 @@ Public Class ApiYuanFuTests
                                 CTTradingUi.Forms.CTLogin.Lab_CreateError.Text = ""
                                 Return True
                             End Function)
-            OpenAPI(NewLoginID(), "")
-            Assert.True(WaitFor(Function(f) CTTradingUi.Forms.CTLogin.Lab_CreateError.Text = "帳號或密碼輸入錯誤，請確認後重新輸入！"))
+            CTTradingUi.OpenTaishin(NewLoginID(), "")
+            Assert.True(CTTradingUi.WaitFor(Function(f) CTTradingUi.Forms.CTLogin.Lab_CreateError.Text = "帳號或密碼輸入錯誤，請確認後重新輸入！"))
             Assert.False(CTTradingUi.Run(Function(f) f.GetBrokerConnectStatus() OrElse CTTradingUi.Forms.API_YuanFu.TxConn))
         Finally
             ' 主視窗在前景時斷線會啟動自動重連計時器；測試結束時停下

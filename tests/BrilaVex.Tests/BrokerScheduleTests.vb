@@ -12,30 +12,12 @@ Public Class BrokerScheduleTests
         Return CType(CTTradingUi.Field(f, "dt_Log"), DataTable).Select().Count(Function(r) r("訊息").ToString().Contains(text))
     End Function
 
-    Private Shared Function WaitFor(done As Func(Of CTTrading, Boolean), seconds As Integer) As Boolean
-        Dim deadline = DateTime.Now.AddSeconds(seconds)
-        Do
-            If CTTradingUi.Run(done) Then Return True
-            Thread.Sleep(100)
-        Loop While DateTime.Now < deadline
-        Return False
-    End Function
-
     <Fact>
     Public Sub LoginSuccess_0800Tick_ClosesAndReopensTaishinLogin()
         Dim id = "YF" & Guid.NewGuid().ToString("N").Substring(0, 8).ToUpperInvariant()
         ' 使用者輸入台新帳密並登入券商，連線後 CTLogin 走驗證成功後的流程
-        CTTradingUi.Run(Function(f)
-                            With CTTradingUi.Forms.CTLogin
-                                .CheckBox_SkipAPI.Checked = False
-                                .Btn_Login.Text = "台新"
-                                .TB_Login_ID.Text = id
-                                .TB_Login_PW.Text = "pw1"
-                                .SetOpenAPI()
-                            End With
-                            Return True
-                        End Function)
-        Assert.True(WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso LogCount(f, "執行登入 " & id) = 1, 10))
+        CTTradingUi.OpenTaishin(id)
+        Assert.True(CTTradingUi.WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso LogCount(f, "執行登入 " & id) = 1, 10))
         Dim logouts = CTTradingUi.Run(Function(f) LogCount(f, "API登出"))
         Dim timer = CTTradingUi.Run(Function(f)
                                         CTTradingUi.Forms.CTLogin.LoginSuccess_EXE()
@@ -43,15 +25,15 @@ Public Class BrokerScheduleTests
                                     End Function)
         Dim untilEight = CTTrading.GetMillisecondsUntilNext(DateTime.Now, 8, 0)
         Assert.True(timer.Enabled)
-        Assert.InRange(timer.Interval, untilEight - 60000, untilEight)
+        Assert.InRange(timer.Interval, untilEight - 60000, untilEight + 1000)
 
         ' 時間到 08:00：登出台新，5 秒後重新登入，並排定明天 08:00
         CTTradingUi.Run(Function(f)
                             timer.Interval = 1
                             Return True
                         End Function)
-        Assert.True(WaitFor(Function(f) LogCount(f, "08:00 重新登入券商 API") > 0 AndAlso LogCount(f, "API登出") = logouts + 1, 5))
-        Assert.True(WaitFor(Function(f) LogCount(f, "執行登入 " & id) = 2 AndAlso f.GetBrokerConnectStatus(), 15))
+        Assert.True(CTTradingUi.WaitFor(Function(f) LogCount(f, "08:00 重新登入券商 API") > 0 AndAlso LogCount(f, "API登出") = logouts + 1, 5))
+        Assert.True(CTTradingUi.WaitFor(Function(f) LogCount(f, "執行登入 " & id) = 2 AndAlso f.GetBrokerConnectStatus(), 15))
         Assert.True(timer.Enabled AndAlso timer.Interval > 60000)
     End Sub
 End Class

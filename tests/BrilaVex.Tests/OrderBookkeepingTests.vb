@@ -12,26 +12,8 @@ Public Class OrderBookkeepingTests
     ' CTLogin 存的帳號密碼，經 SetOpenAPI 開啟 API_YuanFu 並登入；回傳到連線完成為止
     Private Shared Function Login() As Boolean
         Dim id = "OB" & Guid.NewGuid().ToString("N").Substring(0, 8).ToUpperInvariant()
-        CTTradingUi.Run(Function(f)
-                            With CTTradingUi.Forms.CTLogin
-                                .CheckBox_SkipAPI.Checked = False
-                                .Btn_Login.Text = "台新"
-                                .TB_Login_ID.Text = id
-                                .TB_Login_PW.Text = "pw1"
-                                .SetOpenAPI()
-                            End With
-                            Return True
-                        End Function)
-        Return WaitFor(Function(f) Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().Contains(id)) AndAlso f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn)
-    End Function
-
-    Private Shared Function WaitFor(done As Func(Of CTTrading, Boolean), Optional seconds As Integer = 15) As Boolean
-        Dim deadline = DateTime.Now.AddSeconds(seconds)
-        Do
-            If CTTradingUi.Run(done) Then Return True
-            Thread.Sleep(100)
-        Loop While DateTime.Now < deadline
-        Return False
+        CTTradingUi.OpenTaishin(id)
+        Return CTTradingUi.WaitFor(Function(f) Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().Contains(id)) AndAlso f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn)
     End Function
 
     Private Shared Function Table(f As CTTrading, name As String) As DataTable
@@ -68,7 +50,7 @@ Public Class OrderBookkeepingTests
                             f.SetSendBorkerOrder(g, CShort(1), 17000.0, False)
                             Return True
                         End Function)
-        Assert.True(WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 交易平台='CT'").Length = 1))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 交易平台='CT'").Length = 1))
         Assert.True(CTTradingUi.Run(Function(f) Table(f, "dt_Log").Select("類別='【訊號】'").Any(Function(r) r("訊息").ToString().Contains($"【交易商品 : {symb}】") AndAlso r("訊息").ToString().Contains("【策略群組 : G" & symb))))
     End Sub
 
@@ -80,8 +62,8 @@ Public Class OrderBookkeepingTests
                             f.SetSendBorkerOrder(NewGroupRow(f, symb, 2), CShort(1), 1.0, False)   ' 買價遠低於市價：預掛
                             Return True
                         End Function)
-        Assert.True(WaitFor(Function(f) Orders(f, symb, "狀態='預掛' AND ROD確認=True").Length = 1))
-        Assert.True(WaitFor(Function(f) Orders(f, symb, "狀態='刪單'").Length = 1))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb, "狀態='預掛' AND ROD確認=True").Length = 1))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb, "狀態='刪單'").Length = 1))
     End Sub
 
     <Fact>
@@ -92,7 +74,7 @@ Public Class OrderBookkeepingTests
                             f.SetSendBorkerOrder(NewGroupRow(f, symb, 3), CShort(1), 1.0, False)
                             Return True
                         End Function)
-        Assert.True(WaitFor(Function(f) Orders(f, symb, "狀態='刪單'").Length = 1 AndAlso Orders(f, symb, "狀態='成交' AND 委託方式='範圍市價' AND 交易平台='CT'").Length = 1, 20))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb, "狀態='刪單'").Length = 1 AndAlso Orders(f, symb, "狀態='成交' AND 委託方式='範圍市價' AND 交易平台='CT'").Length = 1, 20))
     End Sub
 
     <Fact>
@@ -104,7 +86,7 @@ Public Class OrderBookkeepingTests
                                         Return Orders(f, symb, "狀態='建置' AND 交易平台='CT'").Length
                                     End Function)
         Assert.Equal(1, built)
-        Assert.True(WaitFor(Function(f) Orders(f, symb).Length = 0 AndAlso Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().StartsWith(symb & "【委託時間") AndAlso r("訊息").ToString().EndsWith("委託失敗")), 20))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb).Length = 0 AndAlso Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().StartsWith(symb & "【委託時間") AndAlso r("訊息").ToString().EndsWith("委託失敗")), 20))
     End Sub
 
     <Fact>
@@ -118,12 +100,12 @@ Public Class OrderBookkeepingTests
                                       f.SetSendBorkerOrder("補單", a)
                                       Return a
                                   End Function)
-        Assert.True(WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 同步補單=True AND 交易平台='CT'").Length = 1 AndAlso CInt(acc("庫存")) = 2))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 同步補單=True AND 交易平台='CT'").Length = 1 AndAlso CInt(acc("庫存")) = 2))
         CTTradingUi.Run(Function(f)
                             f.SetSendBorkerOrder("清倉", acc)
                             Return True
                         End Function)
-        Assert.True(WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 資控清倉=True").Length = 1 AndAlso CInt(acc("庫存")) = 0))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 資控清倉=True").Length = 1 AndAlso CInt(acc("庫存")) = 0))
     End Sub
 
     <Fact>
@@ -134,7 +116,7 @@ Public Class OrderBookkeepingTests
                             f.SetSendBorkerOrder_Change(True, NewGroupRow(f, symb), CShort(1))
                             Return True
                         End Function)
-        Assert.True(WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 市價轉倉=True").Length = 1 AndAlso CInt(Table(f, "dt_Acc_List").Rows.Find(symb)("庫存")) = 1))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 市價轉倉=True").Length = 1 AndAlso CInt(Table(f, "dt_Acc_List").Rows.Find(symb)("庫存")) = 1))
         CTTradingUi.Run(Function(f)
                             Dim s = Table(f, "dt_ChangeSettlement").NewRow()
                             s("市場") = "TF" : s("交易所") = "TAIFEX" : s("商品") = "TMF" : s("舊倉代碼") = symb : s("舊倉月份") = Date.Today.ToString("yyyyMM")
@@ -142,6 +124,6 @@ Public Class OrderBookkeepingTests
                             f.SetSendBorkerOrder_ChangeNew(False, s, CShort(-1))
                             Return True
                         End Function)
-        Assert.True(WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 市價轉倉=True").Length = 2 AndAlso CInt(Table(f, "dt_Acc_List").Rows.Find(symb)("庫存")) = 0))
+        Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 市價轉倉=True").Length = 2 AndAlso CInt(Table(f, "dt_Acc_List").Rows.Find(symb)("庫存")) = 0))
     End Sub
 End Class

@@ -87,6 +87,8 @@ Friend NotInheritable Class CTTradingUi
     Private Shared Sub EnsureLoggedIn()
         If LoggedIn IsNot Nothing AndAlso LoggedIn Is Forms.CTTrading Then Return
         StartError = Nothing
+        ' 程式重新啟動（上一個測試結束了主視窗）：繫結舊主視窗資料表的異常訊號清單也重新建立
+        If LoggedIn IsNot Nothing Then Forms.CTTradingViewErrorSignal = Nothing
         ' 淨值報表檔在主視窗建立前就位（Load 時讀取 DB\UserAccReport）
         Dim db = Directory.CreateDirectory(Path.Combine(Application.StartupPath, "DB")).FullName
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", "UserAccReport"), Path.Combine(db, "UserAccReport"), True)
@@ -169,6 +171,30 @@ Friend NotInheritable Class CTTradingUi
     ''' <summary>主視窗的私有欄位（資料表、旗標）。</summary>
     Friend Shared Function Field(f As CTTrading, name As String) As Object
         Return GetType(CTTrading).GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)
+    End Function
+
+    ''' <summary>使用者在 CTLogin 填入台新帳密，經 SetOpenAPI 開啟 API_YuanFu 並登入（替身中第一次使用的密碼即為該帳號密碼）。</summary>
+    Friend Shared Sub OpenTaishin(id As String, Optional pw As String = "pw1")
+        Run(Function(f)
+                With Forms.CTLogin
+                    .CheckBox_SkipAPI.Checked = False
+                    .Btn_Login.Text = "台新"
+                    .TB_Login_ID.Text = id
+                    .TB_Login_PW.Text = pw
+                    .SetOpenAPI()
+                End With
+                Return True
+            End Function)
+    End Sub
+
+    ''' <summary>在 UI 執行緒上反覆檢查，直到成立或逾時。</summary>
+    Friend Shared Function WaitFor(done As Func(Of CTTrading, Boolean), Optional seconds As Integer = 15) As Boolean
+        Dim deadline = DateTime.Now.AddSeconds(seconds)
+        Do
+            If Run(done) Then Return True
+            Thread.Sleep(100)
+        Loop While DateTime.Now < deadline
+        Return False
     End Function
 
     Friend Shared Sub Click(button As Control)

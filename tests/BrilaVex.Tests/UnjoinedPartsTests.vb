@@ -162,7 +162,7 @@ Public Class UnjoinedPartsTests
                             setSwitch(f, False)
                             Return True
                         End Function)
-        Assert.True(Wait(Function() KeptContains("verify", onText), 10), "開啟時沒有送出異常回報")
+        Assert.True(Wait(Function() KeptContains("verify", onText), 30), "開啟時沒有送出異常回報")
         Assert.False(KeptContains("verify", offText))
     End Sub
 

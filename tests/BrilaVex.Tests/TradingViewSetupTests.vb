@@ -32,8 +32,15 @@ Public Class TradingViewSetupTests
         f.UpDown_OrderQty.Value = 2
         CTTradingUi.Click(f.Btn_CreateTVsignal)
         For i = 1 To 20 : Application.DoEvents() : Thread.Sleep(10) : Next
-        CTTradingUi.Click(f.Btn_Strategy_ReStart)
+        ReStartSignals(f)
+    End Sub
+
+    ' 重新讀取訊號資料夾：讀取中（剛啟動的主視窗仍在讀）按下會被略過，所以等讀取結束再按，並等這次讀完
+    Private Shared Sub ReStartSignals(f As CTTrading)
         Dim deadline = Date.Now.AddSeconds(10)
+        Do While f.BackgroundWorker1.IsBusy AndAlso Date.Now < deadline : Application.DoEvents() : Thread.Sleep(10) : Loop
+        CTTradingUi.Click(f.Btn_Strategy_ReStart)
+        deadline = Date.Now.AddSeconds(10)
         Do
             Application.DoEvents() : Thread.Sleep(10)
         Loop While f.BackgroundWorker1.IsBusy AndAlso Date.Now < deadline
@@ -163,12 +170,7 @@ Public Class TradingViewSetupTests
                                         BrilaVex.My.MySettings.Default.AddStrategy_Path = folder
                                         CTTradingUi.Click(f.Btn_StrategyPage)
                                         f.TB_SignalPath.Text = folder
-                                        CTTradingUi.Click(f.Btn_Strategy_ReStart)
-                                        Dim deadline = Date.Now.AddSeconds(10)
-                                        Do
-                                            Application.DoEvents() : Thread.Sleep(10)
-                                        Loop While f.BackgroundWorker1.IsBusy AndAlso Date.Now < deadline
-                                        For i = 1 To 10 : Application.DoEvents() : Next
+                                        ReStartSignals(f)
                                         f.TabControl_SignalSetup.SelectTab("訊號設定1")
                                         CTTradingUi.Click(f.Btn_ErrorSignalSetup1)
                                         Dim grid = CTTradingUi.Forms.CTTradingViewErrorSignal.DataGridView_StrategyList

@@ -40,9 +40,11 @@ Public Class CTTradingSetupTests
 
     ''' <summary>下一個強制回應視窗（資料夾選取、訊息框）出現時交給 answer 處理；answer 負責關閉它。</summary>
     Private Shared Sub OnModal(answer As Action(Of Form))
+        ' 之前已開著的強制回應視窗（其他流程留下的）不算，只回應這之後開啟的
+        Dim before = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToList()
         Dim t As New Windows.Forms.Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
-                               Dim m = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Modal AndAlso x.Visible)
+                               Dim m = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso Not before.Contains(x))
                                If m Is Nothing Then Return
                                t.Stop() : t.Dispose()
                                answer(m)

@@ -7,24 +7,25 @@ Imports Xunit
 <Collection("CTTrading")>
 Public Class CTLoginTests
 
-    ' 程式啟動：主表單 CTTrading 的 Load 顯示 CTLogin，CTLogin_Shown 隱藏 CTTrading（在共用的 UI 執行緒上）
-    Private Shared Function StartProgram() As CTLogin
+    ' 程式啟動：主表單 CTTrading 的 Load 顯示 CTLogin，CTLogin_Shown 隱藏 CTTrading（在共用的 UI 執行緒上）；
+    ' skipUpdatePrompt 時驗證主機替身公告的版本視為已提示過
+    Friend Shared Function StartProgram(Optional skipUpdatePrompt As Boolean = True) As CTLogin
         ' 共用執行緒上已登入的主視窗與登入視窗先釋放，從未登入的程式開始
         EndProgram()
         Dim forms = CTTradingUi.Forms
-        CTTradingUi.SkipUpdatePrompt()
+        If skipUpdatePrompt Then CTTradingUi.SkipUpdatePrompt()
         forms.CTTrading.Show()
         PumpUntil(Function() forms.CTLogin.Visible AndAlso Not forms.CTTrading.Visible, 20)
         Return forms.CTLogin
     End Function
 
-    Private Shared Sub EndProgram()
+    Friend Shared Sub EndProgram()
         Dim forms = CTTradingUi.Forms
         forms.CTLogin = Nothing
         forms.CTTrading = Nothing
     End Sub
 
-    Private Shared Sub PumpUntil(done As Func(Of Boolean), seconds As Integer)
+    Friend Shared Sub PumpUntil(done As Func(Of Boolean), seconds As Integer)
         Dim deadline = DateTime.Now.AddSeconds(seconds)
         While Not done() AndAlso DateTime.Now < deadline
             Application.DoEvents()
@@ -33,7 +34,7 @@ Public Class CTLoginTests
     End Sub
 
     ' 驗證主機送來的訊框，交給 CTLogin 的 websocket 訊息處理
-    Private Shared Sub ReceiveHostFrame(login As CTLogin, frame As String)
+    Friend Shared Sub ReceiveHostFrame(login As CTLogin, frame As String)
         GetType(CTLogin).GetMethod("Websocket_MessageReceived", BindingFlags.Instance Or BindingFlags.NonPublic).
             Invoke(login, New Object() {Nothing, New MessageReceivedEventArgs(frame)})
     End Sub

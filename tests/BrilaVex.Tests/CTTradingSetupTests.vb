@@ -54,8 +54,7 @@ Public Class CTTradingSetupTests
 
     ' 訊息框：標題與內文，然後按確定關閉
     Private Shared Sub ReadAndClose(m As Form, seen As List(Of String))
-        Dim body = m.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        seen.Add(m.Text & "|" & If(body Is Nothing, "", CStr(body.GetValue(m))))
+        seen.Add(m.Text & "|" & If(MessageBoxCloser.MessageText(m), ""))
         m.Close()
     End Sub
 

@@ -1,9 +1,7 @@
 Imports System.Net.Http
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports BrilaVex
 Imports Newtonsoft.Json.Linq
-Imports WebSocket4Net
 Imports Xunit
 
 ''' <summary>
@@ -11,27 +9,6 @@ Imports Xunit
 ''' </summary>
 <Collection("CTTrading")>
 Public Class UpdatePolicyTests
-
-    ' 程式啟動到登入畫面（CTTrading 的 Load 顯示 CTLogin），在共用的 UI 執行緒上
-    Private Shared Function StartProgram() As CTLogin
-        EndProgram()
-        CTTradingUi.Forms.CTTrading.Show()
-        PumpUntil(Function() CTTradingUi.Forms.CTLogin.Visible AndAlso Not CTTradingUi.Forms.CTTrading.Visible, 20)
-        Return CTTradingUi.Forms.CTLogin
-    End Function
-
-    Private Shared Sub EndProgram()
-        CTTradingUi.Forms.CTLogin = Nothing
-        CTTradingUi.Forms.CTTrading = Nothing
-    End Sub
-
-    Private Shared Sub PumpUntil(done As Func(Of Boolean), seconds As Integer)
-        Dim deadline = DateTime.Now.AddSeconds(seconds)
-        While Not done() AndAlso DateTime.Now < deadline
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-    End Sub
 
     Private Shared Function FindControl(parent As Control, text As String) As Control
         For Each c As Control In parent.Controls
@@ -52,7 +29,7 @@ Public Class UpdatePolicyTests
     Public Sub RequiredPolicy_UpdateNowOrCountdown_StartsUpdater(clickUpdateNow As Boolean)
         CTTradingUi.OnUi(Sub()
                              Try
-                                 Dim login = StartProgram()
+                                 Dim login = CTLoginTests.StartProgram(skipUpdatePrompt:=False)
                                  CTTradingUi.Messages.Clear()
                                  Dim prompted As String = Nothing
                                  Using watcher As New Timer With {.Interval = 200}
@@ -64,10 +41,10 @@ Public Class UpdatePolicyTests
                                                                   If clickUpdateNow Then CTTradingUi.Click(FindControl(prompt, "立即更新"))
                                                               End Sub
                                      watcher.Start()
-                                     GetType(CTLogin).GetMethod("Websocket_MessageReceived", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(login, New Object() {Nothing, New MessageReceivedEventArgs(
-                                         "CTPro更新政策|{""productId"":""fenvodex"",""latestVersion"":""4.1.90"",""minimumVersion"":""4.1.85"",""enforcement"":""required"",""notes"":""測試"",""updateSource"":""zalrerel""}")})
+                                     CTLoginTests.ReceiveHostFrame(login,
+                                         "CTPro更新政策|{""productId"":""fenvodex"",""latestVersion"":""4.1.90"",""minimumVersion"":""4.1.85"",""enforcement"":""required"",""notes"":""測試"",""updateSource"":""zalrerel""}")
                                  End Using
-                                 PumpUntil(Function() CTTradingUi.Messages.Count > 0, 5)
+                                 CTLoginTests.PumpUntil(Function() CTTradingUi.Messages.Count > 0, 5)
 
                                  Assert.Equal("需要更新 v4.1.90", prompted)
                                  Assert.Contains(CTTradingUi.Messages, Function(m) m.StartsWith("更新程式無法啟動|無法準備正式更新程式"))
@@ -76,7 +53,7 @@ Public Class UpdatePolicyTests
                              Finally
                                  ' 已達目標版本時程式自己清除更新嘗試紀錄
                                  ElvaLiaAttemptStore.EvaluateRequiredUpdate("v4.1.90", "v4.1.90", "4.1.85")
-                                 EndProgram()
+                                 CTLoginTests.EndProgram()
                              End Try
                          End Sub)
     End Sub
@@ -97,12 +74,12 @@ Public Class UpdatePolicyTests
                                                                   prompt.Close()
                                                               End Sub
                                      watcher.Start()
-                                     Dim login = StartProgram()
-                                     PumpUntil(Function() False, 5)
+                                     Dim login = CTLoginTests.StartProgram(skipUpdatePrompt:=False)
+                                     CTLoginTests.PumpUntil(Function() False, 5)
                                      Assert.NotEqual("已釋出最新版本", login.Btn_Version.Text)
                                  End Using
                              Finally
-                                 EndProgram()
+                                 CTLoginTests.EndProgram()
                              End Try
                          End Sub)
         Assert.Null(prompted)

@@ -38,17 +38,11 @@ Public Class FenvoDexJobsTests
 
     <Fact>
     Public Sub Fubon_StrategyOrderGoesThroughTheRouterAndFills()
-        Dim certDir = Directory.CreateDirectory(Path.Combine(Path.GetPathRoot(Path.GetTempPath()), "CAFubon", "F123456789")).FullName
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", "F123456789.pfx"), Path.Combine(certDir, "F123456789.pfx"), True)
         Run(Function()
                 Click(Forms.CTLogin.Btn_FubonNeo)
-                Forms.CTLogin.TB_Login_ID.Text = "F123456789"
-                Forms.CTLogin.TB_Login_PW.Text = "pw-1234"
-                Forms.CTLogin.CheckBox_SkipAPI.Checked = False
-                Forms.CTLogin.Pn_Login.Visible = False
-                Forms.CTLogin.LoginSuccess(New String() {"驗證成功", "測試", "0900000000", "t@example.com", "x", "一般", "2099/12/31"})
                 Return True
             End Function)
+        FubonBrokerTests.LogInFubon()
         Assert.True(WaitFor(Function() Forms.CTTrading.CircleBtn_Broker.Text = "富邦" AndAlso Forms.API_FubonNeo.GetAccountCode() <> "", 30), LastLog(20))
         ' 策略部位變動的下單入口（CTTrading.SetQtyChange 呼叫的路由）
         Run(Function()

@@ -13,20 +13,13 @@ Imports FenvoDex.Tests.FenvoDexUi
 Public Class FubonBrokerTests
     Private Const UserId As String = "F123456789"
 
-    <Fact>
-    Public Sub SwitchToFubonLogInListOrderAndEquity()
+    ''' <summary>
+    ''' 已切換到富邦的登入畫面：憑證就位後，做驗證成功後 CTLogin 做的事（登入面板隱藏時 LoginSuccess 開啟券商視窗並登入）。
+    ''' </summary>
+    Friend Shared Sub LogInFubon()
         ' 憑證：程式找 C:\CAFubon\{ID}\{ID}.pfx，這裡是 /CAFubon/{ID}/{ID}.pfx
         Dim certDir = Directory.CreateDirectory(Path.Combine(Path.GetPathRoot(Path.GetTempPath()), "CAFubon", UserId)).FullName
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", UserId & ".pfx"), Path.Combine(certDir, UserId & ".pfx"), True)
-
-        Run(Function()
-                Dim login = Forms.CTLogin
-                Click(login.Btn_FubonNeo)
-                Return True
-            End Function)
-        Assert.Equal("富邦", Run(Function() Forms.CTLogin.Btn_Login.Text))
-
-        ' 驗證成功後 CTLogin 做的事（登入面板隱藏時 LoginSuccess 開啟券商視窗並登入）
         Run(Function()
                 Forms.CTLogin.TB_Login_ID.Text = UserId
                 Forms.CTLogin.TB_Login_PW.Text = "pw-1234"
@@ -35,6 +28,18 @@ Public Class FubonBrokerTests
                 Forms.CTLogin.LoginSuccess(New String() {"驗證成功", "測試", "0900000000", "t@example.com", "x", "一般", "2099/12/31"})
                 Return True
             End Function)
+    End Sub
+
+    <Fact>
+    Public Sub SwitchToFubonLogInListOrderAndEquity()
+        Run(Function()
+                Dim login = Forms.CTLogin
+                Click(login.Btn_FubonNeo)
+                Return True
+            End Function)
+        Assert.Equal("富邦", Run(Function() Forms.CTLogin.Btn_Login.Text))
+
+        LogInFubon()
 
         Assert.True(WaitFor(Function() Forms.CTTrading.Cmb_Broker_Acc.Items.Count > 0 AndAlso Forms.CTTrading.GetBrokerConnectStatus(), 30), "富邦帳號沒有列出：" & Run(Function() $"err={Forms.CTLogin.Lab_CreateError.Text} id={Field(Forms.API_FubonNeo, "loginUserId")} run={Field(Forms.API_FubonNeo, "isLoginRunning")}") & " " & LastLog())
         Dim account = Run(Function() Forms.CTTrading.Cmb_Broker_Acc.Text)

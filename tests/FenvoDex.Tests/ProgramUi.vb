@@ -34,7 +34,7 @@ Friend NotInheritable Class FenvoDexUi
                                 Catch ex As Exception
                                     StartError = ex
                                 End Try
-                                StartDialogCloser()
+                                MessageBoxCloser.Start()
                                 Ready.Set()
                                 Application.Run()
                             End Sub)
@@ -46,36 +46,8 @@ Friend NotInheritable Class FenvoDexUi
         Return True
     End Function
 
-    ''' <summary>測試中自動關閉的訊息框（標題|內文），依出現順序；在 UI 執行緒上寫入。</summary>
-    Friend Shared ReadOnly Messages As New List(Of String)
-    ' 訊息框第一次被看到的時間：測試自己的處理常式（每 100 ms 檢查）先處理，開了 300 ms 以上才由這裡關閉
-    Private Shared ReadOnly SeenAt As New Dictionary(Of Form, Date)
-
-    ''' <summary>
-    ''' UI 執行緒上的計時器：強制回應的訊息框（Guna2MessageDialog 替身的 MessageBox 等）開啟後記下內容並關閉。
-    ''' 程式照常彈出訊息框（SetMessageDialog 在關閉後清除 isDialogOpen），測試不會卡在對話框上。
-    ''' </summary>
-    Private Shared Sub StartDialogCloser()
-        Dim t As New Windows.Forms.Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim open = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible AndAlso MessageText(x) IsNot Nothing).ToList()
-                               For Each gone In SeenAt.Keys.Except(open).ToList() : SeenAt.Remove(gone) : Next
-                               For Each m In open
-                                   If Not SeenAt.ContainsKey(m) Then SeenAt(m) = Date.Now : Continue For
-                                   If (Date.Now - SeenAt(m)).TotalMilliseconds < 300 Then Continue For
-                                   SeenAt.Remove(m)
-                                   Messages.Add(m.Text & "|" & MessageText(m))
-                                   m.Close()
-                               Next
-                           End Sub
-        t.Start()
-    End Sub
-
-    ' Mono 的訊息框表單把內文放在 msgbox_text；不是訊息框時為 Nothing
-    Private Shared Function MessageText(m As Form) As String
-        Dim body = m.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        Return If(body Is Nothing, Nothing, If(CStr(body.GetValue(m)), ""))
-    End Function
+    ''' <summary>測試中自動關閉的訊息框（標題|內文），依出現順序（MessageBoxCloser）。</summary>
+    Friend Shared ReadOnly Messages As List(Of String) = MessageBoxCloser.Messages
 
     ''' <summary>與程式啟動相同：主視窗 CTTrading 載入時顯示 CTLogin，之後主視窗隱藏。在 UI 執行緒上呼叫。</summary>
     Private Shared Sub EnsureMainShown()

@@ -10,6 +10,21 @@ Imports Guna.UI2.WinForms.Enums
 
 Namespace Guna.UI2.WinForms
 
+    ' Stand-in: controls whose art is a blank placeholder get a faint frame, filled while hovered,
+    ' pressed or checked, so that they can be seen and clicked.
+    Friend Module PlaceholderFrame
+        Friend Sub Paint(g As Graphics, r As Rectangle, round As Boolean, filled As Boolean, pressed As Boolean)
+            If filled OrElse pressed Then
+                Using fill As New SolidBrush(Color.FromArgb(If(pressed, 90, 50), Color.SteelBlue))
+                    If round Then g.FillEllipse(fill, r) Else g.FillRectangle(fill, r)
+                End Using
+            End If
+            Using p As New Pen(Color.FromArgb(160, Color.Gray))
+                If round Then g.DrawEllipse(p, r) Else g.DrawRectangle(p, r)
+            End Using
+        End Sub
+    End Module
+
     ' Common part of the text buttons: colours by state, image, text placement and check mode.
     Public MustInherit Class Guna2ButtonBase
         Inherits Button
@@ -180,14 +195,7 @@ Namespace Guna.UI2.WinForms
                 ElseIf fill1.A = 0 AndAlso String.IsNullOrEmpty(Text) Then
                     ' Stand-in: an image-only button on a transparent fill would be invisible with blank
                     ' placeholder art, so it gets the same faint frame as Guna2ImageButton.
-                    If st IsNot Nothing OrElse _pressed Then
-                        Using fill As New SolidBrush(Color.FromArgb(If(_pressed, 90, 50), Color.SteelBlue))
-                            If IsRound() Then g.FillEllipse(fill, r) Else g.FillRectangle(fill, r)
-                        End Using
-                    End If
-                    Using p As New Pen(Color.FromArgb(160, Color.Gray))
-                        If IsRound() Then g.DrawEllipse(p, r) Else g.DrawRectangle(p, r)
-                    End Using
+                    PlaceholderFrame.Paint(g, r, IsRound(), st IsNot Nothing, _pressed)
                 End If
             End If
             Dim textLeft As Integer = 0
@@ -347,12 +355,7 @@ Namespace Guna.UI2.WinForms
             Dim g = e.Graphics
             ' Stand-in: with blank placeholder art an image-only button would be invisible, so a faint
             ' frame is drawn, filled on hover, press or check.
-            If _hover OrElse _pressed OrElse _checked Then
-                Using fill As New SolidBrush(Color.FromArgb(If(_pressed, 90, 50), Color.SteelBlue))
-                    g.FillRectangle(fill, ClientRectangle)
-                End Using
-            End If
-            ControlPaint.DrawBorder(g, ClientRectangle, Color.FromArgb(160, Color.Gray), ButtonBorderStyle.Solid)
+            PlaceholderFrame.Paint(g, New Rectangle(0, 0, Width - 1, Height - 1), False, _hover OrElse _checked, _pressed)
             If img IsNot Nothing Then
                 Dim state = g.Save()
                 g.TranslateTransform(Width / 2.0F + off.X, Height / 2.0F + off.Y)

@@ -413,9 +413,7 @@ Namespace Guna.UI2.WinForms
             Dim usable = TypeOf e.FormattedValue Is Image AndAlso e.FormattedValue IsNot Columns(e.ColumnIndex).CellTemplate.DefaultNewRowValue
             e.Paint(e.ClipBounds, If(usable, DataGridViewPaintParts.All, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground))
             Dim side = Math.Max(4, Math.Min(e.CellBounds.Width, e.CellBounds.Height) - 10)
-            Using p As New Pen(Color.FromArgb(160, Color.Gray))
-                e.Graphics.DrawRectangle(p, e.CellBounds.X + (e.CellBounds.Width - side) \ 2, e.CellBounds.Y + (e.CellBounds.Height - side) \ 2, side, side)
-            End Using
+            PlaceholderFrame.Paint(e.Graphics, New Rectangle(e.CellBounds.X + (e.CellBounds.Width - side) \ 2, e.CellBounds.Y + (e.CellBounds.Height - side) \ 2, side, side), False, False, False)
             e.Handled = True
         End Sub
     End Class

@@ -171,6 +171,13 @@ Public Class TradingViewSetupTests
                                         CTTradingUi.Click(f.Btn_StrategyPage)
                                         f.TB_SignalPath.Text = folder
                                         ReStartSignals(f)
+                                        ' 讀取方式切換可能另排了一次讀取：等異常清單列出這個檔案，沒有就再按一次重新讀取
+                                        For attempt = 1 To 2
+                                            Dim until = Date.Now.AddSeconds(5)
+                                            Do Until f.GetErrorStrategyDate().Rows.Find("格式錯") IsNot Nothing OrElse Date.Now > until : Application.DoEvents() : Thread.Sleep(10) : Loop
+                                            If f.GetErrorStrategyDate().Rows.Find("格式錯") IsNot Nothing Then Exit For
+                                            ReStartSignals(f)
+                                        Next
                                         f.TabControl_SignalSetup.SelectTab("訊號設定1")
                                         CTTradingUi.Click(f.Btn_ErrorSignalSetup1)
                                         Dim grid = CTTradingUi.Forms.CTTradingViewErrorSignal.DataGridView_StrategyList

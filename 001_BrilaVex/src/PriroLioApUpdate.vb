@@ -182,6 +182,7 @@ Module CtSystemApUpdate
                 If Not String.Equals(actualSha, expectedSha, StringComparison.OrdinalIgnoreCase) Then
                     resultOutput.Success = False
                     resultOutput.Message = "SHA-256 驗證失敗：" & fileName
+                    File.Delete(targetFilePath)
                     Return resultOutput
                 End If
 

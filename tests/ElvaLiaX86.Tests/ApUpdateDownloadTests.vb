@@ -36,7 +36,7 @@ Public Class ApUpdateDownloadTests
     End Sub
 
     <Fact>
-    Public Sub Hash_mismatch_fails_and_lists_no_file()
+    Public Sub Hash_mismatch_fails_and_leaves_no_file()
         Host.Files("/api/ap/updates/download/BrilaVex/4.1.31/BrilaVex.exe") = NewExe
         SetRelease("BrilaVex.exe", "https://update-prod.example/api/ap/updates/download/BrilaVex/4.1.31/BrilaVex.exe", Sha256Hex(Encoding.ASCII.GetBytes("other")))
 
@@ -45,6 +45,7 @@ Public Class ApUpdateDownloadTests
         Assert.False(r.Success)
         Assert.Equal("SHA-256 驗證失敗：BrilaVex.exe", r.Message)
         Assert.Empty(r.DownloadFiles)
+        Assert.False(File.Exists(Path.Combine(DownDir, "BrilaVex.exe")))
     End Sub
 
     <Theory>

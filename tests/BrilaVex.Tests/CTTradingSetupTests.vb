@@ -6,7 +6,7 @@ Imports Xunit
 
 ''' <summary>
 ''' CTTrading 登入後的設定工作：策略檔讀取（10）、訊號與群組設定（11）、群組策略清單與群組清單（13）、
-''' 日誌日期與上傳（18）、診斷 / OP 跟訊開關、評分、說明視窗（28），經由主視窗自己的按鈕、選單與計時器執行。
+''' 日誌日期與上傳（18）、下單設定的分頁按鈕（19）、診斷 / OP 跟訊開關、評分、說明視窗（28），經由主視窗自己的按鈕、選單與計時器執行。
 ''' </summary>
 <Collection("CTTrading")>
 Public Class CTTradingSetupTests
@@ -306,6 +306,31 @@ Public Class CTTradingSetupTests
                                          Return r
                                      End Function)
         Assert.Equal({"昨日存檔日誌", "[]", "日誌上傳True", "問題回報False", "True,True,True"}, result)
+    End Sub
+
+    ' 19. 下單設定：群組的「設」開啟下單設定，四個分頁按鈕各自開啟自己的分頁；按鈕是其位置上最上層的控制項（可點到），標記在所按的按鈕上方
+    <Fact>
+    Public Sub OrderSetup_TabButtons_OpenTheirTabs()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         f.SetAddSignal(False, Line("分頁甲(TXF)", 1).Split(","c))
+                                         f.SetSelectField_Release()
+                                         f.SetDateTableAction("選取", "分頁甲(TXF)")
+                                         f.Btn_CreatGroup.Checked = True
+                                         f.TB_CreateSingleGroupName.Text = "分頁群組"
+                                         f.Add_GroupData()
+                                         CellClick(f.DataGridView_Group_Signal, 15, "分頁群組", 1)
+                                         Dim m = CTTradingUi.Forms.CTTradingModule2
+                                         Dim r As New List(Of String)
+                                         For Each b In {m.Btn_OrderSetup_Qty, m.Btn_OrderSetup_Type, m.Btn_OrderSetup_Settlement, m.Btn_OrderSetup_Symb}
+                                             CTTradingUi.Click(b)
+                                             Dim marker = m.CircleBtn_OrderSetup.Bounds
+                                             r.Add(m.TabControl_OrderSetup.SelectedTab.Name & " " & (m.GetChildAtPoint(New Drawing.Point(b.Left + b.Width \ 2, b.Top + b.Height \ 2)) Is b) &
+                                                   (m.ClientRectangle.Contains(b.Bounds) AndAlso marker.Top < b.Top AndAlso marker.Left > b.Left AndAlso marker.Right < b.Right))
+                                         Next
+                                         m.Hide() : CTTradingUi.Forms.CTOpacityScreen.Hide()
+                                         Return r
+                                     End Function)
+        Assert.Equal({"下單口數設定 TrueTrue", "下單方式設定 TrueTrue", "下單換倉設定 TrueTrue", "下單商品設定 TrueTrue"}, result)
     End Sub
 
     ' 28. 診斷與 OP 跟訊開關（關閉時回到帳戶明細）、評分固定值、說明視窗

@@ -382,6 +382,11 @@ Namespace Guna.UI2.WinForms
 
         Public ReadOnly Property ThemeStyle As New DataGridViewThemeStyle()
 
+        ' A click selects the whole row: the designers hide the row headers and leave the mode unset.
+        Public Sub New()
+            SelectionMode = DataGridViewSelectionMode.FullRowSelect
+        End Sub
+
         ' Mono's button-down moves the current cell and may scroll the grid (even to a cell already in
         ' view); its CellContentClick then comes at the button-up from the cell under the pointer, the
         ' next column or row or none. As in WinForms the click belongs to the cell pressed, so the

@@ -65,7 +65,7 @@ Namespace Guna.UI2.WinForms.Helpers
 
     ' Binds a scroll bar to a scrollable panel (vertical for a VScrollBar, horizontal otherwise).
     Public Class PanelScrollHelper
-        Implements IDisposable
+        Implements IDisposable, IMessageFilter
 
         Private ReadOnly _panel As ScrollableControl
         Private ReadOnly _bar As ScrollBar
@@ -87,14 +87,40 @@ Namespace Guna.UI2.WinForms.Helpers
             AddHandler _panel.Resize, AddressOf ContentChanged
             AddHandler _panel.ControlAdded, AddressOf ContentChanged
             AddHandler _panel.ControlRemoved, AddressOf ContentChanged
+            If _vertical Then Application.AddMessageFilter(Me)
             UpdateScrollBar()
         End Sub
+
+        ' Windows turns the wheel to the window under the pointer, Mono to the focused control: a wheel
+        ' turned over the panel while its form has the focus moves the bar.
+        Private Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            If m.Msg <> &H20A OrElse Not _bar.Visible OrElse Not _panel.Visible Then Return False
+            Dim focused = Control.FromHandle(m.HWnd)
+            If focused Is Nothing OrElse focused.FindForm() IsNot _panel.FindForm() OrElse Not _panel.RectangleToScreen(_panel.ClientRectangle).Contains(Control.MousePosition) Then Return False
+            Dim notches = CInt(m.WParam.ToInt64() << 32 >> 48) \ 120
+            _bar.Value = Math.Max(_bar.Minimum, Math.Min(_bar.Maximum - _bar.LargeChange + 1, _bar.Value - notches * _bar.SmallChange))
+            Return True
+        End Function
 
         Public Sub UpdateScrollBar()
             If _busy OrElse _disposed OrElse _panel.IsDisposed OrElse _bar.IsDisposed Then Return
             _busy = True
             Try
+                ' Mono leaves DisplayRectangle at the client size when the children are anchored to the
+                ' bottom or right (the cards of a flow panel); their extent becomes the panel's scroll
+                ' minimum so that the panel (its wheel too) scrolls to the last child.
+                Dim p = _panel.AutoScrollPosition
+                Dim extent = 0
+                For Each c As Control In _panel.Controls
+                    If c.Visible Then extent = Math.Max(extent, If(_vertical, c.Bottom + c.Margin.Bottom - p.Y, c.Right + c.Margin.Right - p.X))
+                Next
+                _panel.AutoScrollMinSize = If(_vertical, New Size(_panel.AutoScrollMinSize.Width, extent), New Size(extent, _panel.AutoScrollMinSize.Height))
                 Dim d = _panel.DisplayRectangle
+                ' The bar lies over the panel's edge; the designers leave it loosely beside the panel.
+                If _bar.Parent Is _panel.Parent Then
+                    If _vertical Then _bar.SetBounds(_panel.Right - _bar.Width, _panel.Top, _bar.Width, _panel.Height) Else _bar.SetBounds(_panel.Left, _panel.Bottom - _bar.Height, _panel.Width, _bar.Height)
+                    _bar.BringToFront()
+                End If
                 If _vertical Then
                     ApplyRange(d.Height, _panel.ClientSize.Height, -_panel.AutoScrollPosition.Y)
                 Else
@@ -137,6 +163,7 @@ Namespace Guna.UI2.WinForms.Helpers
             RemoveHandler _panel.Resize, AddressOf ContentChanged
             RemoveHandler _panel.ControlAdded, AddressOf ContentChanged
             RemoveHandler _panel.ControlRemoved, AddressOf ContentChanged
+            Application.RemoveMessageFilter(Me)
         End Sub
     End Class
 

@@ -4,7 +4,7 @@ Imports BrilaVex
 Imports Xunit
 
 ''' <summary>
-''' Mono 畫面上看不到或點不準的地方：券商連線燈號（單選按鈕）與 30 秒權益輪詢、群組表的圖片欄點擊。
+''' Mono 畫面上看不到或點不準的地方：券商連線燈號（單選按鈕）與 30 秒權益輪詢、群組表的圖片欄點擊、訊號清單的整列選取、設定頁的捲動。
 ''' </summary>
 <Collection("CTTrading")>
 Public Class MonoScreensTests
@@ -56,5 +56,42 @@ Public Class MonoScreensTests
                                          Return result
                                      End Function)
         Assert.Equal("True點擊乙", opened)
+    End Sub
+
+    ' 訊號設定清單：按下一列（整列反白）後【選取】批量選取，勾選該列
+    <Fact>
+    Public Sub SignalSetup_PressedRow_BatchSelectTicksIt()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         f.SetAddSignal(False, "TXF,批量甲(TXF),2024/01/02 09:00:00,17000,1,0,0,3,0".Split(","c))
+                                         f.SetSelectField_Release()
+                                         CTTradingUi.Click(f.Btn_StrategyPage)
+                                         Application.DoEvents()
+                                         Dim grid = f.DataGridView_SignalSetup
+                                         Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(4).Value) = "批量甲(TXF)").Index
+                                         grid.FirstDisplayedScrollingRowIndex = row
+                                         Press(grid, 3, row)
+                                         f.批量選取.PerformClick()
+                                         Return f.Lab_List_SelectQty.Text & CStr(CType(CTTradingUi.Field(f, "dt_SignalSetup"), DataTable).Rows.Find("批量甲(TXF)")("選取"))
+                                     End Function)
+        Assert.Equal("選取1個項目1", result)
+    End Sub
+
+    ' 設定頁：捲軸出現；滾輪（Mono 交給面板的 OnMouseWheel）捲到最後一列卡片（隱私權政策），捲軸拖回頂端
+    <Fact>
+    Public Sub SetupPage_WheelAndBar_ReachLastCard()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         CTTradingUi.Click(f.Btn_SetupPage)
+                                         Application.DoEvents()
+                                         Dim panel = f.FlowLayoutPanel_Setup
+                                         Dim shown = Function() f.Btn_Privacy.Parent.Bottom <= panel.ClientSize.Height
+                                         Dim r = f.Guna2VScrollBar_Setup.Visible & " " & shown()
+                                         For i = 1 To 5
+                                             GetType(Control).GetMethod("OnMouseWheel", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(panel, {New MouseEventArgs(MouseButtons.None, 0, 10, 10, -120)})
+                                         Next
+                                         r &= " " & shown() & " " & (f.Guna2VScrollBar_Setup.Value = -panel.AutoScrollPosition.Y)
+                                         f.Guna2VScrollBar_Setup.Value = 0
+                                         Return r & " " & panel.AutoScrollPosition.Y
+                                     End Function)
+        Assert.Equal("True False True True 0", result)
     End Sub
 End Class

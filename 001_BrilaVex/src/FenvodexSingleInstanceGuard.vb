@@ -100,7 +100,14 @@ Public NotInheritable Class FenvodexSingleInstanceGuard
     Private Shared Function WaitForProcessExit(processId As Integer, timeoutMilliseconds As Integer) As Boolean
         Try
             Using parent = Process.GetProcessById(processId)
-                Return parent.WaitForExit(timeoutMilliseconds)
+                Dim watch = Stopwatch.StartNew()
+                If parent.WaitForExit(timeoutMilliseconds) Then Return True
+                ' Mono 對非本程序啟動的程序，WaitForExit 不等待即傳回 False：剩餘時間改以 HasExited 輪詢。
+                Do Until parent.HasExited
+                    If watch.ElapsedMilliseconds >= timeoutMilliseconds Then Return False
+                    Thread.Sleep(100)
+                Loop
+                Return True
             End Using
         Catch ex As ArgumentException
             ' 指定的程序已不存在。

@@ -123,12 +123,21 @@ Public Class API_Capital
                 If restart.Allowed Then
                     RecoveryPolicy.MarkRestartPending()
                     CTTrading.Log_Add("異常", "群益回報主機無法恢復，重新啟動 AP", True, False)
-                    Application.Restart()
+                    ' 新程序帶本程序 ID 啟動，由單一執行個體鎖等本程序結束後再取鎖
+                    Process.Start(GetRestartStartInfo())
+                    Application.Exit()
                 Else
                     SetRecoveryDecision(RecoveryPolicy.MarkRestartBlocked("群益回報主機無法恢復，且 30 分鐘內已自動重新啟動 2 次，改為每 60 秒重新連線" &
                                                                          If(restart.FailureReason = "", "", "（" & restart.FailureReason & "）")))
                 End If
         End Select
     End Sub
+
+    ''' <summary>
+    ''' 重新啟動 AP 的啟動資訊：同一執行檔，參數 --restart-from-pid 與本程序 ID。
+    ''' </summary>
+    Friend Shared Function GetRestartStartInfo() As ProcessStartInfo
+        Return New ProcessStartInfo(Application.ExecutablePath, "--restart-from-pid " & Process.GetCurrentProcess().Id)
+    End Function
 #End Region
 End Class

@@ -194,6 +194,7 @@ Partial Public Class CTLogin
             Btn_API.Checked = True
             TabControlExt1.SelectTab("安裝")
             CircleBtn_Login.Image = My.Resources.Resources.download_line_36_write
+            CircleBtn_Login.Visible = True
         End If
     End Sub
 

@@ -130,27 +130,78 @@ Public Class FenvoDexJobsTests
     ''' </summary>
     <Fact>
     Public Sub Closing_EndsCleanlyAndKeepsTheSettings()
-        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "fdx-close-" & Guid.NewGuid().ToString("N"))).FullName
-        For Each f In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
-            File.Copy(f, Path.Combine(folder, Path.GetFileName(f)))
-        Next
-        Dim domain = AppDomain.CreateDomain("FenvoDexClose", Nothing, New AppDomainSetup With {.ApplicationBase = folder})
+        Dim folder As String = Nothing, domain As AppDomain = Nothing
+        Dim program = StartProgramDomain(folder, domain)
         Try
-            Dim program = CType(domain.CreateInstanceFromAndUnwrap(GetType(ProgramRun).Assembly.Location, GetType(ProgramRun).FullName), ProgramRun)
             Assert.Equal("ended", program.StartAndClose(Path.Combine(folder, "FenvoDex.exe"), True))
             Assert.Equal("ended autologin=True", program.StartAndClose(Path.Combine(folder, "FenvoDex.exe"), False))
         Finally
             AppDomain.Unload(domain)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' 初次啟動（新資料夾，帳密與信箱皆空）：登入畫面停在安裝頁並顯示安裝鈕；選群益後按下，
+    ''' 更新伺服器替身上的群益 API 下載並安裝到 API\Capital。
+    ''' </summary>
+    <Fact>
+    Public Sub FirstStart_InstallButtonInstallsTheChosenBrokersApi()
+        StandInServer.EnsureRunning()
+        Const release As String = "http://127.0.0.1/_stub/releases/CapitalAPI/stable/1.0.0/SKCOM.dll"
+        Dim folder As String = Nothing, domain As AppDomain = Nothing
+        Dim program = StartProgramDomain(folder, domain)
+        ' 程式的 Application.StartupPath 是測試主機的資料夾
+        Dim installed = Path.Combine(Application.StartupPath, "API", "Capital", "SKCOM.dll")
+        File.Delete(installed)
+        Using client As New WebClient()
+            client.UploadData(release, "POST", Text.Encoding.UTF8.GetBytes("SKCOM"))
+            Try
+                Assert.Equal("安裝 button=True", program.StartAndInstall(Path.Combine(folder, "FenvoDex.exe")))
+                Assert.Equal("SKCOM", File.ReadAllText(installed))
+            Finally
+                AppDomain.Unload(domain)
+                client.UploadString(release, "DELETE", "")
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>測試輸出複製到新資料夾，在以它為基底的 AppDomain 中建立 ProgramRun；AppDomain 名稱不重複，程式設定從空白開始。</summary>
+    Private Shared Function StartProgramDomain(ByRef folder As String, ByRef domain As AppDomain) As ProgramRun
+        folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "fdx-run-" & Guid.NewGuid().ToString("N"))).FullName
+        For Each f In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+            File.Copy(f, Path.Combine(folder, Path.GetFileName(f)))
+        Next
+        domain = AppDomain.CreateDomain("FenvoDexRun-" & Path.GetFileName(folder), Nothing, New AppDomainSetup With {.ApplicationBase = folder})
+        Return CType(domain.CreateInstanceFromAndUnwrap(GetType(ProgramRun).Assembly.Location, GetType(ProgramRun).FullName), ProgramRun)
+    End Function
 End Class
 
-''' <summary>在另一個 AppDomain 執行 FenvoDex.exe 的進入點，程式的 CTLogin 顯示後按它的關閉鈕。</summary>
+''' <summary>在另一個 AppDomain 執行 FenvoDex.exe 的進入點，程式的 CTLogin 顯示後操作它，再按它的關閉鈕。</summary>
 Public Class ProgramRun
     Inherits MarshalByRefObject
 
     Public Function StartAndClose(exe As String, checkAutoLogin As Boolean) As String
-        Dim result As String = "ended"
+        Return RunProgram(exe, Function(login)
+                                   If checkAutoLogin Then
+                                       login.Btn_AutoLogin.Checked = True
+                                       Return "ended"
+                                   End If
+                                   Return "ended autologin=" & login.Timer_AutoLogin.Enabled
+                               End Function)
+    End Function
+
+    ''' <summary>登入畫面所在的分頁與安裝鈕是否顯示；再選群益、按安裝鈕。</summary>
+    Public Function StartAndInstall(exe As String) As String
+        Return RunProgram(exe, Function(login)
+                                   Dim shown = login.TabControlExt1.SelectedTab.Text & " button=" & login.CircleBtn_Login.Visible
+                                   FenvoDexUi.Click(login.Btn_Capital)
+                                   FenvoDexUi.Click(login.CircleBtn_Login)
+                                   Return shown
+                               End Function)
+    End Function
+
+    Private Function RunProgram(exe As String, onLogin As Func(Of CTLogin, String)) As String
+        Dim result As String = Nothing
         Dim err As Exception = Nothing
         Dim t As New Threading.Thread(Sub()
                                           Dim ui As New Windows.Forms.Timer With {.Interval = 500}
@@ -158,11 +209,8 @@ Public Class ProgramRun
                                                                   Dim login = Application.OpenForms.OfType(Of CTLogin)().FirstOrDefault()
                                                                   If login Is Nothing OrElse Not login.Visible Then Return
                                                                   ui.Stop()
-                                                                  If checkAutoLogin Then
-                                                                      login.Btn_AutoLogin.Checked = True
-                                                                  Else
-                                                                      result &= " autologin=" & login.Timer_AutoLogin.Enabled
-                                                                  End If
+                                                                  MessageBoxCloser.Start()
+                                                                  result = onLogin(login)
                                                                   FenvoDexUi.Click(login.Btn_Close)
                                                               End Sub
                                           ui.Start()

@@ -46,4 +46,20 @@ Public Class RestartLimitTests
         Assert.True(repository.Clear().Succeeded)
         Assert.True(repository.TryRegisterRestart().Allowed)
     End Sub
+
+    ''' <summary>
+    ''' 群益重新啟動 AP 的啟動參數帶本程序 ID；啟動守門依這樣的參數，先等舊程序結束才取單一執行個體鎖。
+    ''' 舊程序由 sh 在背景啟動（不是本程序的子程序，Mono 的 WaitForExit 對它不等待）。
+    ''' </summary>
+    <Fact>
+    Public Sub CapitalRestart_StartLineNamesThisProcess_AndTheGuardWaitsForIt()
+        Dim args = API_Capital.GetRestartStartInfo().Arguments.Split(" "c)
+        Assert.Equal(New String() {"--restart-from-pid", Process.GetCurrentProcess().Id.ToString()}, args)
+        Using sh = Process.Start(New ProcessStartInfo("sh", "-c ""sleep 2 & echo $!""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            args(1) = sh.StandardOutput.ReadLine()
+        End Using
+        Dim watch = Stopwatch.StartNew()
+        Assert.True(FenvodexSingleInstanceGuard.TryAcquire(Path.Combine(NewFolder(), "FenvoDex.exe"), args))
+        Assert.InRange(watch.ElapsedMilliseconds, 1500, 10000)
+    End Sub
 End Class

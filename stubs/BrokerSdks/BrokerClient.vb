@@ -188,8 +188,9 @@ Namespace BrokerSdks
             If String.IsNullOrWhiteSpace(symbol) OrElse qty <= 0 OrElse (side <> "B" AndAlso side <> "S") OrElse price < 0 Then Return ""
             symbol = symbol.Trim()
             SyncLock Gate
-                Seq += 1
-                Dim orderNo As String = "S" & Seq.ToString("00000", CultureInfo.InvariantCulture)
+                ' 委託書號當日不重複，程式重新啟動後亦然：取當日時刻 (0.1 秒) 與上一號之較大者
+                Seq = Math.Max(Seq + 1, CInt(Date.Now.TimeOfDay.Ticks \ 1000000))
+                Dim orderNo As String = "S" & Seq.ToString("000000", CultureInfo.InvariantCulture)
                 Dim px As Double = If(market, GetLast(symbol), price)
                 LastPrice(symbol) = px
                 Dim signed As Integer = If(side = "B", qty, -qty)

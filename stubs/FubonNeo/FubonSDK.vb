@@ -1,7 +1,8 @@
 ' Stand-in for the 富邦 futures/options SDK (FubonNeo.Sdk): the SDK object, its order and accounting calls. A stand-in,
 ' not the broker's library. A small simulated broker in memory: log-in with ID, password and a PKCS#12 certificate file,
-' orders kept and filled (limit at their price, market at the last price it keeps per symbol), positions and margin equity
-' from the fills. Callbacks (OnFutoptOrder, OnFutoptOrderChanged, OnFutoptFilled, OnEvent) run in order on a pool thread.
+' orders kept and filled (limit at their price, market at the last price it keeps per symbol, starting from the product's
+' reference price in ReferencePrices.txt beside this assembly), positions and margin equity from the fills. Callbacks
+' (OnFutoptOrder, OnFutoptOrderChanged, OnFutoptFilled, OnEvent) run in order on a pool thread.
 Imports System.Globalization
 Imports System.IO
 Imports System.Security.Cryptography.X509Certificates
@@ -180,6 +181,7 @@ Namespace FubonNeo.Sdk
         Private Shared ReadOnly Gate As New Object
         Private Shared ReadOnly Users As New Dictionary(Of String, User)(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly LastPrice As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
+        Private Shared ReadOnly RefPrice As Dictionary(Of String, Double) = LoadRefPrices()
         Private Shared Seq As Integer
 
         ' 第一次登入的密碼即為此帳號的密碼，之後須相同; 憑證須為可用所給密碼開啟的 PKCS#12 檔
@@ -205,6 +207,24 @@ Namespace FubonNeo.Sdk
                 End If
             End SyncLock
             Return ""
+        End Function
+
+        ' 各商品的參考價 (ReferencePrices.txt: 商品=價格)：尚無成交時的市價
+        Private Shared Function LoadRefPrices() As Dictionary(Of String, Double)
+            Dim d As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
+            Try
+                Dim file As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SimBroker).Assembly.Location), "ReferencePrices.txt")
+                If Not IO.File.Exists(file) Then file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ReferencePrices.txt")
+                If Not IO.File.Exists(file) Then Return d
+                For Each entry In IO.File.ReadAllLines(file)
+                    Dim kv = entry.Split("#"c)(0).Split("="c)
+                    Dim v As Double
+                    If kv.Length = 2 AndAlso Double.TryParse(kv(1).Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, v) Then d(kv(0).Trim()) = v
+                Next
+            Catch ex As Exception
+                Trace.WriteLine("FubonNeo stand-in: reference prices not read: " & ex.Message)
+            End Try
+            Return d
         End Function
 
         ' A Windows path (C:\dir\file) is also looked up from the root with / on other systems.
@@ -257,8 +277,9 @@ Namespace FubonNeo.Sdk
         Friend Shared Function Execute(user As User, o As FutOptOrder, product As String, expiry As String, orderPrice As Double, ByRef filled As FutOptFilledData) As FutOptOrderResult
             filled = Nothing
             SyncLock Gate
-                Seq += 1
-                Dim orderNo As String = "F" & Seq.ToString("0000")
+                ' 委託書號當日不重複，程式重新啟動後亦然：取當日時刻 (0.1 秒) 與上一號之較大者
+                Seq = Math.Max(Seq + 1, CInt(Date.Now.TimeOfDay.Ticks \ 1000000))
+                Dim orderNo As String = "F" & Seq.ToString("000000")
                 Dim key As String = product & "|" & expiry
                 Dim sign As Integer = If(o.buySell = BsAction.Buy, 1, -1)
                 Dim h As Holding = Nothing
@@ -267,12 +288,12 @@ Namespace FubonNeo.Sdk
                 Dim price As Double = orderPrice
                 Dim reason As String = ""
                 If o.priceType <> FutOptPriceType.Limit Then
-                    If Not LastPrice.TryGetValue(key, price) Then price = If(h Is Nothing, 0, h.AvgPrice)
+                    If Not LastPrice.TryGetValue(key, price) AndAlso Not RefPrice.TryGetValue(product, price) Then price = If(h Is Nothing, 0, h.AvgPrice)
                     If price <= 0 Then reason = "無市價可撮合，請改用限價單"
                 End If
                 If o.orderType = FutOptOrderType.Close AndAlso (held * sign >= 0 OrElse o.lot > Math.Abs(held)) Then reason = "平倉口數超過可平倉部位"
 
-                Dim r As New FutOptOrderResult(0, Date.Today.ToString("yyyy/MM/dd"), Seq.ToString("00000"), user.Acc.branchNo, user.Acc.account, orderNo,
+                Dim r As New FutOptOrderResult(0, Date.Today.ToString("yyyy/MM/dd"), Seq.ToString("000000"), user.Acc.branchNo, user.Acc.account, orderNo,
                     1, "TAIFEX", o.marketType, product, 1, "NTD", expiry, Nothing, Nothing, o.buySell, Nothing, Nothing, Nothing, Nothing, Nothing,
                     o.priceType, If(orderPrice > 0, orderPrice, CType(Nothing, Double?)), Nothing, o.lot, o.lot, o.timeInForce, o.orderType,
                     If(reason = "", 0, 90), False, reason, 0, 0, o.lot, If(orderPrice > 0, orderPrice, CType(Nothing, Double?)), o.userDef,
@@ -304,7 +325,7 @@ Namespace FubonNeo.Sdk
                 stored.status = 50 : stored.filledLot = o.lot : stored.filledPrice = price : stored.filledMoney = price * o.lot * Multiplier(product)
                 user.Orders(user.Orders.Count - 1) = stored
                 filled = New FutOptFilledData With {.date = r.date, .branchNo = r.branchNo, .account = r.account, .seqNo = r.seqNo, .orderNo = orderNo,
-                    .symbol = product, .expiryDate = expiry, .buySell = o.buySell, .filledNo = "M" & Seq.ToString("0000"), .filledPrice = price,
+                    .symbol = product, .expiryDate = expiry, .buySell = o.buySell, .filledNo = "M" & Seq.ToString("000000"), .filledPrice = price,
                     .filledLot = o.lot, .filledAvgPrice = price, .filledTime = Date.Now.ToString("HH:mm:ss.fff"), .userDef = o.userDef}
                 Return r
             End SyncLock

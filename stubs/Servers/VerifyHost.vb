@@ -2,7 +2,7 @@
 ' wss://verify-host.example/legacy/ws) and for the report-log upload host it hands tickets for
 ' (logs.futuresdesk.example, host.example); not the real service. It is a sign-in and licence
 ' service: it answers the update-policy query from data/stub.ini to a client older than its
-' latestVersion (and nothing to any other), REFUSES every log-in and
+' latestVersion and the up-to-date frame (its own version) to any other, REFUSES every log-in and
 ' re-verification with 帳號驗證失敗! and never sends a success frame; registration is refused;
 ' e-mail codes are real (kept as mail, checked on confirm); problem reports get a ticket on the
 ' log stand-in, which keeps the uploaded text.
@@ -105,10 +105,12 @@ Public Module VerifyHost
             Case "當前版本_下單機LitePro"
                 keptFrame("version") = If(fields.Length > 1, fields(1), "")
                 Kept.Add("verify", keptFrame)
-                ' The host compares versions: a policy goes only to a client older than latestVersion.
+                ' The host compares versions: a policy goes to a client older than latestVersion, the
+                ' up-to-date frame (the client's own version and the notes) to any other.
                 Dim reported = UpdateService.ParseVersion(keptFrame("version").ToString())
                 Dim latest = UpdateService.ParseVersion(StubConfig.Get_("verify", "latestVersion", "4.1.45"))
-                If reported Is Nothing OrElse latest Is Nothing OrElse reported >= latest Then Return Nothing
+                If reported Is Nothing OrElse latest Is Nothing Then Return Nothing
+                If reported >= latest Then Return "交易平台版本LitePro|" & keptFrame("version").ToString() & "|" & StubConfig.Get_("verify", "notes", "").Replace("\n", vbCrLf)
                 Return "CTPro更新政策|" & BuildPolicy().ToJsonString(Http.JsonWriteOptions)
 
             Case "下單機登入LitePro", "下單機重新驗證LitePro"

@@ -392,8 +392,9 @@ Namespace MasterFutTradeCS
         Friend Shared Function Execute(user As User, o As NewOrderMessage, product As String, month As String, ByRef orderNo As String, owner As MasterFutTradeAPI) As List(Of KeyValuePair(Of MasterFutTradeAPI, TReportData))
             Dim list As New List(Of KeyValuePair(Of MasterFutTradeAPI, TReportData))
             SyncLock Gate
-                OrderSeq += 1
-                orderNo = "Y" & OrderSeq.ToString("0000")
+                ' 委託書號當日不重複，程式重新啟動後亦然：取當日時刻 (0.1 秒) 與上一號之較大者
+                OrderSeq = Math.Max(OrderSeq + 1, CInt(Date.Now.TimeOfDay.Ticks \ 1000000))
+                orderNo = "Y" & OrderSeq.ToString("000000")
                 OrderIDs.Add(orderNo)
                 Dim key As String = product & "|" & month
                 Dim sign As Integer = If(o.Side = SideEnum.sBuy, 1, -1)

@@ -91,6 +91,35 @@ Public Class ApiYuanFuTests
         Assert.True(cancelLog)
     End Sub
 
+    ' 第一次啟動留下一筆失敗、一筆成交的委託；程式重新啟動（讀回委託檔）後的新委託，成交回報更新自己那一列
+    <Fact>
+    Public Sub SecondStart_FillGoesToItsOwnRow()
+        Dim id = NewLoginID()
+        Dim symb = Symbol("TXF")
+        ' 本測試的委託列：此前其他測試留下的同商品列不算
+        Dim earlier = CTTradingUi.Run(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}'").Select(Function(r) r("委託書號").ToString()).ToList())
+        Dim orders = Function(f As CTTrading) Table(f, "dt_OrderNo").Select($"代碼='{symb}'").Where(Function(r) Not earlier.Contains(r("委託書號").ToString()))
+        For Each start In {1, 2}
+            CTTradingUi.OpenTaishin(id, "pw1")
+            Assert.True(WaitLoggedIn(id))
+            CTTradingUi.Run(Function(f)
+                                Dim g = NewGroupRow(f, symb)
+                                g("未成刪單Switch") = False : g("未成轉市價Switch") = False : g("秒數") = 5
+                                ' 無部位的平倉單被拒；限價買 1 口 17000 成交
+                                If start = 1 Then f.SetSendBorkerOrder(g, CShort(-1), 17000.0, True)
+                                f.SetSendBorkerOrder(g, CShort(1), 17000.0, False)
+                                Return True
+                            End Function)
+            Assert.True(CTTradingUi.WaitFor(Function(f) orders(f).Count(Function(r) r("狀態").ToString() = "成交" AndAlso CInt(r("成交數量")) = 1) = start))
+            ' 重新啟動：關閉主視窗與登入視窗，下一次操作從程式啟動再登入
+            If start = 1 Then CTTradingUi.OnUi(Sub() CTLoginTests.EndProgram())
+        Next
+        Dim kept = CTTradingUi.Run(Function(f) orders(f).Select(Function(r) r("狀態").ToString() & ":" & r("委託書號").ToString()).ToList())
+        Assert.Equal(3, kept.Count)
+        Assert.Equal(1, kept.Where(Function(k) k.StartsWith("失敗:")).Count)
+        Assert.Equal(3, kept.Select(Function(k) k.Split(":"c)(1)).Distinct().Count())
+    End Sub
+
     <Fact>
     Public Sub AccountMoney_ShowsBalance()
         Dim id = NewLoginID()

@@ -148,6 +148,38 @@ Public Class CTLoginTests
         End Sub)
     End Sub
 
+    ' 新會員按「信箱驗證碼」：驗證主機回覆版本查詢（版本頁顯示此版本）後，申請送到主機、驗證碼寄到郵件替身；填入驗證碼確認後為已驗證
+    <Fact>
+    Public Sub NewMember_MailCode_ReachesMailbox_AndVerifies()
+        Dim mail = "new" & Guid.NewGuid().ToString("N").Substring(0, 8) & "@mail.example.com"
+        CTTradingUi.OnUi(Sub()
+            Try
+                Dim login = StartProgram()
+                Dim trading = Global.BrilaVex.My.MyProject.Forms.CTTrading
+                PumpUntil(Function() trading.Btn_Versino_New.Text = trading.NotificationPaint_Ver.Text, 15)
+                Assert.Equal(trading.NotificationPaint_Ver.Text, trading.Btn_Versino_New.Text)
+                login.TB_Apply_Mail.Text = mail
+                CTTradingUi.Click(login.Btn_SendCode_Mail)
+                Dim code As String = Nothing
+                Using http As New Net.Http.HttpClient()
+                    PumpUntil(Function()
+                                  Dim sent = Newtonsoft.Json.Linq.JArray.Parse(http.GetStringAsync("http://127.0.0.1/_stub/kept?service=mail").Result).FirstOrDefault(Function(m) m("to").ToString().Contains(mail))
+                                  code = sent?("code")?.ToString()
+                                  ' 寄出後按鈕倒數「請稍等 …s」
+                                  Return code IsNot Nothing AndAlso login.Btn_SendCode_Mail.Text.StartsWith("請稍等")
+                              End Function, 15)
+                End Using
+                Assert.NotNull(code)
+                login.Txt_Code_Mail.Text = code
+                CTTradingUi.Click(login.Btn_Confirm_Mail)
+                PumpUntil(Function() login.Btn_SendCode_Mail.Text = "已驗證", 15)
+                Assert.Equal("已驗證", login.Btn_SendCode_Mail.Text)
+            Finally
+                EndProgram()
+            End Try
+        End Sub)
+    End Sub
+
     <Fact>
     Public Sub BrokerEvents_NameGoesToTrading_CloseTimerStartsReopen()
         CTTradingUi.OnUi(Sub()

@@ -62,5 +62,30 @@ Public Class FubonBrokerTests
         Assert.True(money.Wait(10000) AndAlso money.Result, "權益查詢沒有完成：" & LastLog(30))
         Assert.Equal("1000000", Run(Function() Forms.CTTrading.Lab_Acc_Money_NTD.Text))
     End Sub
+
+    ''' <summary>
+    ''' 預設設定的策略委託（新群組：委託方式 P、不讓點，送出範圍市價）經下單路由到富邦：商品尚無成交也成交。
+    ''' </summary>
+    <Fact>
+    Public Sub DefaultStrategyOrder_Fills()
+        If Not Run(Function() Forms.CTLogin.Btn_Login.Text = "富邦" AndAlso Forms.CTTrading.GetBrokerConnectStatus()) Then
+            Run(Function()
+                    Click(Forms.CTLogin.Btn_FubonNeo)
+                    Return True
+                End Function)
+            LogInFubon()
+            Assert.True(WaitFor(Function() Forms.CTTrading.Cmb_Broker_Acc.Items.Count > 0 AndAlso Forms.CTTrading.GetBrokerConnectStatus(), 30), LastLog())
+        End If
+        Dim symb = "TMF" & ChrW(AscW("A"c) + Date.Today.Month - 1) & (Date.Today.Year Mod 10).ToString()
+        Run(Function()
+                Dim g = CType(Field(Forms.CTTrading, "dt_Group_Signal"), DataTable).NewRow()
+                g("市場") = "TF" : g("交易所") = "TAIFEX" : g("商品") = "TMF" : g("合約月份") = Date.Today.ToString("yyyyMM") : g("代碼") = symb
+                g("委託方式") = "P" : g("讓點Switch") = False : g("市價平倉Switch") = False : g("當沖減半Switch") = False
+                g("未成刪單Switch") = False : g("未成轉市價Switch") = False : g("秒數") = 5
+                Forms.CTTrading.SetSendBorkerOrder(g, 1S, 0R, False)
+                Return True
+            End Function)
+        Assert.True(WaitLog($"【交易商品 : {symb}】【委託成交】", 10), "沒有成交回報：" & LastLog(30))
+    End Sub
 End Class
 

@@ -362,6 +362,11 @@ Partial Public Class CTTrading
         Timer_CheckSendOrder.Stop()
         Try
             Dim TotalDr = dt_OrderSendStatus.Select()
+            ' 計時器由較早的委託啟動：只剩未滿一個間隔的委託時，等下一次檢查，不當成沒收到回報
+            If TotalDr.Count > 0 AndAlso Not TotalDr.Any(Function(r) (DateTime.Now - CDate(r("時間戳記"))).TotalMilliseconds >= Timer_CheckSendOrder.Interval) Then
+                Timer_CheckSendOrder.Start()
+                Exit Sub
+            End If
             If TotalDr.Count > 0 Then
                 If Not Btn_TotalStatus.Checked Then SetUpdateAccFun("【尚未收到成交回報或部分成交，執行更新庫存確認】")
                 dt_OrderSendStatus.Clear()

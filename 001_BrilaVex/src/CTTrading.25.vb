@@ -278,7 +278,7 @@ Partial Public Class CTTrading
         Dim 買賣點2 As String = 0
         Dim MTM As String = 0
         Dim 最大口數 As String = Math.Floor(UpDown_OrderMax.Value)
-        Dim 日期格式 = Now.ToString("yyyy/MM/dd hh:mm:ss.fff")
+        Dim 日期格式 = Now.ToString("yyyy/MM/dd HH:mm:ss.fff")
 
         策略名稱2 = String.Format("{0}({1})", 策略名稱2, 商品組合)
         ' This uses the same nine-field layout as SetChengeOutTxT: entry price 0, holdings set to
@@ -308,7 +308,7 @@ Partial Public Class CTTrading
             Dim StrStName As String = If(DR("策略").Contains("("), DR("策略").Substring(0, DR("策略").IndexOf("(")), DR("策略"))
             Dim StrSymb As String = DR("商品")
             Dim StrTime = Now.ToString("yyyy/MM/dd HH:mm:ss.fff")
-            Dim StrMaxOrderQty As String = UpDown_OrderMax.Value
+            Dim StrMaxOrderQty As String = DR("最大口數")
             Dim StrCTMsg = $"{msg}|{StrStName}|{StrSymb}|{StrTime}|0|0|0|{StrMaxOrderQty}"
             Dim dataObject = New Dictionary(Of String, String) From {
                 {"Qty", StrAction},
@@ -340,7 +340,7 @@ Partial Public Class CTTrading
             Dim StrStName As String = If(DR("策略").Contains("("), DR("策略").Substring(0, DR("策略").IndexOf("(")), DR("策略"))
             Dim StrSymb As String = DR("商品")
             Dim StrTime = Now.ToString("yyyy/MM/dd HH:mm:ss.fff")
-            Dim StrMaxOrderQty As String = UpDown_OrderMax.Value
+            Dim StrMaxOrderQty As String = DR("最大口數")
             ' CtMsg is pipe-separated: mail|name|symbol|time|0|0|0|max quantity.
             Dim StrCTMsg = $"{msg}|{StrStName}|{StrSymb}|{StrTime}|0|0|0|{StrMaxOrderQty}"
             Dim dataObject = New Dictionary(Of String, String) From {

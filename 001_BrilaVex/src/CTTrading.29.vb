@@ -477,7 +477,10 @@ Partial Public Class CTTrading
         End Select
     End Sub
 
+    ' 已還原備份：關閉時保留還原的資料檔（CTTrading_FormClosing）
+    Private ReBackupDone As Boolean = False
     Sub SetReBackup()
+        ReBackupDone = True
         CTNotify.SetReBackup()
     End Sub
     Private Sub Switch_Diagnosis_Click(sender As Object, e As EventArgs) Handles Switch_Diagnosis.Click, Switch_OPCopyTrading.Click

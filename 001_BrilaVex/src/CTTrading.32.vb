@@ -280,6 +280,7 @@ Partial Public Class CTTrading
         ' 狀態 is true only when the position equals the signal.
         row("狀態") = (row("庫存") = row("訊號"))
         row("更新時間") = Now.ToString("HH:mm:ss")
+        If GetIseToroModele() Then CTFollowTrading.SeteToro(symCode, newQty, "")                  'eToro庫存更新
         SetChangeQty_toLog(isTrading, row)
         Update_Acc_Object(row)
         Update_Acc_Chart()

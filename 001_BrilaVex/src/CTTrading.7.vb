@@ -27,12 +27,15 @@ Partial Public Class CTTrading
         ' Tables and settings are written only after Shown has set ShownStatus. If Shown threw
         ' before that point, closing the window saves nothing.
         If ShownStatus = True Then
-            dt_Acc_List.WriteXml(Application.StartupPath & "/DB/" & TextXML_Acc_List)
-            dt_Group_Signal.WriteXml(Application.StartupPath & "/DB/" & TextXML_Group_Signal)
-            dt_OrderNo.WriteXml(Application.StartupPath & "/DB/" & "UserOrderNO")
+            ' 還原備份後不寫回帳戶、群組、委託與策略，下次啟動讀取還原的檔案
+            If Not ReBackupDone Then
+                dt_Acc_List.WriteXml(Application.StartupPath & "/DB/" & TextXML_Acc_List)
+                dt_Group_Signal.WriteXml(Application.StartupPath & "/DB/" & TextXML_Group_Signal)
+                dt_OrderNo.WriteXml(Application.StartupPath & "/DB/" & "UserOrderNO")
+                dt_Strategy.WriteXml(Application.StartupPath & "/DB/" & TextXML_Strategy)
+            End If
             dt_Messages.WriteXml(Application.StartupPath & "/Log/" & TextXML_Messages)
             dt_MessagesNotice.WriteXml(Application.StartupPath & "/Log/" & TextXML_MessagesNotice)
-            dt_Strategy.WriteXml(Application.StartupPath & "/DB/" & TextXML_Strategy)
             ' When this flag is set, the report table is not written, so the existing main report
             ' file on disk is left untouched. The log line records why.
             If Not _accReportKeepMainFileOnClose Then

@@ -9,11 +9,15 @@ Imports Xunit
 <Collection("CTTrading")>
 Public Class OrderBookkeepingTests
 
-    ' CTLogin 存的帳號密碼，經 SetOpenAPI 開啟 API_YuanFu 並登入；回傳到連線完成為止
+    ' CTLogin 存的帳號密碼，經 SetOpenAPI 開啟 API_YuanFu 並登入；回傳到連線完成、且 5 秒內不會查詢庫存為止：
+    ' 台新查詢每 15 秒一次（登入時的庫存查詢常排在上一次之後），落在委託成交與其成交回報（替身晚 200 毫秒送出）之間的查詢
+    ' 已含這筆成交，成交回報再加一次，庫存成為兩倍直到下一次查詢
     Private Shared Function Login() As Boolean
         Dim id = "OB" & Guid.NewGuid().ToString("N").Substring(0, 8).ToUpperInvariant()
         CTTradingUi.OpenTaishin(id)
-        Return CTTradingUi.WaitFor(Function(f) Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().Contains(id)) AndAlso f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn)
+        Dim nextQuery = GetType(API_YuanFu).GetField("NextAllowedTime", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Return CTTradingUi.WaitFor(Function(f) Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().Contains(id)) AndAlso f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn AndAlso
+                                       CDate(nextQuery.GetValue(CTTradingUi.Forms.API_YuanFu)) > Date.Now.AddSeconds(5), 30)
     End Function
 
     Private Shared Function Table(f As CTTrading, name As String) As DataTable
@@ -106,6 +110,25 @@ Public Class OrderBookkeepingTests
                             Return True
                         End Function)
         Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb, "狀態='成交' AND 資控清倉=True").Length = 1 AndAlso CInt(acc("庫存")) = 0))
+    End Sub
+
+    ' 委託回報檢查的計時器由較早的委託啟動：觸發時剛送出、成交回報還在路上的市價單不算沒收到回報，不執行帳戶庫存確認
+    <Fact>
+    Public Sub SendCheck_FreshMarketOrder_IsNotTakenAsMissingReport()
+        Assert.True(Login())
+        Dim symb = Symbol("MXF", 5)
+        Dim checks = CTTradingUi.Run(Function(f)
+                                         Dim before = Table(f, "dt_Log").Select("訊息 LIKE '%尚未收到成交回報%'").Length
+                                         NewGroupRow(f, symb)
+                                         Table(f, "dt_Acc_List").Rows.Find(symb)("訊號") = 1
+                                         f.DoubleCheck_AccOrderQty() : f.SetTotalStatus()   ' 部位異常（訊號 1、庫存 0），檢查時會確認帳戶庫存
+                                         f.SetSendBorkerOrder("補單", Table(f, "dt_Acc_List").Rows.Find(symb))
+                                         For i = 1 To 5 : Windows.Forms.Application.DoEvents() : Next   ' 委託成功回報（成交回報晚 200 毫秒）
+                                         GetType(Windows.Forms.Timer).GetMethod("OnTick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.Timer_CheckSendOrder, {EventArgs.Empty})
+                                         Return before
+                                     End Function)
+        Assert.True(CTTradingUi.WaitFor(Function(f) Orders(f, symb, "狀態='成交'").Length = 1))
+        Assert.Equal(checks, CTTradingUi.Run(Function(f) Table(f, "dt_Log").Select("訊息 LIKE '%尚未收到成交回報%'").Length))
     End Sub
 
     <Fact>

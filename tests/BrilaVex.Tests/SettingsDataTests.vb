@@ -42,7 +42,7 @@ Public Class SettingsDataTests
         Assert.Equal(names.Select(Function(n) "v1 " & n & "|v1 " & n).ToArray(), result)
     End Sub
 
-    ' 跟單：新增期貨跟單後，部位確認取得的庫存 2 口寫入跟單輸出檔
+    ' 跟單：新增期貨跟單（更新帳戶後的部位確認寫入 0 口）之後，重新讀取的庫存 2 口隨即寫入跟單輸出檔
     <Fact>
     Public Sub FollowTrading_FuturesHoldingWritesItsQuantity()
         Dim target = NewTempDir()
@@ -62,11 +62,11 @@ Public Class SettingsDataTests
                                 .TB_AutoBackPath.Text = target
                                 CTTradingUi.Click(.Btn_Add)
                             End With
-                            ' 券商回報的庫存（API_YuanFu 的庫存查詢結果）
-                            f.Update_Acc_Qty(symb, 17000, 2, False)
                             Return True
                         End Function, 2500)
         Dim fields = CTTradingUi.Run(Function(f)
+                                         ' 券商回報的庫存（API_YuanFu 的庫存查詢結果）
+                                         f.Update_Acc_Qty(symb, 17000, 2, False)
                                          Dim followed = File.ReadAllText(target & "\EXFFOLLOW.txt").Split(","c)
                                          ' 刪除這筆跟單（清單的刪除鈕）
                                          Dim grid = CTTradingUi.Forms.CTFollowTrading.DataGridView_FollowTrading
@@ -76,6 +76,38 @@ Public Class SettingsDataTests
                                          Return followed
                                      End Function)
         Assert.Equal({"EXF", "EXFFOLLOW", "2"}, {fields(0), fields(3), fields(6)})
+    End Sub
+
+    ' 還原備份（一個群組的備份還原到兩個群組上）→ 確定關閉程式：關閉時不寫回記憶體中的群組，下次啟動只有備份的群組
+    <Fact>
+    Public Sub Restore_ThenClose_NextStartShowsBackupGroups()
+        Dim target = NewTempDir()
+        Dim name = "還原" & New Random().Next(1000, 9999)
+        CTTradingUi.Run(Function(f)
+                            AddGroup(f, name & "甲")
+                            CTTradingUi.Click(f.Btn_Setup_Backup)
+                            With CTTradingUi.Forms.CTBackup
+                                .TB_OnceBackName.Text = "bk"
+                                .TB_OnceBackPath.Text = target
+                                CTTradingUi.Click(.Btn_OnceBackup)
+                                AddGroup(f, name & "乙")
+                                .TB_ReBackPath.Text = target & "\bk"
+                                CTTradingUi.Click(.Btn_ReBackup)
+                            End With
+                            CTTradingUi.Click(CTTradingUi.Forms.CTActionCenter.Btn_ReBackup_OK)
+                            CTLoginTests.EndProgram()
+                            Return True
+                        End Function)
+        Dim groups = CTTradingUi.Run(Function(f) CType(CTTradingUi.Field(f, "dt_Group_Signal"), DataTable).Select($"群組 LIKE '{name}*'").Select(Function(r) CStr(r("群組"))).ToArray())
+        Assert.Equal({name & "甲"}, groups)
+    End Sub
+
+    Private Shared Sub AddGroup(f As CTTrading, group As String)
+        f.SetAddSignal(False, $"TXF,{group}策略(TXF),2024/01/02 09:00:00,17000,1,0,0,3,0".Split(","c))
+        f.SetDateTableAction("選取", group & "策略(TXF)")
+        f.Btn_CreatGroup.Checked = True
+        f.TB_CreateSingleGroupName.Text = group
+        f.Add_GroupData()
     End Sub
 
     ' 新安裝：隨程式附上的 DB\FProduct 在啟動時讀入，設 開啟群組的下單設定並可儲存

@@ -21,7 +21,7 @@ Public Class TradingViewSetupTests
         Return CType(CTTradingUi.Field(f, name), DataTable)
     End Function
 
-    ' 新增快訊頁建立訊號，再以「重新讀取」讀入訊號清單
+    ' 新增快訊頁建立訊號（最大口數 3），再以「重新讀取」讀入訊號清單
     Private Shared Sub CreateTvSignal(f As CTTrading, folder As String, name As String)
         BrilaVex.My.MySettings.Default.AddStrategy_Path = folder
         CTTradingUi.Click(f.Btn_StrategyPage)
@@ -30,6 +30,7 @@ Public Class TradingViewSetupTests
         f.Tb_StName.Text = name
         f.Tb_StSymb.Text = "TXF"
         f.UpDown_OrderQty.Value = 2
+        f.UpDown_OrderMax.Value = 3
         CTTradingUi.Click(f.Btn_CreateTVsignal)
         For i = 1 To 20 : Application.DoEvents() : Thread.Sleep(10) : Next
         ReStartSignals(f)
@@ -84,6 +85,7 @@ Public Class TradingViewSetupTests
         Dim message = JObject.Parse(copied(1))
         Assert.Equal("3", message.Value(Of String)("Qty"))
         Assert.StartsWith("test@example.com|" & name & "|TXF|", message.Value(Of String)("CtMsg"))
+        Assert.EndsWith("|3", message.Value(Of String)("CtMsg"))   ' 訊號自己的最大口數，不是重設後的新增欄位
 
         Dim deadline = Date.UtcNow.AddSeconds(20)
         Do Until CTTradingUi.Run(Function(f) f.GetWebSocketStatus()) OrElse Date.UtcNow > deadline
@@ -102,7 +104,7 @@ Public Class TradingViewSetupTests
         Assert.True(moved, "貼上的快訊訊息沒有移動策略")
     End Sub
 
-    ' 5. 新增快訊後口數回到 1；TV同步後策略檔仍讀得到（讀取器關閉時整檔讀作一筆）
+    ' 5. 新增快訊後口數回到 1，策略檔的時間是 24 小時制的現在；TV同步後策略檔仍讀得到（讀取器關閉時整檔讀作一筆）
     <Fact>
     Public Sub TVSignal_QtyResetsToOne_AndFileReadsAfterSync()
         Dim folder = NewFolder()
@@ -112,6 +114,8 @@ Public Class TradingViewSetupTests
                                          f.Switch_UseStrategyReader.Checked = False
                                          CreateTvSignal(f, folder, name)
                                          r.Add(f.UpDown_OrderQty.Value.ToString())
+                                         Dim written = Date.ParseExact(File.ReadAllText(folder & name & "(TXF).txt").Split(","c)(2), "yyyy/MM/dd HH:mm:ss.fff", Nothing)
+                                         r.Add((Math.Abs((Date.Now - written).TotalMinutes) < 1).ToString())
                                          ' 建立群組（同步更新群組中的策略）
                                          Dim grid = f.DataGridView_SignalSetup
                                          CellClick(grid, 0, name & "(TXF)")
@@ -131,7 +135,7 @@ Public Class TradingViewSetupTests
                                          RestoreReport(f)
                                          Return r
                                      End Function)
-        Assert.Equal({"1", "3"}, result)
+        Assert.Equal({"1", "True", "3"}, result)
     End Sub
 
     ' 5. 淨值報表：5 天中 3 天獲利，勝率 0.6

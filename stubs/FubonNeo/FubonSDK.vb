@@ -181,7 +181,7 @@ Namespace FubonNeo.Sdk
         Private Shared ReadOnly Gate As New Object
         Private Shared ReadOnly Users As New Dictionary(Of String, User)(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly LastPrice As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
-        Private Shared ReadOnly RefPrice As Dictionary(Of String, Double) = LoadRefPrices()
+        Private Shared ReadOnly RefPrice As Dictionary(Of String, Double) = ReferencePrices.Load()
         Private Shared Seq As Integer
 
         ' 第一次登入的密碼即為此帳號的密碼，之後須相同; 憑證須為可用所給密碼開啟的 PKCS#12 檔
@@ -207,24 +207,6 @@ Namespace FubonNeo.Sdk
                 End If
             End SyncLock
             Return ""
-        End Function
-
-        ' 各商品的參考價 (ReferencePrices.txt: 商品=價格)：尚無成交時的市價
-        Private Shared Function LoadRefPrices() As Dictionary(Of String, Double)
-            Dim d As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
-            Try
-                Dim file As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SimBroker).Assembly.Location), "ReferencePrices.txt")
-                If Not IO.File.Exists(file) Then file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ReferencePrices.txt")
-                If Not IO.File.Exists(file) Then Return d
-                For Each entry In IO.File.ReadAllLines(file)
-                    Dim kv = entry.Split("#"c)(0).Split("="c)
-                    Dim v As Double
-                    If kv.Length = 2 AndAlso Double.TryParse(kv(1).Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, v) Then d(kv(0).Trim()) = v
-                Next
-            Catch ex As Exception
-                Trace.WriteLine("FubonNeo stand-in: reference prices not read: " & ex.Message)
-            End Try
-            Return d
         End Function
 
         ' A Windows path (C:\dir\file) is also looked up from the root with / on other systems.

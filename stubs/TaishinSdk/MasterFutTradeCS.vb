@@ -284,7 +284,7 @@ Namespace MasterFutTradeCS
         Private Shared ReadOnly Gate As New Object
         Private Shared ReadOnly Users As New Dictionary(Of String, List(Of User))(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly LastPrice As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
-        Private Shared ReadOnly RefPrice As Dictionary(Of String, Double) = LoadRefPrices()
+        Private Shared ReadOnly RefPrice As Dictionary(Of String, Double) = ReferencePrices.Load()
         Private Shared ReadOnly OrderIDs As New HashSet(Of String)
         Private Shared ReadOnly Working As New List(Of WorkingOrder)
         Private Shared OrderSeq As Integer
@@ -320,24 +320,6 @@ Namespace MasterFutTradeCS
                 End If
             End SyncLock
             Return ""
-        End Function
-
-        ' 各商品的參考價 (ReferencePrices.txt: 商品=價格)：尚無成交時的市價
-        Private Shared Function LoadRefPrices() As Dictionary(Of String, Double)
-            Dim d As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
-            Try
-                Dim file As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SimBroker).Assembly.Location), "ReferencePrices.txt")
-                If Not IO.File.Exists(file) Then file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ReferencePrices.txt")
-                If Not IO.File.Exists(file) Then Return d
-                For Each line In IO.File.ReadAllLines(file)
-                    Dim kv = line.Split("#"c)(0).Split("="c)
-                    Dim v As Double
-                    If kv.Length = 2 AndAlso Double.TryParse(kv(1).Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, v) Then d(kv(0).Trim()) = v
-                Next
-            Catch ex As Exception
-                Trace.WriteLine("TaishinSdk stand-in: reference prices not read: " & ex.Message)
-            End Try
-            Return d
         End Function
 
         ' 帳號取 ID 內的數字，不足 7 碼以 ID 的雜湊補齊

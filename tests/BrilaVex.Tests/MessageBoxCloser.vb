@@ -8,19 +8,20 @@ Imports System.Windows.Forms
 Friend NotInheritable Class MessageBoxCloser
     ''' <summary>測試中自動關閉的訊息框（標題|內文），依出現順序；在 UI 執行緒上寫入。</summary>
     Friend Shared ReadOnly Messages As New List(Of String)
-    ' 訊息框第一次被看到的時間：測試自己的處理常式（每 100 ms 檢查）先處理，開了 300 ms 以上才由這裡關閉
-    Private Shared ReadOnly SeenAt As New Dictionary(Of Form, Date)
+    ' 訊息框被這個計時器看到的次數：測試自己的處理常式（每 100 ms 檢查）先處理，第三次看到才由這裡關閉。
+    ' 以次數而非時間計：畫面忙碌時兩次檢查之間可能超過 300 ms，其間測試的計時器還沒輪到
+    Private Shared ReadOnly Sightings As New Dictionary(Of Form, Integer)
 
     ''' <summary>在 UI 執行緒上呼叫。</summary>
     Friend Shared Sub Start()
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                Dim open = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible AndAlso MessageText(x) IsNot Nothing).ToList()
-                               For Each gone In SeenAt.Keys.Except(open).ToList() : SeenAt.Remove(gone) : Next
+                               For Each gone In Sightings.Keys.Except(open).ToList() : Sightings.Remove(gone) : Next
                                For Each m In open
-                                   If Not SeenAt.ContainsKey(m) Then SeenAt(m) = Date.Now : Continue For
-                                   If (Date.Now - SeenAt(m)).TotalMilliseconds < 300 Then Continue For
-                                   SeenAt.Remove(m)
+                                   Sightings(m) = If(Sightings.ContainsKey(m), Sightings(m), 0) + 1
+                                   If Sightings(m) < 3 Then Continue For
+                                   Sightings.Remove(m)
                                    Messages.Add(m.Text & "|" & MessageText(m))
                                    m.Close()
                                Next

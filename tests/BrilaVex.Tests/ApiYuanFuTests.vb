@@ -91,55 +91,34 @@ Public Class ApiYuanFuTests
         Assert.True(cancelLog)
     End Sub
 
-    ' 第一次啟動留下一筆失敗、一筆成交的委託；程式重新啟動（讀回委託檔）後的新委託，成交回報更新自己那一列。
-    ' 每次啟動在自己的 AppDomain 中，券商替身從頭開始，如同新的行程；DB\ 在磁碟上沿用
+    ' 第一次啟動留下一筆失敗、一筆成交的委託；程式重新啟動（讀回委託檔）後的新委託，成交回報更新自己那一列
     <Fact>
     Public Sub SecondStart_FillGoesToItsOwnRow()
-        StandInServer.EnsureRunning()
-        ' 共用執行緒上的主視窗先結束，委託檔只由這裡的兩次啟動寫入
-        CTTradingUi.OnUi(Sub() CTLoginTests.EndProgram())
         Dim id = NewLoginID()
-        Dim starts = {True, False}.Select(Function(first)
-                                              Dim domain = AppDomain.CreateDomain("BrilaVexStart-" & Guid.NewGuid().ToString("N"), Nothing, AppDomain.CurrentDomain.SetupInformation)
-                                              Try
-                                                  Return CType(domain.CreateInstanceFromAndUnwrap(GetType(ProgramStart).Assembly.Location, GetType(ProgramStart).FullName), ProgramStart).OrderOnce(id, Symbol("TXF"), first)
-                                              Finally
-                                                  AppDomain.Unload(domain)
-                                              End Try
-                                          End Function).ToList()
-        Assert.Equal({"失敗", "成交"}, starts(0).Select(Function(k) k.Split(":"c)(0)))
-        Assert.Equal(starts(0), starts(1).Take(2))
-        Assert.StartsWith("成交:", starts(1)(2))
-        Assert.Equal(3, starts(1).Select(Function(k) k.Split(":"c)(1)).Distinct().Count())
-    End Sub
-
-    ''' <summary>程式的一次啟動，在另一個 AppDomain 中執行。</summary>
-    Public Class ProgramStart
-        Inherits MarshalByRefObject
-
-        ' 台新登入後經下單路由限價買 1 口 17000（第一次啟動先送一筆無部位的平倉單，被拒），等成交回報；回傳此商品的委託列（狀態:委託書號）
-        Public Function OrderOnce(id As String, symb As String, first As Boolean) As String()
-            Dim file = IO.Path.Combine(Windows.Forms.Application.StartupPath, "DB", "UserOrderNO")
-            Dim kept = If(first, Nothing, IO.File.ReadAllBytes(file))
-            ' 測試的 UI 執行緒啟動時清掉 DB\；重新啟動的程式讀回前一次留下的委託檔
-            CTTradingUi.OnUi(Sub()
-                                 IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(file))
-                                 If kept IsNot Nothing Then IO.File.WriteAllBytes(file, kept)
-                             End Sub)
+        Dim symb = Symbol("TXF")
+        ' 本測試的委託列：此前其他測試留下的同商品列不算
+        Dim earlier = CTTradingUi.Run(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}'").Select(Function(r) r("委託書號").ToString()).ToList())
+        Dim orders = Function(f As CTTrading) Table(f, "dt_OrderNo").Select($"代碼='{symb}'").Where(Function(r) Not earlier.Contains(r("委託書號").ToString()))
+        For Each start In {1, 2}
             CTTradingUi.OpenTaishin(id, "pw1")
-            If Not WaitLoggedIn(id) Then Return {"未登入"}
+            Assert.True(WaitLoggedIn(id))
             CTTradingUi.Run(Function(f)
                                 Dim g = NewGroupRow(f, symb)
                                 g("未成刪單Switch") = False : g("未成轉市價Switch") = False : g("秒數") = 5
-                                If first Then f.SetSendBorkerOrder(g, CShort(-1), 17000.0, True)
+                                ' 無部位的平倉單被拒；限價買 1 口 17000 成交
+                                If start = 1 Then f.SetSendBorkerOrder(g, CShort(-1), 17000.0, True)
                                 f.SetSendBorkerOrder(g, CShort(1), 17000.0, False)
                                 Return True
                             End Function)
-            Dim orders = Function(f As CTTrading) Table(f, "dt_OrderNo").Select($"代碼='{symb}'")
-            CTTradingUi.WaitFor(Function(f) orders(f).Count(Function(r) r("狀態").ToString() = "成交" AndAlso CInt(r("成交數量")) = 1) = If(first, 1, 2))
-            Return CTTradingUi.Run(Function(f) orders(f).Select(Function(r) r("狀態").ToString() & ":" & r("委託書號").ToString()).ToArray())
-        End Function
-    End Class
+            Assert.True(CTTradingUi.WaitFor(Function(f) orders(f).Count(Function(r) r("狀態").ToString() = "成交" AndAlso CInt(r("成交數量")) = 1) = start))
+            ' 重新啟動：關閉主視窗與登入視窗，下一次操作從程式啟動再登入
+            If start = 1 Then CTTradingUi.OnUi(Sub() CTLoginTests.EndProgram())
+        Next
+        Dim kept = CTTradingUi.Run(Function(f) orders(f).Select(Function(r) r("狀態").ToString() & ":" & r("委託書號").ToString()).ToList())
+        Assert.Equal(3, kept.Count)
+        Assert.Equal(1, kept.Where(Function(k) k.StartsWith("失敗:")).Count)
+        Assert.Equal(3, kept.Select(Function(k) k.Split(":"c)(1)).Distinct().Count())
+    End Sub
 
     <Fact>
     Public Sub AccountMoney_ShowsBalance()

@@ -122,13 +122,13 @@ Public NotInheritable Class StandInServer
     End Function
 
     Private Shared Function FindServersDir() As String
-        Dim folder = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Dim folder = New DirectoryInfo(Path.GetDirectoryName(GetType(StandInServer).Assembly.Location))
         Do While folder IsNot Nothing
             Dim candidate = Path.Combine(folder.FullName, "stubs", "Servers")
             If File.Exists(Path.Combine(candidate, "Servers.vbproj")) Then Return candidate
             folder = folder.Parent
         Loop
-        Throw New DirectoryNotFoundException("stubs/Servers not found above " & AppDomain.CurrentDomain.BaseDirectory)
+        Throw New DirectoryNotFoundException("stubs/Servers not found above " & GetType(StandInServer).Assembly.Location)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

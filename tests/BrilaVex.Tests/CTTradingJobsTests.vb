@@ -19,14 +19,9 @@ Public Class CTTradingJobsTests
         Return Table(f, "dt_Log").Select().Any(Function(r) r("訊息").ToString().Contains(text))
     End Function
 
-    ' 新群組：訊號讀入、選取、以群組名稱建立（與 Btn_CreatGroup 相同的流程）
+    ' 新群組（CTTradingUi.AddGroup），設定合約並建立帳戶卡片
     Private Shared Function NewGroup(f As CTTrading, groupName As String, code As String) As DataRow
-        Dim strategy = groupName & "策略(TXF)"
-        f.SetAddSignal(False, ("TXF," & strategy & ",2024/01/02 09:00:00,17000,1,0,0,3,0").Split(","c))
-        f.SetDateTableAction("選取", strategy)
-        f.Btn_CreatGroup.Checked = True
-        f.TB_CreateSingleGroupName.Text = groupName
-        f.Add_GroupData()
+        CTTradingUi.AddGroup(f, groupName)
         ' 下單參數設定的合約（本月），並建立其帳戶卡片
         Dim g = Table(f, "dt_Group_Signal").Rows.Find(groupName)
         g("合約月份") = "202401" : g("代碼") = code

@@ -169,6 +169,16 @@ Friend NotInheritable Class CTTradingUi
         Return False
     End Function
 
+    ''' <summary>新群組：訊號「群組名稱策略(TXF)」讀入、選取，以群組名稱建立（與 Btn_CreatGroup 相同的流程）。</summary>
+    Friend Shared Sub AddGroup(f As CTTrading, groupName As String)
+        Dim strategy = groupName & "策略(TXF)"
+        f.SetAddSignal(False, ("TXF," & strategy & ",2024/01/02 09:00:00,17000,1,0,0,3,0").Split(","c))
+        f.SetDateTableAction("選取", strategy)
+        f.Btn_CreatGroup.Checked = True
+        f.TB_CreateSingleGroupName.Text = groupName
+        f.Add_GroupData()
+    End Sub
+
     Friend Shared Sub Click(button As Control)
         button.GetType().GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(button, {EventArgs.Empty})
     End Sub

@@ -84,13 +84,13 @@ Public Class SettingsDataTests
         Dim target = NewTempDir()
         Dim name = "還原" & New Random().Next(1000, 9999)
         CTTradingUi.Run(Function(f)
-                            AddGroup(f, name & "甲")
+                            CTTradingUi.AddGroup(f, name & "甲")
                             CTTradingUi.Click(f.Btn_Setup_Backup)
                             With CTTradingUi.Forms.CTBackup
                                 .TB_OnceBackName.Text = "bk"
                                 .TB_OnceBackPath.Text = target
                                 CTTradingUi.Click(.Btn_OnceBackup)
-                                AddGroup(f, name & "乙")
+                                CTTradingUi.AddGroup(f, name & "乙")
                                 .TB_ReBackPath.Text = target & "\bk"
                                 CTTradingUi.Click(.Btn_ReBackup)
                             End With
@@ -100,14 +100,6 @@ Public Class SettingsDataTests
                         End Function)
         Dim groups = CTTradingUi.Run(Function(f) CType(CTTradingUi.Field(f, "dt_Group_Signal"), DataTable).Select($"群組 LIKE '{name}*'").Select(Function(r) CStr(r("群組"))).ToArray())
         Assert.Equal({name & "甲"}, groups)
-    End Sub
-
-    Private Shared Sub AddGroup(f As CTTrading, group As String)
-        f.SetAddSignal(False, $"TXF,{group}策略(TXF),2024/01/02 09:00:00,17000,1,0,0,3,0".Split(","c))
-        f.SetDateTableAction("選取", group & "策略(TXF)")
-        f.Btn_CreatGroup.Checked = True
-        f.TB_CreateSingleGroupName.Text = group
-        f.Add_GroupData()
     End Sub
 
     ' 新安裝：隨程式附上的 DB\FProduct 在啟動時讀入，設 開啟群組的下單設定並可儲存

@@ -76,8 +76,7 @@ Public NotInheritable Class StandInServer
     Private Shared Function IsHealthy() As Boolean
         Try
             Dim request = CType(WebRequest.Create(AdminUrl & "health"), HttpWebRequest)
-            ' No server refuses at once; a slow answer (a fresh AppDomain's first request on a busy thread pool) is waited for.
-            request.Timeout = 10000
+            request.Timeout = 3000
             Using response = request.GetResponse(), reader As New StreamReader(response.GetResponseStream())
                 Return reader.ReadToEnd().Contains("""ok"":true")
             End Using

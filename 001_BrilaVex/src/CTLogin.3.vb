@@ -218,6 +218,7 @@ Partial Public Class CTLogin
     End Sub
     Public Sub SetLoginPage()
         If My.Settings.Login_ID = "" And My.Settings.Login_PW = "" And My.Settings.Apply_Mail = "" Then
+            Btn_Login.Checked = False
             Btn_API.Checked = True
             TabControlExt1.SelectTab("安裝")
             CircleBtn_Login.Image = My.Resources.download_line_36_write

@@ -191,6 +191,7 @@ Partial Public Class CTLogin
         ' Only when ID, password and mail are all empty is this treated as a first run and the
         ' install tab shown.
         If My.Settings.Login_ID = "" And My.Settings.Login_PW = "" And My.Settings.Apply_Mail = "" Then '未曾登入，使用者是初次打開的新手
+            Btn_Login.Checked = False
             Btn_API.Checked = True
             TabControlExt1.SelectTab("安裝")
             CircleBtn_Login.Image = My.Resources.Resources.download_line_36_write

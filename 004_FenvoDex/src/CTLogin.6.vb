@@ -578,6 +578,7 @@ Partial Public Class CTLogin
 
         '看門狗
         Timer_AutoLogin.Stop()
+        Timer_LoginTimedOut.Stop()
 
         CTTrading.MarkLoginSessionActive()
 

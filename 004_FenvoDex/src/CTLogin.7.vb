@@ -321,6 +321,7 @@ Partial Public Class CTLogin
         SetProgressbar(False)
         ' Unlike LoginFail_notDialog, this also stops automatic login retries.
         Timer_AutoLogin.Stop()
+        Timer_LoginTimedOut.Stop()
     End Sub
 
 

@@ -32,6 +32,7 @@ Partial Public Class CTLogin
                 API_Concord.Show()
                 Add_LoadMsg("執行帳戶登入")
                 API_Concord.APILogin()
+                Timer_LoginTimedOut.Stop()
                 Timer_LoginTimedOut.Start()
             Case "凱基"
                 API_KGI.Show()
@@ -137,6 +138,7 @@ Partial Public Class CTLogin
                 API_Concord.Show()
                 Add_LoadMsg("執行帳戶登入")
                 API_Concord.APILogin()
+                Timer_LoginTimedOut.Stop()
                 Timer_LoginTimedOut.Start()
             Case "凱基"
                 API_KGI.Show()

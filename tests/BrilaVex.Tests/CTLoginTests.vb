@@ -127,6 +127,26 @@ Public Class CTLoginTests
         End Sub)
     End Sub
 
+    ' 初次啟動（帳號、密碼、信箱皆未存）：安裝頁的安裝鈕立即按下，只執行安裝，不跑登入與註冊規則
+    <Fact>
+    Public Sub FirstStart_InstallButton_OnlyInstalls()
+        CTTradingUi.OnUi(Sub()
+            Try
+                With Global.BrilaVex.My.MySettings.Default
+                    .Login_ID = "" : .Login_PW = "" : .Apply_Mail = ""
+                End With
+                Dim login = StartProgram()
+                CTTradingUi.Click(login.CircleBtn_Login)
+
+                Assert.Equal("安裝", login.TabControlExt1.SelectedTab.Text)
+                Assert.False(login.Btn_Login.Checked OrElse login.Btn_Apply.Checked)
+                Assert.True(login.Btn_API.Checked)
+            Finally
+                EndProgram()
+            End Try
+        End Sub)
+    End Sub
+
     <Fact>
     Public Sub BehindLogin_LoginSuccess_ShowsTrading()
         CTTradingUi.OnUi(Sub()

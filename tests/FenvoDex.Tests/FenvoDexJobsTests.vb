@@ -108,6 +108,32 @@ Public Class FenvoDexJobsTests
             End Function)
     End Sub
 
+    ''' <summary>
+    ''' 康和：驗證成功後的券商登入連續兩次（中間登出）都開到主視窗；登入逾時計時器若仍在跑，
+    ''' 30 秒到時的 Tick 在此直接引發，登入成功後不得報逾時。
+    ''' </summary>
+    <Fact>
+    Public Sub Concord_TwoLoginsInARow_ReachTheMainWindow_NoTimeoutAfter()
+        For i = 1 To 2
+            Run(Function()
+                    If Forms.CTTrading.Visible Then Forms.CTTrading.SetExit()
+                    Click(Forms.CTLogin.Btn_Concord)
+                    Forms.CTLogin.TB_Login_ID.Text = "K100000001"
+                    Forms.CTLogin.TB_Login_PW.Text = "pw-K100000001"
+                    Forms.CTLogin.CheckBox_SkipAPI.Checked = False
+                    Forms.CTLogin.Pn_Login.Visible = False
+                    Forms.CTLogin.LoginSuccess(New String() {"驗證成功", "測試", "0900000000", "t@example.com", "x", "一般", "2099/12/31"})
+                    Return True
+                End Function)
+            Assert.True(WaitFor(Function() Forms.CTTrading.Visible, 30), i & ": " & LastLog(10))
+            Assert.DoesNotContain("逾時", Run(Function()
+                                                Dim timeout = Forms.CTLogin.Timer_LoginTimedOut
+                                                If timeout.Enabled Then GetType(Timer).GetMethod("OnTick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(timeout, {EventArgs.Empty})
+                                                Return Forms.CTLogin.Lab_CreateError.Text
+                                            End Function))
+        Next
+    End Sub
+
     <Fact>
     Public Sub PhoneCode_ReachesTheSmsGateway()
         StandInServer.EnsureRunning()

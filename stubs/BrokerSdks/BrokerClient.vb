@@ -1,7 +1,10 @@
 ' Stand-in for the broker SDKs of FenvoDex's other eight brokers: the connection object that each broker window holds.
 ' A stand-in, not a broker's library. A small simulated broker in memory, one per firm: log-in with ID and password
 ' (the first log-in of an ID sets its password), orders kept and filled (limit at their price, market at the last price
-' it keeps per symbol), positions and money from the fills. Reports (OrderReport, FillReport) run in order on a pool thread.
+' it keeps per symbol), positions and money from the fills. Open positions (quantity and average price) are kept per
+' account in BrokerSdks.positions in the program's folder, so they are there again at the program's next start.
+' Reports (OrderReport, FillReport) run in order on a pool thread, the fill 200 ms after its order report: a broker's
+' reports come over the network after the caller's send step has ended.
 Imports System.Globalization
 Imports System.Threading.Tasks
 
@@ -86,7 +89,7 @@ Namespace BrokerSdks
                 Return ""
             End If
             Post(Sub() RaiseEvent OrderReport(account, orderNo, symbol, side, pType, price, qty, "成功", "委託成功"))
-            If fill IsNot Nothing Then Post(Sub() RaiseEvent FillReport(account, orderNo, symbol, side, fill.Price, fill.Qty))
+            If fill IsNot Nothing Then Post(Sub() RaiseEvent FillReport(account, orderNo, symbol, side, fill.Price, fill.Qty), 200)
             Return orderNo
         End Function
 
@@ -113,10 +116,13 @@ Namespace BrokerSdks
             Return u
         End Function
 
-        ' 回報依序在背景執行緒送出
-        Protected Sub Post(a As Action)
+        ' 回報依序在背景執行緒送出; delayMs 為送出前的網路延遲
+        Protected Sub Post(a As Action, Optional delayMs As Integer = 0)
             SyncLock fLock
-                fQueue = fQueue.ContinueWith(Sub(t) a())
+                fQueue = fQueue.ContinueWith(Sub(t)
+                                                 If delayMs > 0 Then Threading.Thread.Sleep(delayMs)
+                                                 a()
+                                             End Sub)
             End SyncLock
         End Sub
     End Class
@@ -140,6 +146,8 @@ Namespace BrokerSdks
         Private Shared ReadOnly Users As New Dictionary(Of String, User)(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly LastPrice As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
         Private Shared Seq As Integer
+        ' 未平倉部位檔 (程式資料夾): 每行 帳號、商品、口數、均價, 以 Tab 分隔
+        Private Shared ReadOnly KeptFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrokerSdks.positions")
 
         Friend Shared Function LogIn(firm As String, id As String, pw As String, ByRef user As User) As String
             user = Nothing
@@ -150,6 +158,9 @@ Namespace BrokerSdks
                 Dim u As User = Nothing
                 If Not Users.TryGetValue(key, u) Then
                     u = New User With {.Key = key, .Password = pw, .Account = MakeAccount(key)}
+                    For Each h In LoadKept(u.Account)
+                        u.Holdings(h.Symbol) = h
+                    Next
                     Users(key) = u
                 ElseIf u.Password <> pw Then
                     Return "帳號或密碼錯誤"
@@ -168,10 +179,11 @@ Namespace BrokerSdks
             Return (h Mod 10000000).ToString("0000000")
         End Function
 
+        ' 各券商的商品代碼: 多數為 TXF/MXF/TMF + 月份碼 + 年 (TXFC5), 群益為 TX/MTX/TM + 月份 (MTX12、TM2503)
         Friend Shared Function Multiplier(symbol As String) As Double
             Dim s As String = symbol.ToUpperInvariant()
             If s.StartsWith("TX") Then Return 200
-            If s.StartsWith("MX") Then Return 50
+            If s.StartsWith("MX") OrElse s.StartsWith("MTX") Then Return 50
             If s.StartsWith("TM") Then Return 10
             Return 1
         End Function
@@ -213,10 +225,38 @@ Namespace BrokerSdks
                     End If
                 End If
                 If h.Qty = 0 Then u.Holdings.Remove(symbol)
+                SaveKept(u)
                 fill = New Fill With {.Price = px, .Qty = qty}
                 Return orderNo
             End SyncLock
         End Function
+
+        Private Shared Function LoadKept(account As String) As List(Of BrokerPosition)
+            Dim list As New List(Of BrokerPosition)
+            Try
+                If Not IO.File.Exists(KeptFile) Then Return list
+                For Each line In IO.File.ReadAllLines(KeptFile)
+                    Dim f = line.Split(ControlChars.Tab)
+                    If f.Length = 4 AndAlso f(0) = account Then list.Add(New BrokerPosition With {.Account = account, .Symbol = f(1),
+                        .Qty = Integer.Parse(f(2), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(3), CultureInfo.InvariantCulture)})
+                Next
+            Catch ex As Exception
+                Trace.WriteLine("BrokerSdks stand-in: positions not read: " & ex.Message)
+            End Try
+            Return list
+        End Function
+
+        ' 此帳號的部位換成現有部位, 其他帳號的行不動
+        Private Shared Sub SaveKept(u As User)
+            Try
+                Dim lines As New List(Of String)
+                If IO.File.Exists(KeptFile) Then lines.AddRange(IO.File.ReadAllLines(KeptFile).Where(Function(l) l.Split(ControlChars.Tab)(0) <> u.Account))
+                lines.AddRange(u.Holdings.Values.Select(Function(h) String.Join(ControlChars.Tab, u.Account, h.Symbol, h.Qty.ToString(CultureInfo.InvariantCulture), h.AvgPrice.ToString("R", CultureInfo.InvariantCulture))))
+                IO.File.WriteAllLines(KeptFile, lines)
+            Catch ex As Exception
+                Trace.WriteLine("BrokerSdks stand-in: positions not kept: " & ex.Message)
+            End Try
+        End Sub
 
         Friend Shared Function IsWorking(orderNo As String) As Boolean
             Return False

@@ -2,7 +2,9 @@
 ' not the broker's library. A small simulated broker in memory: log-in with ID, password and a PKCS#12 certificate file,
 ' orders kept and filled (limit at their price, market at the last price it keeps per symbol, starting from the product's
 ' reference price in ReferencePrices.txt beside this assembly), positions and margin equity from the fills. Callbacks
-' (OnFutoptOrder, OnFutoptOrderChanged, OnFutoptFilled, OnEvent) run in order on a pool thread.
+' (OnFutoptOrder, OnFutoptOrderChanged, OnFutoptFilled, OnEvent) run in order on a pool thread. Open positions (quantity
+' and average price) are kept per account in FubonNeo.positions in the program's folder, so they are there again at the
+' program's next start.
 Imports System.Globalization
 Imports System.IO
 Imports System.Security.Cryptography.X509Certificates
@@ -183,6 +185,8 @@ Namespace FubonNeo.Sdk
         Private Shared ReadOnly LastPrice As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly RefPrice As Dictionary(Of String, Double) = ReferencePrices.Load()
         Private Shared Seq As Integer
+        ' 未平倉部位檔 (程式資料夾): 每行 帳號、商品、到期月、口數、均價, 以 Tab 分隔
+        Private Shared ReadOnly KeptFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FubonNeo.positions")
 
         ' 第一次登入的密碼即為此帳號的密碼，之後須相同; 憑證須為可用所給密碼開啟的 PKCS#12 檔
         Friend Shared Function LogIn(id As String, pw As String, certPath As String, certPw As String, ByRef user As User) As String
@@ -200,6 +204,7 @@ Namespace FubonNeo.Sdk
                 If Not Users.TryGetValue(id, user) Then
                     user = New User With {.ID = id, .Password = pw,
                         .Acc = New Account With {.name = id, .branchNo = "F021", .account = MakeAccount(id), .accountType = "futopt"}}
+                    LoadKept(user)
                     Users(id) = user
                 ElseIf user.Password <> pw Then
                     user = Nothing
@@ -301,6 +306,7 @@ Namespace FubonNeo.Sdk
                     h.Qty += sign * q
                 End If
                 If h.Qty = 0 Then user.Holdings.Remove(key)
+                SaveKept(user)
                 LastPrice(key) = price
 
                 Dim stored As FutOptOrderResult = r.Copy()
@@ -312,6 +318,32 @@ Namespace FubonNeo.Sdk
                 Return r
             End SyncLock
         End Function
+
+        Private Shared Sub LoadKept(user As User)
+            Try
+                If Not File.Exists(KeptFile) Then Return
+                For Each row In File.ReadAllLines(KeptFile)
+                    Dim f = row.Split(ControlChars.Tab)
+                    If f.Length = 5 AndAlso f(0) = user.Acc.account Then user.Holdings(f(1) & "|" & f(2)) = New Holding With {.Product = f(1), .Expiry = f(2),
+                        .Qty = Integer.Parse(f(3), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(4), CultureInfo.InvariantCulture)}
+                Next
+            Catch ex As Exception
+                Trace.WriteLine("FubonNeo stand-in: positions not read: " & ex.Message)
+            End Try
+        End Sub
+
+        ' 此帳號的部位換成現有部位, 其他帳號的行不動
+        Private Shared Sub SaveKept(user As User)
+            Try
+                Dim lines As New List(Of String)
+                If File.Exists(KeptFile) Then lines.AddRange(File.ReadAllLines(KeptFile).Where(Function(l) l.Split(ControlChars.Tab)(0) <> user.Acc.account))
+                lines.AddRange(user.Holdings.Values.Select(Function(h) String.Join(ControlChars.Tab, user.Acc.account, h.Product, h.Expiry,
+                    h.Qty.ToString(CultureInfo.InvariantCulture), h.AvgPrice.ToString("R", CultureInfo.InvariantCulture))))
+                File.WriteAllLines(KeptFile, lines)
+            Catch ex As Exception
+                Trace.WriteLine("FubonNeo stand-in: positions not kept: " & ex.Message)
+            End Try
+        End Sub
 
         Friend Shared Function GetOrders(user As User) As List(Of FutOptOrderResult)
             SyncLock Gate

@@ -3,6 +3,8 @@
 ' per ID), orders kept and filled (limit at their price, market at the last price it keeps per symbol, starting from
 ' the product's reference price in ReferencePrices.txt beside this assembly), positions and money from fills.
 ' A limit order that is not marketable against the last price rests until a trade reaches its price or it is cancelled.
+' Open positions (quantity and average price) are kept per account in TaishinSdk.positions in the program's folder, so
+' they are there again at the program's next start.
 ' Events are posted to the SynchronizationContext of the thread that called Connect (the UI thread), in order.
 Imports System.Globalization
 Imports System.Threading
@@ -288,6 +290,8 @@ Namespace MasterFutTradeCS
         Private Shared ReadOnly OrderIDs As New HashSet(Of String)
         Private Shared ReadOnly Working As New List(Of WorkingOrder)
         Private Shared OrderSeq As Integer
+        ' 未平倉部位檔 (程式資料夾): 每行 帳號、商品、月份、口數、均價, 以 Tab 分隔
+        Private Shared ReadOnly KeptFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TaishinSdk.positions")
 
         ' 預掛中的限價單
         Private Class WorkingOrder
@@ -312,6 +316,7 @@ Namespace MasterFutTradeCS
                         accounts.Add(New User With {.ID = id, .Password = pw,
                             .Acc = New TAccData With {.AccNo7 = accNo7, .AccNo = "F021000" & accNo7, .CName = id,
                                                       .DisplayText = $"{accNo7}-{id}-Server憑證檢核成功!"}})
+                        LoadKept(accounts.Last())
                     Next
                     Users(id) = accounts
                 ElseIf accounts(0).Password <> pw Then
@@ -485,6 +490,33 @@ Namespace MasterFutTradeCS
                 pos.Qty += sign * q
             End If
             If pos.Qty = 0 Then user.Positions.Remove(key)
+            SaveKept(user)
+        End Sub
+
+        Private Shared Sub LoadKept(user As User)
+            Try
+                If Not IO.File.Exists(KeptFile) Then Return
+                For Each line In IO.File.ReadAllLines(KeptFile)
+                    Dim f = line.Split(ControlChars.Tab)
+                    If f.Length = 5 AndAlso f(0) = user.Acc.AccNo7 Then user.Positions(f(1) & "|" & f(2)) = New Position With {.Product = f(1), .Month = f(2),
+                        .Qty = Integer.Parse(f(3), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(4), CultureInfo.InvariantCulture)}
+                Next
+            Catch ex As Exception
+                Trace.WriteLine("TaishinSdk stand-in: positions not read: " & ex.Message)
+            End Try
+        End Sub
+
+        ' 此帳號的部位換成現有部位, 其他帳號的行不動
+        Private Shared Sub SaveKept(user As User)
+            Try
+                Dim lines As New List(Of String)
+                If IO.File.Exists(KeptFile) Then lines.AddRange(IO.File.ReadAllLines(KeptFile).Where(Function(l) l.Split(ControlChars.Tab)(0) <> user.Acc.AccNo7))
+                lines.AddRange(user.Positions.Values.Select(Function(p) String.Join(ControlChars.Tab, user.Acc.AccNo7, p.Product, p.Month,
+                    p.Qty.ToString(CultureInfo.InvariantCulture), p.AvgPrice.ToString("R", CultureInfo.InvariantCulture))))
+                IO.File.WriteAllLines(KeptFile, lines)
+            Catch ex As Exception
+                Trace.WriteLine("TaishinSdk stand-in: positions not kept: " & ex.Message)
+            End Try
         End Sub
 
         Friend Shared Function WhyNotWorking(orderID As String) As String

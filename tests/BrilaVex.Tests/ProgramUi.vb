@@ -34,6 +34,8 @@ Friend NotInheritable Class CTTradingUi
                                         Dim folder = Path.Combine(Application.StartupPath, name)
                                         If Directory.Exists(folder) Then Directory.Delete(folder, True)
                                     Next
+                                    ' 台新替身在程式資料夾保存的未平倉部位也從無開始（各帳號無部位）
+                                    File.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TaishinSdk.positions"))
                                     ' 程式連線的主機（驗證主機等）由伺服器替身回應，和實際執行時一樣先在線上
                                     StandInServer.EnsureRunning()
                                     FenvodexHostInstallationIdentityStore.Initialize()   ' 程式啟動守門（My/MyApplication）同樣先建立安裝識別

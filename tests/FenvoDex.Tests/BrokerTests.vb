@@ -77,6 +77,91 @@ Public Class BrokerTests
         Assert.True(WaitLog("統一[登入] 登入失敗，帳號或密碼錯誤", 5))
     End Sub
 
+    ''' <summary>策略訊號 0→1（Update_GroupSignalNew 送單、再更新帳戶訊號）成交後記【部位正確】，經 BrokerApiSession 的七家券商皆然。</summary>
+    <Fact>
+    Public Sub SignalFill_LogsPositionCorrect()
+        Dim n = 0
+        For Each broker In {"元大", "華南", "永豐", "康和", "凱基", "統一", "群益"}
+            n += 1
+            Dim symb = "MXF" & ChrW(AscW("A"c) + n) & "7"
+            OpenBroker(broker, "S10000000" & n)
+            Assert.True(WaitLog(broker & "[登入] 登入成功", 5), broker)
+            Run(Function()
+                    Dim f = Forms.CTTrading
+                    Dim group = "Sig" & n
+                    f.SetSelectField_Release()
+                    f.SetAddSignal(False, ("MXF," & group & "策略(MXF),2024/01/02 09:00:00,17000,1,0,0,3,0").Split(","c))
+                    f.SetDateTableAction("選取", group & "策略(MXF)")
+                    f.Btn_CreatGroup.Checked = True
+                    f.TB_CreateSingleGroupName.Text = group
+                    f.Add_GroupData()
+                    Dim g = CType(Field(f, "dt_Group_Signal"), DataTable).Rows.Find(group)
+                    g("市場") = "TF" : g("交易所") = "TAIFEX" : g("商品") = "MXF" : g("合約月份") = "202702" : g("代碼") = symb
+                    g("委託方式") = "M" : g("訊號") = 0 : g("模擬Check") = False
+                    f.Add_Acc_List(g, False)
+                    f.Btn_Start2.Checked = True
+                    f.Update_GroupSignalNew(group)
+                    Return True
+                End Function)
+            Assert.True(WaitLog("【交易商品 : " & symb & "】【委託成交】", 15), broker & LastLog(20))
+            Assert.True(WaitLog("【交易商品 : " & symb & "、訊號 : 1、庫存 : 1", 5), broker & LastLog(20))
+            Run(Function()
+                    Forms.CTTrading.Btn_Start2.Checked = False
+                    Forms.CTLogin.SetCloseAPI()
+                    Return True
+                End Function)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' 程式重新啟動：華南持有 3 口後關閉 API，另一個 AppDomain（測試輸出與程式資料夾內檔案的副本）從 FenvoDex.exe 的進入點再啟動，
+    ''' 同一帳號登入後券商回報的庫存仍是 3 口。
+    ''' </summary>
+    <Fact>
+    Public Sub Restart_BrokerStillHoldsThePositions()
+        Dim window = OpenBroker("華南", "R100000001")
+        Assert.True(WaitLog("華南[登入] 登入成功", 5))
+        SendOrder(window, "TXFC7", 3)
+        Assert.True(WaitLog("商品代碼:TXFC7 淨口數:3", 15), LastLog(10))
+        Run(Function()
+                Forms.CTLogin.SetCloseAPI()
+                Return True
+            End Function)
+        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "fdx-restart-" & Guid.NewGuid().ToString("N"))).FullName
+        For Each f In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+            File.Copy(f, Path.Combine(folder, Path.GetFileName(f)))
+        Next
+        Dim domain = AppDomain.CreateDomain("FenvoDexRestart-" & Path.GetFileName(folder), Nothing, New AppDomainSetup With {.ApplicationBase = folder})
+        Try
+            Dim again = CType(domain.CreateInstanceFromAndUnwrap(GetType(BrokerRestart).Assembly.Location, GetType(BrokerRestart).FullName), BrokerRestart)
+            Assert.Contains("商品代碼:TXFC7 淨口數:3", again.StartAndReadPositions(Path.Combine(folder, "FenvoDex.exe"), "華南", "R100000001"))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Sub
+
+    ''' <summary>群益的小台代碼（MTX + 月份）每點 50 元：限價買 3 口 17500、17550、17550，權益 1,000,000 + (17550 - 17533.33) × 3 × 50。</summary>
+    <Fact>
+    Public Sub Capital_MiniTaiexEquity_CountsFiftyPerPoint()
+        Dim window = OpenBroker("群益", "C300000001")
+        Assert.True(WaitLog("群益[登入] 登入成功", 5))
+        For Each price In {17500.0R, 17550.0R, 17550.0R}
+            Run(Function()
+                    Dim dt As New DataTable()
+                    For Each c In {"代碼", "委託方式", "市價平倉Switch", "讓點Switch", "讓點"}
+                        dt.Columns.Add(c)
+                    Next
+                    CallByName(window, "SetSendOrder", CallType.Method, dt.Rows.Add("MTX12", "L", False, False, 0), 1S, price, False)
+                    Return True
+                End Function)
+        Next
+        Assert.True(WaitFor(Function() Forms.CTTrading.Lab_Acc_Money_NTD.Text = "1002500", 15), Run(Function() Forms.CTTrading.Lab_Acc_Money_NTD.Text) & LastLog(10))
+        Run(Function()
+                Forms.CTLogin.SetCloseAPI()
+                Return True
+            End Function)
+    End Sub
+
     <Fact>
     Public Sub CapitalReply_M999AndBareEnd_FailTheQuery()
         Dim tracker As New CapitalOpenInterestRefreshTracker()
@@ -183,4 +268,44 @@ Public Class BrokerTests
         now = now.AddMinutes(11)
         Assert.True(repo.TryRegisterRestart().Allowed)
     End Sub
+End Class
+
+''' <summary>在另一個 AppDomain 從 FenvoDex.exe 的進入點啟動程式；登入畫面出現後以同一券商帳號開啟券商視窗，讀到庫存後按關閉鈕。</summary>
+Public Class BrokerRestart
+    Inherits MarshalByRefObject
+
+    ''' <summary>回傳程式日誌中券商讀回的庫存列（「商品代碼:」）。</summary>
+    Public Function StartAndReadPositions(exe As String, broker As String, id As String) As String
+        Dim result As String = ""
+        Dim t As New Thread(Sub()
+                                Dim ticks = 0, before = 0
+                                Dim ui As New System.Windows.Forms.Timer With {.Interval = 500}
+                                AddHandler ui.Tick, Sub()
+                                                        Dim login = Application.OpenForms.OfType(Of CTLogin)().FirstOrDefault()
+                                                        If login Is Nothing OrElse Not login.Visible Then Return
+                                                        ticks += 1
+                                                        Dim log = CType(Field(FenvoDex.My.MyProject.Forms.CTTrading, "dt_Log"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("訊息").ToString())
+                                                        If ticks = 1 Then
+                                                            before = log.Count()     ' 日誌從檔案讀回的前一次執行的列不算
+                                                            MessageBoxCloser.Start()
+                                                            login.TB_Login_ID.Text = id
+                                                            login.TB_Login_PW.Text = "pw-" & id
+                                                            login.Btn_Login.Text = broker
+                                                            login.ReOpenBrokerAPI()
+                                                            Return
+                                                        End If
+                                                        result = String.Join(" / ", log.Skip(before).Where(Function(m) m.StartsWith("商品代碼:")))
+                                                        If result = "" AndAlso ticks < 20 Then Return
+                                                        ui.Stop()
+                                                        login.SetCloseAPI()
+                                                        Click(login.Btn_Close)
+                                                    End Sub
+                                ui.Start()
+                                AppDomain.CurrentDomain.ExecuteAssembly(exe)
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        If Not t.Join(TimeSpan.FromSeconds(60)) Then Return "still running: " & result
+        Return result
+    End Function
 End Class

@@ -30,6 +30,10 @@ Friend NotInheritable Class FenvoDexUi
                                         Dim folder = Path.Combine(Application.StartupPath, name)
                                         If Directory.Exists(folder) Then Directory.Delete(folder, True)
                                     Next
+                                    ' 券商替身在程式資料夾保存的未平倉部位也從無開始（各帳號無部位）
+                                    For Each kept In {"TaishinSdk", "FubonNeo", "BrokerSdks"}
+                                        File.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, kept & ".positions"))
+                                    Next
                                     FenvodexHostInstallationIdentityStore.Initialize()   ' 程式啟動守門（My/MyApplication）同樣先建立安裝識別
                                 Catch ex As Exception
                                     StartError = ex

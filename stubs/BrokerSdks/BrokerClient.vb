@@ -146,8 +146,7 @@ Namespace BrokerSdks
         Private Shared ReadOnly Users As New Dictionary(Of String, User)(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly LastPrice As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
         Private Shared Seq As Integer
-        ' 未平倉部位檔 (程式資料夾): 每行 帳號、商品、口數、均價, 以 Tab 分隔
-        Private Shared ReadOnly KeptFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrokerSdks.positions")
+        Private Shared ReadOnly KeptFile As String = KeptPositions.FileOf("BrokerSdks")   ' 未平倉部位: 商品、口數、均價
 
         Friend Shared Function LogIn(firm As String, id As String, pw As String, ByRef user As User) As String
             user = Nothing
@@ -232,30 +231,13 @@ Namespace BrokerSdks
         End Function
 
         Private Shared Function LoadKept(account As String) As List(Of BrokerPosition)
-            Dim list As New List(Of BrokerPosition)
-            Try
-                If Not IO.File.Exists(KeptFile) Then Return list
-                For Each line In IO.File.ReadAllLines(KeptFile)
-                    Dim f = line.Split(ControlChars.Tab)
-                    If f.Length = 4 AndAlso f(0) = account Then list.Add(New BrokerPosition With {.Account = account, .Symbol = f(1),
-                        .Qty = Integer.Parse(f(2), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(3), CultureInfo.InvariantCulture)})
-                Next
-            Catch ex As Exception
-                Trace.WriteLine("BrokerSdks stand-in: positions not read: " & ex.Message)
-            End Try
-            Return list
+            Return KeptPositions.Load(KeptFile, account).Select(Function(f) New BrokerPosition With {.Account = account, .Symbol = f(0),
+                .Qty = Integer.Parse(f(1), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(2), CultureInfo.InvariantCulture)}).ToList()
         End Function
 
-        ' 此帳號的部位換成現有部位, 其他帳號的行不動
         Private Shared Sub SaveKept(u As User)
-            Try
-                Dim lines As New List(Of String)
-                If IO.File.Exists(KeptFile) Then lines.AddRange(IO.File.ReadAllLines(KeptFile).Where(Function(l) l.Split(ControlChars.Tab)(0) <> u.Account))
-                lines.AddRange(u.Holdings.Values.Select(Function(h) String.Join(ControlChars.Tab, u.Account, h.Symbol, h.Qty.ToString(CultureInfo.InvariantCulture), h.AvgPrice.ToString("R", CultureInfo.InvariantCulture))))
-                IO.File.WriteAllLines(KeptFile, lines)
-            Catch ex As Exception
-                Trace.WriteLine("BrokerSdks stand-in: positions not kept: " & ex.Message)
-            End Try
+            KeptPositions.Save(KeptFile, u.Account, u.Holdings.Values.Select(Function(h) {h.Symbol,
+                h.Qty.ToString(CultureInfo.InvariantCulture), h.AvgPrice.ToString("R", CultureInfo.InvariantCulture)}))
         End Sub
 
         Friend Shared Function IsWorking(orderNo As String) As Boolean

@@ -185,8 +185,7 @@ Namespace FubonNeo.Sdk
         Private Shared ReadOnly LastPrice As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly RefPrice As Dictionary(Of String, Double) = ReferencePrices.Load()
         Private Shared Seq As Integer
-        ' 未平倉部位檔 (程式資料夾): 每行 帳號、商品、到期月、口數、均價, 以 Tab 分隔
-        Private Shared ReadOnly KeptFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FubonNeo.positions")
+        Private Shared ReadOnly KeptFile As String = KeptPositions.FileOf("FubonNeo")   ' 未平倉部位: 商品、到期月、口數、均價
 
         ' 第一次登入的密碼即為此帳號的密碼，之後須相同; 憑證須為可用所給密碼開啟的 PKCS#12 檔
         Friend Shared Function LogIn(id As String, pw As String, certPath As String, certPw As String, ByRef user As User) As String
@@ -320,29 +319,15 @@ Namespace FubonNeo.Sdk
         End Function
 
         Private Shared Sub LoadKept(user As User)
-            Try
-                If Not File.Exists(KeptFile) Then Return
-                For Each row In File.ReadAllLines(KeptFile)
-                    Dim f = row.Split(ControlChars.Tab)
-                    If f.Length = 5 AndAlso f(0) = user.Acc.account Then user.Holdings(f(1) & "|" & f(2)) = New Holding With {.Product = f(1), .Expiry = f(2),
-                        .Qty = Integer.Parse(f(3), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(4), CultureInfo.InvariantCulture)}
-                Next
-            Catch ex As Exception
-                Trace.WriteLine("FubonNeo stand-in: positions not read: " & ex.Message)
-            End Try
+            For Each f In KeptPositions.Load(KeptFile, user.Acc.account)
+                user.Holdings(f(0) & "|" & f(1)) = New Holding With {.Product = f(0), .Expiry = f(1),
+                    .Qty = Integer.Parse(f(2), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(3), CultureInfo.InvariantCulture)}
+            Next
         End Sub
 
-        ' 此帳號的部位換成現有部位, 其他帳號的行不動
         Private Shared Sub SaveKept(user As User)
-            Try
-                Dim lines As New List(Of String)
-                If File.Exists(KeptFile) Then lines.AddRange(File.ReadAllLines(KeptFile).Where(Function(l) l.Split(ControlChars.Tab)(0) <> user.Acc.account))
-                lines.AddRange(user.Holdings.Values.Select(Function(h) String.Join(ControlChars.Tab, user.Acc.account, h.Product, h.Expiry,
-                    h.Qty.ToString(CultureInfo.InvariantCulture), h.AvgPrice.ToString("R", CultureInfo.InvariantCulture))))
-                File.WriteAllLines(KeptFile, lines)
-            Catch ex As Exception
-                Trace.WriteLine("FubonNeo stand-in: positions not kept: " & ex.Message)
-            End Try
+            KeptPositions.Save(KeptFile, user.Acc.account, user.Holdings.Values.Select(Function(h) {h.Product, h.Expiry,
+                h.Qty.ToString(CultureInfo.InvariantCulture), h.AvgPrice.ToString("R", CultureInfo.InvariantCulture)}))
         End Sub
 
         Friend Shared Function GetOrders(user As User) As List(Of FutOptOrderResult)

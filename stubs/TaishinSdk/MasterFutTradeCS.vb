@@ -290,8 +290,7 @@ Namespace MasterFutTradeCS
         Private Shared ReadOnly OrderIDs As New HashSet(Of String)
         Private Shared ReadOnly Working As New List(Of WorkingOrder)
         Private Shared OrderSeq As Integer
-        ' 未平倉部位檔 (程式資料夾): 每行 帳號、商品、月份、口數、均價, 以 Tab 分隔
-        Private Shared ReadOnly KeptFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TaishinSdk.positions")
+        Private Shared ReadOnly KeptFile As String = KeptPositions.FileOf("TaishinSdk")   ' 未平倉部位: 商品、月份、口數、均價
 
         ' 預掛中的限價單
         Private Class WorkingOrder
@@ -494,29 +493,15 @@ Namespace MasterFutTradeCS
         End Sub
 
         Private Shared Sub LoadKept(user As User)
-            Try
-                If Not IO.File.Exists(KeptFile) Then Return
-                For Each line In IO.File.ReadAllLines(KeptFile)
-                    Dim f = line.Split(ControlChars.Tab)
-                    If f.Length = 5 AndAlso f(0) = user.Acc.AccNo7 Then user.Positions(f(1) & "|" & f(2)) = New Position With {.Product = f(1), .Month = f(2),
-                        .Qty = Integer.Parse(f(3), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(4), CultureInfo.InvariantCulture)}
-                Next
-            Catch ex As Exception
-                Trace.WriteLine("TaishinSdk stand-in: positions not read: " & ex.Message)
-            End Try
+            For Each f In KeptPositions.Load(KeptFile, user.Acc.AccNo7)
+                user.Positions(f(0) & "|" & f(1)) = New Position With {.Product = f(0), .Month = f(1),
+                    .Qty = Integer.Parse(f(2), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(3), CultureInfo.InvariantCulture)}
+            Next
         End Sub
 
-        ' 此帳號的部位換成現有部位, 其他帳號的行不動
         Private Shared Sub SaveKept(user As User)
-            Try
-                Dim lines As New List(Of String)
-                If IO.File.Exists(KeptFile) Then lines.AddRange(IO.File.ReadAllLines(KeptFile).Where(Function(l) l.Split(ControlChars.Tab)(0) <> user.Acc.AccNo7))
-                lines.AddRange(user.Positions.Values.Select(Function(p) String.Join(ControlChars.Tab, user.Acc.AccNo7, p.Product, p.Month,
-                    p.Qty.ToString(CultureInfo.InvariantCulture), p.AvgPrice.ToString("R", CultureInfo.InvariantCulture))))
-                IO.File.WriteAllLines(KeptFile, lines)
-            Catch ex As Exception
-                Trace.WriteLine("TaishinSdk stand-in: positions not kept: " & ex.Message)
-            End Try
+            KeptPositions.Save(KeptFile, user.Acc.AccNo7, user.Positions.Values.Select(Function(p) {p.Product, p.Month,
+                p.Qty.ToString(CultureInfo.InvariantCulture), p.AvgPrice.ToString("R", CultureInfo.InvariantCulture)}))
         End Sub
 
         Friend Shared Function WhyNotWorking(orderID As String) As String

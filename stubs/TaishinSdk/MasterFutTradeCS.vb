@@ -3,6 +3,8 @@
 ' per ID), orders kept and filled (limit at their price, market at the last price it keeps per symbol, starting from
 ' the product's reference price in ReferencePrices.txt beside this assembly), positions and money from fills.
 ' A limit order that is not marketable against the last price rests until a trade reaches its price or it is cancelled.
+' Open positions (quantity and average price) are kept per account in TaishinSdk.positions in the program's folder, so
+' they are there again at the program's next start.
 ' Events are posted to the SynchronizationContext of the thread that called Connect (the UI thread), in order.
 Imports System.Globalization
 Imports System.Threading
@@ -288,6 +290,7 @@ Namespace MasterFutTradeCS
         Private Shared ReadOnly OrderIDs As New HashSet(Of String)
         Private Shared ReadOnly Working As New List(Of WorkingOrder)
         Private Shared OrderSeq As Integer
+        Private Shared ReadOnly KeptFile As String = KeptPositions.FileOf("TaishinSdk")   ' 未平倉部位: 商品、月份、口數、均價
 
         ' 預掛中的限價單
         Private Class WorkingOrder
@@ -312,6 +315,7 @@ Namespace MasterFutTradeCS
                         accounts.Add(New User With {.ID = id, .Password = pw,
                             .Acc = New TAccData With {.AccNo7 = accNo7, .AccNo = "F021000" & accNo7, .CName = id,
                                                       .DisplayText = $"{accNo7}-{id}-Server憑證檢核成功!"}})
+                        LoadKept(accounts.Last())
                     Next
                     Users(id) = accounts
                 ElseIf accounts(0).Password <> pw Then
@@ -485,6 +489,19 @@ Namespace MasterFutTradeCS
                 pos.Qty += sign * q
             End If
             If pos.Qty = 0 Then user.Positions.Remove(key)
+            SaveKept(user)
+        End Sub
+
+        Private Shared Sub LoadKept(user As User)
+            For Each f In KeptPositions.Load(KeptFile, user.Acc.AccNo7)
+                user.Positions(f(0) & "|" & f(1)) = New Position With {.Product = f(0), .Month = f(1),
+                    .Qty = Integer.Parse(f(2), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(3), CultureInfo.InvariantCulture)}
+            Next
+        End Sub
+
+        Private Shared Sub SaveKept(user As User)
+            KeptPositions.Save(KeptFile, user.Acc.AccNo7, user.Positions.Values.Select(Function(p) {p.Product, p.Month,
+                p.Qty.ToString(CultureInfo.InvariantCulture), p.AvgPrice.ToString("R", CultureInfo.InvariantCulture)}))
         End Sub
 
         Friend Shared Function WhyNotWorking(orderID As String) As String

@@ -387,18 +387,40 @@ Namespace Guna.UI2.WinForms
             SelectionMode = DataGridViewSelectionMode.FullRowSelect
         End Sub
 
-        ' Mono's button-down moves the current cell and may scroll the grid (even to a cell already in
-        ' view); its CellContentClick then comes at the button-up from the cell under the pointer, the
-        ' next column or row or none. As in WinForms the click belongs to the cell pressed, so the
-        ' button-up's point is moved with that cell.
+        ' Mono's button-down moves the current cell and may scroll the grid; its CellContentClick then
+        ' comes at the button-up from the cell under the pointer, the next column or row or none. As
+        ' in WinForms the click belongs to the cell pressed, so the button-up's point is moved with
+        ' that cell.
         Private _pressedCell As New Point(-1, -1)
         Private _pressedArea As Rectangle
 
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            ' As in WinForms only the left button selects and moves the current cell: a right press
+            ' that opens the grid's menu leaves the rows selected before for the menu to act on.
+            If e.Button <> MouseButtons.Left Then Return
             Dim hit = HitTest(e.X, e.Y)
             _pressedCell = New Point(hit.ColumnIndex, hit.RowIndex)
             _pressedArea = If(hit.Type = DataGridViewHitTestType.Cell, GetCellDisplayRectangle(hit.ColumnIndex, hit.RowIndex, False), Rectangle.Empty)
+            ' Mono's button-down moves the bound list's position first, which leaves the pressed row
+            ' the only one selected, and then turns a Ctrl-click's row over. As in WinForms a
+            ' Ctrl-click keeps the rows selected before and turns only the pressed row over.
+            Dim kept = If(hit.Type = DataGridViewHitTestType.Cell AndAlso MultiSelect AndAlso SelectionMode = DataGridViewSelectionMode.FullRowSelect AndAlso ModifierKeys = Keys.Control,
+                          SelectedRows.Cast(Of DataGridViewRow)().ToList(), Nothing)
+            Dim offset = HorizontalScrollingOffset
             MyBase.OnMouseDown(e)
+            ' Mono also scrolls sideways to a pressed cell already in full view (it counts the hidden
+            ' columns), and the grid stays so: the next clicks meet other cells than those shown
+            ' before. WinForms leaves the grid where it is, so the offset is set back; Mono lays the
+            ' columns out again from its scroll bar on a resize.
+            If Not _pressedArea.IsEmpty AndAlso ClientRectangle.Contains(_pressedArea) AndAlso HorizontalScrollingOffset <> offset Then
+                HorizontalScrollBar.Value = offset
+                MyBase.OnResize(EventArgs.Empty)
+            End If
+            If kept Is Nothing Then Return
+            For Each r In kept
+                r.Selected = True
+            Next
+            Rows(hit.RowIndex).Selected = Not kept.Contains(Rows(hit.RowIndex))
         End Sub
 
         Protected Overrides Sub OnMouseClick(e As MouseEventArgs)

@@ -31,6 +31,19 @@ Public Class MonoScreensTests
         Next
     End Sub
 
+    ' 真實的點擊：X 伺服器在螢幕上的點送出按下、放開（xdotool，key 為同時按住的鍵），等到 UI 執行緒處理後 done 成立
+    Private Shared Sub RealClick(p As Drawing.Point, done As Func(Of CTTrading, Boolean), Optional key As String = "", Optional button As Integer = 1)
+        Dim press = If(key = "", $"click {button}", $"keydown {key} click {button} keyup {key}")
+        Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("xdotool", $"mousemove {p.X} {p.Y} {press}") With {.UseShellExecute = False}).WaitForExit()
+        CTTradingUi.WaitFor(done, 10)
+    End Sub
+
+    ' 格子中央在螢幕上的點
+    Private Shared Function OnScreen(grid As DataGridView, column As Integer, row As Integer) As Drawing.Point
+        Dim r = grid.GetCellDisplayRectangle(column, row, False)
+        Return grid.PointToScreen(New Drawing.Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
+    End Function
+
     ' 群組表第二列（非目前列）的「設」：開啟該列群組的下單參數
     <Fact>
     Public Sub GroupGrid_SetOnSecondRow_OpensThatRowsParameters()
@@ -64,6 +77,7 @@ Public Class MonoScreensTests
         Dim result = CTTradingUi.Run(Function(f)
                                          f.SetAddSignal(False, "TXF,批量甲(TXF),2024/01/02 09:00:00,17000,1,0,0,3,0".Split(","c))
                                          f.SetSelectField_Release()
+                                         f.UpdateList()   ' 讀取清單完成時的繫結（選取圖示）
                                          CTTradingUi.Click(f.Btn_StrategyPage)
                                          Application.DoEvents()
                                          Dim grid = f.DataGridView_SignalSetup
@@ -93,5 +107,63 @@ Public Class MonoScreensTests
                                          Return r & " " & panel.AutoScrollPosition.Y
                                      End Function)
         Assert.Equal("True False True True 0", result)
+    End Sub
+
+    ' 群組表：按下一列的「設」後表格留在原處（Mono 會把完整顯示的格子也橫向捲動），依按下前畫面上的位置真實點擊設/清/刪，各自作用在所點的列與欄
+    <Fact>
+    Public Sub GroupGrid_AfterPressOnSet_RealClicksActOnCellsAsShown()
+        Dim names = {"橫捲甲", "橫捲乙"}
+        Dim points = CTTradingUi.Run(Function(f)
+                                         For Each g In names : CTTradingUi.AddGroup(f, g) : Next
+                                         CTTradingUi.Click(f.Btn_HomePage)
+                                         Application.DoEvents()
+                                         Dim grid = f.DataGridView_Group_Signal
+                                         Dim rows = names.Select(Function(g) grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = g).Index).ToArray()
+                                         grid.FirstDisplayedScrollingRowIndex = rows.Min()
+                                         grid.CurrentCell = grid.Rows(rows(0)).Cells(1)
+                                         ' 設(15)、清(14)、刪(16)
+                                         Return rows.Select(Function(r) {15, 14, 16}.Select(Function(c) OnScreen(grid, c, r)).ToArray()).ToArray()
+                                     End Function)
+        Dim seen As New List(Of String)
+        For Each p In {points(1)(0), points(0)(0), points(0)(1), points(1)(2)}
+            RealClick(p, Function(f) CTTradingUi.Forms.CTTradingModule2.Visible OrElse CTTradingUi.Forms.CTGroupStrategyList.Visible OrElse CTTradingUi.Forms.CTActionCenter.Visible)
+            seen.Add(CTTradingUi.Run(Function(f)
+                                         With CTTradingUi.Forms
+                                             Dim r = If(.CTTradingModule2.Visible, "設" & .CTTradingModule2.Lab_StrategyGroupName.Text, "") &
+                                                     If(.CTGroupStrategyList.Visible, .CTGroupStrategyList.Label_GroupInfo.Text, "") &
+                                                     If(.CTActionCenter.Visible, .CTActionCenter.Lab_Del_Signal.Text, "")
+                                             .CTTradingModule2.Hide() : .CTGroupStrategyList.Hide() : .CTActionCenter.Hide() : .CTOpacityScreen.Hide()
+                                             Return r
+                                         End With
+                                     End Function))
+        Next
+        Assert.Equal({"設橫捲乙", "設橫捲甲", "【橫捲甲】群組策略清單", "選取【橫捲乙】群組訊號<p>從系統中移除該群組<p>確定刪除?"}, seen)
+    End Sub
+
+    ' 訊號設定清單：點一列、Ctrl 點另一列，右鍵開啟選單再點【選取】批量選取（真實點擊），兩列都勾選
+    <Fact>
+    Public Sub SignalSetup_ClickCtrlClickThenMenu_BatchSelectTicksBoth()
+        Dim names = {"多選甲(TXF)", "多選乙(TXF)"}
+        Dim points = CTTradingUi.Run(Function(f)
+                                         For Each s In names
+                                             f.SetAddSignal(False, ("TXF," & s & ",2024/01/02 09:00:00,17000,1,0,0,3,0").Split(","c))
+                                         Next
+                                         f.SetSelectField_Release()
+                                         f.UpdateList()   ' 讀取清單完成時的繫結（選取圖示）
+                                         CTTradingUi.Click(f.Btn_StrategyPage)
+                                         Application.DoEvents()
+                                         Dim grid = f.DataGridView_SignalSetup
+                                         Dim rows = names.Select(Function(s) grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(4).Value) = s).Index).ToArray()
+                                         grid.FirstDisplayedScrollingRowIndex = rows.Min()
+                                         Return rows.Select(Function(r) OnScreen(grid, 3, r)).ToArray()
+                                     End Function)
+        Dim selected = Function(f As CTTrading, s As String) f.DataGridView_SignalSetup.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(4).Value) = s).Selected
+        RealClick(points(0), Function(f) selected(f, names(0)))
+        RealClick(points(1), Function(f) selected(f, names(1)), "ctrl")
+        RealClick(points(0), Function(f) f.ContextMenuStrip_SignalSetup.Visible, button:=3)
+        RealClick(CTTradingUi.Run(Function(f) f.批量選取.Owner.PointToScreen(New Drawing.Point(f.批量選取.Bounds.X + 20, f.批量選取.Bounds.Y + f.批量選取.Bounds.Height \ 2))),
+                  Function(f) Not f.ContextMenuStrip_SignalSetup.Visible)
+        Dim ticked = CTTradingUi.Run(Function(f) names.Select(Function(s) CStr(CType(CTTradingUi.Field(f, "dt_SignalSetup"), DataTable).Rows.Find(s)("選取"))).ToArray())
+        Assert.Equal({"1", "1"}, ticked)
     End Sub
 End Class

@@ -81,6 +81,8 @@ Partial Public Class CTTrading
             dt_OrderNo.WriteXml(Application.StartupPath & "/DB/UserOrderNO") '更新委託資料庫
             dt_Acc_List.WriteXml(Application.StartupPath & "/DB/" & TextXML_Acc_List) '紀錄帳戶庫存
             SchedulePublishOrdersSnapshot()
+            SchedulePublishPositionsSnapshot(DirectCast(Cmb_Broker_Acc, ComboBox).Text.Trim())
+            BuildAccountSummaryPayload()
 
             ReportOrderFillBackground(
                 MatchQtyNow,

@@ -348,6 +348,7 @@ Partial Public Class CTTrading
             Catch ex As Exception
                 WriteLogBackup("Log_Save Error：" & ex.Message & "，原始訊息：" & sMsg)
             End Try
+            ResumeMobileLogSafetyTimer()
 
             If GetHoliday() Then Exit Try
 
@@ -446,7 +447,6 @@ Partial Public Class CTTrading
                 CTRing.SetPlayRing("Deal")
             End If
             SetLogShowItem(GetCurrentSelectLogItem())
-            ' Only this overload starts the mobile sync timer.
             If TmrMobileLogSync.Enabled = False Then TmrMobileLogSync.Start()
         Catch ex As Exception
             WriteLogBackup("Log_Add Error：" & ex.Message & Chr(13) & Chr(10) & "原始訊息：" & sMsg)

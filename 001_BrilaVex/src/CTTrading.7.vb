@@ -640,9 +640,9 @@ Partial Public Class CTTrading
             Me.Text = "BrilaVex"
         Else
             If nick = "" Then
-                ' Changes only the local variable. The button text is not updated.
-                nick = "暱稱"
+                Btn_NickName.Text = "暱稱"
                 Me.Text = "BrilaVex"
+                NotifyIcon1.Text = "BrilaVex"
             Else
                 Btn_NickName.Text = nick
                 UpdateFullTitle(nick, account)        ' 更新 FullTitle

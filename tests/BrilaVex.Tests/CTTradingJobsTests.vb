@@ -184,4 +184,18 @@ Public Class CTTradingJobsTests
             CTTradingUi.OnUi(Sub() CTTradingUi.Forms.CTLogin.LoginSuccess_EXE())
         End Try
     End Sub
+
+    ' 26. 暱稱：清空後按 Enter，按鈕回到「暱稱」，系統匣提示不再帶舊暱稱
+    <Fact>
+    Public Sub Nickname_ClearedWithEnter_ResetsButtonAndTrayTip()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         f.SetUserConfig("系統暱稱", "舊暱稱")
+                                         f.ApplyNickname()
+                                         CTTradingUi.Click(f.Btn_NickName)
+                                         f.Txt_NickName.Text = ""
+                                         f.Txt_NickName.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.Txt_NickName, {New KeyEventArgs(Keys.Enter)})
+                                         Return {f.GetUserConfig("系統暱稱"), f.Btn_NickName.Text, f.NotifyIcon1.Text.Contains("舊暱稱").ToString()}
+                                     End Function)
+        Assert.Equal({"", "暱稱", "False"}, result)
+    End Sub
 End Class

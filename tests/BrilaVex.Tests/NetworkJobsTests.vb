@@ -65,6 +65,15 @@ Public Class NetworkJobsTests
                                    End Function)
         Assert.Matches("^[2-9A-HJ-NP-Z]{8}$", code)
         Assert.NotNull(WaitKept("sync", Function(k) k.ToString().Contains("binding.code"), 5))
+        ' 手機以此碼綁定後，新的日誌由手機日誌計時器送到同步主機
+        Assert.True(PostStub("sync/bind?code=" & code, "{}").Value(Of Boolean)("ok"))
+        Assert.True(WaitOnUi(Function(f) DirectCast(CTTradingUi.Field(f, "_sync"), FenvodexSyncClient).HasConfirmedMobileBinding AndAlso Not f.TmrMobileLogSync.Enabled, 20), "手機沒有綁定")
+        Dim line = "綁定後委託 " & Guid.NewGuid().ToString("N")
+        CTTradingUi.Run(Function(f)
+                            f.Log_Add("委託", line)
+                            Return True
+                        End Function)
+        Assert.NotNull(WaitKept("mobile-logs", Function(k) k("item").Value(Of String)("content") = line, 10))
     End Sub
 
     <Fact>
@@ -98,6 +107,36 @@ Public Class NetworkJobsTests
         Assert.True(CTTradingUi.Run(Function(f) CType(CTTradingUi.Field(f, "dt_Log"), DataTable).Select("訊息 LIKE '%找不到商品 : NOSUCH%'").Length >= 2))
         ' 摘要：帳號資料發佈後同步主機收到快照
         Assert.NotNull(WaitKept("sync", Function(k) k.ToString().Contains(".snapshot"), 15))
+    End Sub
+
+    <Fact>
+    Public Sub MobileSync_FillOfTwo_PublishesPositionsAndAccountSummaryAgain()
+        CTTradingUi.Run(Function(f)
+                            If CTTradingUi.Field(f, "_sync") Is Nothing Then f.StartMobileWebSync()
+                            Return True
+                        End Function)
+        Assert.True(WaitOnUi(Function(f) f.Setup_DeviceStatus.Text = "已連線", 20), "手機同步沒有連線")
+        ' 台新替身登入新帳號（登入後的帳號摘要與部位已先發佈）
+        Dim id = "YF" & Guid.NewGuid().ToString("N").Substring(0, 8).ToUpperInvariant()
+        CTTradingUi.OpenTaishin(id)
+        Assert.True(CTTradingUi.WaitFor(Function(f) f.Cmb_Broker_Acc.Items.Count = 2 AndAlso f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn, 20))
+        Thread.Sleep(2000)
+        Dim before = GetKept("sync").Max(Function(k) k.Value(Of Long)("seq"))
+        ' 訊號下單：買 2 口限價，替身券商成交
+        Dim symb = "TXF" & ChrW(AscW("A"c) + Date.Today.Month - 1) & (Date.Today.Year Mod 10).ToString()
+        CTTradingUi.Run(Function(f)
+                            Dim g = CType(CTTradingUi.Field(f, "dt_Group_Signal"), DataTable).NewRow()
+                            g("市場") = "TF" : g("交易所") = "TAIFEX" : g("商品") = "TXF" : g("合約月份") = Date.Today.ToString("yyyyMM") : g("代碼") = symb
+                            g("委託方式") = "L" : g("讓點Switch") = False : g("市價平倉Switch") = False
+                            f.Add_Acc_List(g, False)
+                            CType(CTTradingUi.Field(f, "dt_Acc_List"), DataTable).Rows.Find(symb)("庫存") = 0 ' 新帳號無部位
+                            f.SetSendBorkerOrder(g, CShort(2), 17000.0, False)
+                            Return True
+                        End Function)
+        ' 成交後同步主機再收到部位快照（2 口）與帳號摘要
+        Assert.NotNull(WaitKept("sync", Function(k) k.Value(Of Long)("seq") > before AndAlso k.Value(Of String)("type") = "positions.snapshot" AndAlso
+                                         k("message")("data")("items").Any(Function(i) i.Value(Of String)("productCode") = symb AndAlso i.Value(Of Integer)("stockQty") = 2), 15))
+        Assert.NotNull(WaitKept("sync", Function(k) k.Value(Of Long)("seq") > before AndAlso k.Value(Of String)("type") = "account.summary.updated", 5))
     End Sub
 #End Region
 

@@ -231,13 +231,11 @@ Namespace BrokerSdks
         End Function
 
         Private Shared Function LoadKept(account As String) As List(Of BrokerPosition)
-            Return KeptPositions.Load(KeptFile, account).Select(Function(f) New BrokerPosition With {.Account = account, .Symbol = f(0),
-                .Qty = Integer.Parse(f(1), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(2), CultureInfo.InvariantCulture)}).ToList()
+            Return KeptPositions.Load(KeptFile, account).Select(Function(k) New BrokerPosition With {.Account = account, .Symbol = k.Names(0), .Qty = k.Qty, .AvgPrice = k.AvgPrice}).ToList()
         End Function
 
         Private Shared Sub SaveKept(u As User)
-            KeptPositions.Save(KeptFile, u.Account, u.Holdings.Values.Select(Function(h) {h.Symbol,
-                h.Qty.ToString(CultureInfo.InvariantCulture), h.AvgPrice.ToString("R", CultureInfo.InvariantCulture)}))
+            KeptPositions.Save(KeptFile, u.Account, u.Holdings.Values.Select(Function(h) New KeptPosition With {.Names = {h.Symbol}, .Qty = h.Qty, .AvgPrice = h.AvgPrice}))
         End Sub
 
         Friend Shared Function IsWorking(orderNo As String) As Boolean

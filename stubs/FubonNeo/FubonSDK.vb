@@ -319,15 +319,13 @@ Namespace FubonNeo.Sdk
         End Function
 
         Private Shared Sub LoadKept(user As User)
-            For Each f In KeptPositions.Load(KeptFile, user.Acc.account)
-                user.Holdings(f(0) & "|" & f(1)) = New Holding With {.Product = f(0), .Expiry = f(1),
-                    .Qty = Integer.Parse(f(2), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(3), CultureInfo.InvariantCulture)}
+            For Each k In KeptPositions.Load(KeptFile, user.Acc.account)
+                user.Holdings(k.Names(0) & "|" & k.Names(1)) = New Holding With {.Product = k.Names(0), .Expiry = k.Names(1), .Qty = k.Qty, .AvgPrice = k.AvgPrice}
             Next
         End Sub
 
         Private Shared Sub SaveKept(user As User)
-            KeptPositions.Save(KeptFile, user.Acc.account, user.Holdings.Values.Select(Function(h) {h.Product, h.Expiry,
-                h.Qty.ToString(CultureInfo.InvariantCulture), h.AvgPrice.ToString("R", CultureInfo.InvariantCulture)}))
+            KeptPositions.Save(KeptFile, user.Acc.account, user.Holdings.Values.Select(Function(h) New KeptPosition With {.Names = {h.Product, h.Expiry}, .Qty = h.Qty, .AvgPrice = h.AvgPrice}))
         End Sub
 
         Friend Shared Function GetOrders(user As User) As List(Of FutOptOrderResult)

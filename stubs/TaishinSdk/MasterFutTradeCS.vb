@@ -493,15 +493,13 @@ Namespace MasterFutTradeCS
         End Sub
 
         Private Shared Sub LoadKept(user As User)
-            For Each f In KeptPositions.Load(KeptFile, user.Acc.AccNo7)
-                user.Positions(f(0) & "|" & f(1)) = New Position With {.Product = f(0), .Month = f(1),
-                    .Qty = Integer.Parse(f(2), CultureInfo.InvariantCulture), .AvgPrice = Double.Parse(f(3), CultureInfo.InvariantCulture)}
+            For Each k In KeptPositions.Load(KeptFile, user.Acc.AccNo7)
+                user.Positions(k.Names(0) & "|" & k.Names(1)) = New Position With {.Product = k.Names(0), .Month = k.Names(1), .Qty = k.Qty, .AvgPrice = k.AvgPrice}
             Next
         End Sub
 
         Private Shared Sub SaveKept(user As User)
-            KeptPositions.Save(KeptFile, user.Acc.AccNo7, user.Positions.Values.Select(Function(p) {p.Product, p.Month,
-                p.Qty.ToString(CultureInfo.InvariantCulture), p.AvgPrice.ToString("R", CultureInfo.InvariantCulture)}))
+            KeptPositions.Save(KeptFile, user.Acc.AccNo7, user.Positions.Values.Select(Function(p) New KeptPosition With {.Names = {p.Product, p.Month}, .Qty = p.Qty, .AvgPrice = p.AvgPrice}))
         End Sub
 
         Friend Shared Function WhyNotWorking(orderID As String) As String

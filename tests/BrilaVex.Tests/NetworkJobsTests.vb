@@ -79,11 +79,7 @@ Public Class NetworkJobsTests
     <Fact>
     Public Sub MobileSync_PhoneFillAndClear_RunAsOrdersAndAreAcknowledged()
         ' 手機同步已連線（綁定碼流程同樣由此開始）
-        CTTradingUi.Run(Function(f)
-                            If CTTradingUi.Field(f, "_sync") Is Nothing Then f.StartMobileWebSync()
-                            Return True
-                        End Function)
-        Assert.True(WaitOnUi(Function(f) f.Setup_DeviceStatus.Text = "已連線", 20), "手機同步沒有連線")
+        Assert.True(CTTradingUi.ConnectMobileSync(), "手機同步沒有連線")
         Dim deviceId = CTTradingUi.Run(Function(f) FenvodexDeviceIdentity.GetOrCreateApDeviceUuidForInstance(Nothing))
         Dim accountId = CTTradingUi.Run(Function(f) f.Cmb_Broker_Acc.Text)
 
@@ -111,11 +107,7 @@ Public Class NetworkJobsTests
 
     <Fact>
     Public Sub MobileSync_FillOfTwo_PublishesPositionsAndAccountSummaryAgain()
-        CTTradingUi.Run(Function(f)
-                            If CTTradingUi.Field(f, "_sync") Is Nothing Then f.StartMobileWebSync()
-                            Return True
-                        End Function)
-        Assert.True(WaitOnUi(Function(f) f.Setup_DeviceStatus.Text = "已連線", 20), "手機同步沒有連線")
+        Assert.True(CTTradingUi.ConnectMobileSync(), "手機同步沒有連線")
         ' 台新替身登入新帳號（登入後的帳號摘要與部位已先發佈）
         Dim id = "YF" & Guid.NewGuid().ToString("N").Substring(0, 8).ToUpperInvariant()
         CTTradingUi.OpenTaishin(id)

@@ -181,6 +181,15 @@ Friend NotInheritable Class CTTradingUi
         f.Add_GroupData()
     End Sub
 
+    ''' <summary>手機同步：程式的 StartMobileWebSync（尚未啟動時），等到設定頁顯示已連線。</summary>
+    Friend Shared Function ConnectMobileSync() As Boolean
+        Run(Function(f)
+                If Field(f, "_sync") Is Nothing Then f.StartMobileWebSync()
+                Return True
+            End Function)
+        Return WaitFor(Function(f) f.Setup_DeviceStatus.Text = "已連線", 20)
+    End Function
+
     Friend Shared Sub Click(button As Control)
         button.GetType().GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(button, {EventArgs.Empty})
     End Sub

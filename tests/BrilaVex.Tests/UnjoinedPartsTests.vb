@@ -62,11 +62,7 @@ Public Class UnjoinedPartsTests
     ' 1. 手機綁定管理：兩支手機移除一支，中繼與管理視窗都只剩另一支
     <Fact>
     Public Sub BindingManager_RemovingOneOfTwoPhones_LeavesTheOther()
-        CTTradingUi.Run(Function(f)
-                            If CTTradingUi.Field(f, "_sync") Is Nothing Then f.StartMobileWebSync()
-                            Return True
-                        End Function)
-        Assert.True(Wait(Function() CTTradingUi.Run(Function(f) f.Setup_DeviceStatus.Text = "已連線"), 20), "手機同步沒有連線")
+        Assert.True(CTTradingUi.ConnectMobileSync(), "手機同步沒有連線")
         Dim tag = New Random().Next(1000, 9999).ToString()
         BindPhone("手機A" & tag)
         BindPhone("手機B" & tag)

@@ -118,13 +118,9 @@ Public Class FenvoDexJobsTests
             Run(Function()
                     If Forms.CTTrading.Visible Then Forms.CTTrading.SetExit()
                     Click(Forms.CTLogin.Btn_Concord)
-                    Forms.CTLogin.TB_Login_ID.Text = "K100000001"
-                    Forms.CTLogin.TB_Login_PW.Text = "pw-K100000001"
-                    Forms.CTLogin.CheckBox_SkipAPI.Checked = False
-                    Forms.CTLogin.Pn_Login.Visible = False
-                    Forms.CTLogin.LoginSuccess(New String() {"驗證成功", "測試", "0900000000", "t@example.com", "x", "一般", "2099/12/31"})
                     Return True
                 End Function)
+            LogInBehindHost("K100000001", "pw-K100000001")
             Assert.True(WaitFor(Function() Forms.CTTrading.Visible, 30), i & ": " & LastLog(10))
             Assert.DoesNotContain("逾時", Run(Function()
                                                 Dim timeout = Forms.CTLogin.Timer_LoginTimedOut

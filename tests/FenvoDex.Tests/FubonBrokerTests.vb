@@ -20,14 +20,7 @@ Public Class FubonBrokerTests
         ' 憑證：程式找 C:\CAFubon\{ID}\{ID}.pfx，這裡是 /CAFubon/{ID}/{ID}.pfx
         Dim certDir = Directory.CreateDirectory(Path.Combine(Path.GetPathRoot(Path.GetTempPath()), "CAFubon", UserId)).FullName
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", UserId & ".pfx"), Path.Combine(certDir, UserId & ".pfx"), True)
-        Run(Function()
-                Forms.CTLogin.TB_Login_ID.Text = UserId
-                Forms.CTLogin.TB_Login_PW.Text = "pw-1234"
-                Forms.CTLogin.CheckBox_SkipAPI.Checked = False
-                Forms.CTLogin.Pn_Login.Visible = False
-                Forms.CTLogin.LoginSuccess(New String() {"驗證成功", "測試", "0900000000", "t@example.com", "x", "一般", "2099/12/31"})
-                Return True
-            End Function)
+        LogInBehindHost(UserId, "pw-1234")
     End Sub
 
     <Fact>

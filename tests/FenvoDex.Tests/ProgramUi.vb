@@ -135,6 +135,18 @@ Friend NotInheritable Class FenvoDexUi
         target.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(target, value)
     End Sub
 
+    ''' <summary>驗證主機回「驗證成功」後 CTLogin 做的事（其替身一律拒絕）：登入面板隱藏時 LoginSuccess 以登入頁的帳密開啟券商視窗並登入。</summary>
+    Friend Shared Sub LogInBehindHost(id As String, pw As String)
+        Run(Function()
+                Forms.CTLogin.TB_Login_ID.Text = id
+                Forms.CTLogin.TB_Login_PW.Text = pw
+                Forms.CTLogin.CheckBox_SkipAPI.Checked = False
+                Forms.CTLogin.Pn_Login.Visible = False
+                Forms.CTLogin.LoginSuccess(New String() {"驗證成功", "測試", "0900000000", "t@example.com", "x", "一般", "2099/12/31"})
+                Return True
+            End Function)
+    End Sub
+
     Friend Shared Sub Click(button As Control)
         button.GetType().GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(button, {EventArgs.Empty})
     End Sub

@@ -47,8 +47,10 @@ Public Class CTTradingSetupTests
                                Dim m = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso Not before.Contains(x))
                                If m Is Nothing Then Return
                                t.Stop() : t.Dispose()
+                               MessageBoxCloser.Waiting -= 1
                                answer(m)
                            End Sub
+        MessageBoxCloser.Waiting += 1
         t.Start()
     End Sub
 
@@ -232,12 +234,9 @@ Public Class CTTradingSetupTests
                                          ' 交易進行中不可刪除；停止後移除勾選的策略
                                          Dim seen As New List(Of String)
                                          f.Btn_Start2.Checked = True
-                                         Dim closedBefore = CTTradingUi.Messages.Count
                                          OnModal(Sub(m) ReadAndClose(m, seen))
                                          CellClick(list.DataGridView_StrategyList, 15, strategies(1))
                                          f.Btn_Start2.Checked = False
-                                         ' the harness may close the box before this test's own closer does
-                                         If seen.Count = 0 Then seen.AddRange(CTTradingUi.Messages.Skip(closedBefore))
                                          r.Add(String.Join(",", seen) & " " & st.Rows.Find(strategies(1))("篩選群組").ToString())
                                          list.移除策略.PerformClick()
                                          r.Add("[" & st.Rows.Find(strategies(0))("篩選群組").ToString() & "]")

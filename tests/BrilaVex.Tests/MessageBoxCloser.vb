@@ -11,11 +11,14 @@ Friend NotInheritable Class MessageBoxCloser
     ' 訊息框被這個計時器看到的次數：測試自己的處理常式（每 100 ms 檢查）先處理，第三次看到才由這裡關閉。
     ' 以次數而非時間計：畫面忙碌時兩次檢查之間可能超過 300 ms，其間測試的計時器還沒輪到
     Private Shared ReadOnly Sightings As New Dictionary(Of Form, Integer)
+    ''' <summary>等著自己處理下一個強制回應視窗的測試處理常式數（CTTradingSetupTests.OnModal）；大於 0 時這裡不關閉訊息框。在 UI 執行緒上讀寫。</summary>
+    Friend Shared Waiting As Integer
 
     ''' <summary>在 UI 執行緒上呼叫。</summary>
     Friend Shared Sub Start()
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
+                               If Waiting > 0 Then Return
                                Dim open = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible AndAlso MessageText(x) IsNot Nothing).ToList()
                                For Each gone In Sightings.Keys.Except(open).ToList() : Sightings.Remove(gone) : Next
                                For Each m In open

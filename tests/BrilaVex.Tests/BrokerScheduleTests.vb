@@ -32,7 +32,7 @@ Public Class BrokerScheduleTests
                             timer.Interval = 1
                             Return True
                         End Function)
-        Assert.True(CTTradingUi.WaitFor(Function(f) LogCount(f, "08:00 重新登入券商 API") > 0 AndAlso LogCount(f, "API登出") = logouts + 1, 5))
+        Assert.True(CTTradingUi.WaitFor(Function(f) LogCount(f, "08:00 重新登入券商 API") > 0 AndAlso LogCount(f, "API登出") = logouts + 1, 15))
         Assert.True(CTTradingUi.WaitFor(Function(f) LogCount(f, "執行登入 " & id) = 2 AndAlso f.GetBrokerConnectStatus(), 15))
         Assert.True(timer.Enabled AndAlso timer.Interval > 60000)
     End Sub

@@ -32,11 +32,12 @@ Public Class MonoScreensTests
     End Sub
 
     ' 真實的點擊：X 伺服器在螢幕上的點送出按下、放開（xdotool，key 為同時按住的鍵），等到 UI 執行緒處理後 done 成立；
-    ' 剛關閉置頂視窗後 X 偶爾未送達點擊（什麼都沒發生），此時再點一次
+    ' 剛關閉置頂視窗後 X 偶爾未送達點擊（什麼都沒發生），此時再點一次。
+    ' xdotool 的結束最多等 10 秒：不限時的 WaitForExit 等不到結束時，整個測試主機就停住
     Private Shared Sub RealClick(p As Drawing.Point, done As Func(Of CTTrading, Boolean), Optional key As String = "", Optional button As Integer = 1)
         Dim press = If(key = "", $"click {button}", $"keydown {key} click {button} keyup {key}")
         For attempt = 1 To 2
-            Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("xdotool", $"mousemove {p.X} {p.Y} sleep 0.2 {press}") With {.UseShellExecute = False}).WaitForExit()
+            Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("xdotool", $"mousemove {p.X} {p.Y} sleep 0.2 {press}") With {.UseShellExecute = False}).WaitForExit(10000)
             If CTTradingUi.WaitFor(done, 5) Then Return
         Next
     End Sub

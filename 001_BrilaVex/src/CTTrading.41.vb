@@ -55,7 +55,7 @@ Partial Public Class CTTrading
                     accountPayload = New List(Of JObject)()
                 End If
 
-                Await _sync.PublishPerformanceSnapshotAsync(accountPayload, brokerAccNO, token)
+                Await _sync.PublishPerformanceSnapshotAsync(accountPayload, brokerAccNO)
             End If
 
         Catch ex As TaskCanceledException

@@ -146,6 +146,9 @@ Public Class UnjoinedPartsTests
         Dim setSwitch = Sub(f As CTTrading, value As Boolean)
                             If f.Switch_Diagnosis.Checked <> value Then CTTradingUi.Click(f.Switch_Diagnosis)
                         End Sub
+        ' 假日勿擾（CTShortCut）關閉：開著時每天 05:00–06:00 與週末 Log_Add 不送回報，結果會隨測試的時刻而變
+        Dim notDisturb = BrilaVex.My.MySettings.Default.ShortCut_NotDisturb_Holiday
+        BrilaVex.My.MySettings.Default.ShortCut_NotDisturb_Holiday = False
         CTTradingUi.Run(Function(f)
                             ' 主機回應登入成功後的 ACK，回報通道就緒
                             Dim login = CTTradingUi.Forms.CTLogin
@@ -158,6 +161,7 @@ Public Class UnjoinedPartsTests
                             setSwitch(f, False)
                             Return True
                         End Function)
+        BrilaVex.My.MySettings.Default.ShortCut_NotDisturb_Holiday = notDisturb
         Assert.True(Wait(Function() KeptContains("verify", onText), 30), "開啟時沒有送出異常回報")
         Assert.False(KeptContains("verify", offText))
     End Sub

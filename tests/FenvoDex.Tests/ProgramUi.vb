@@ -20,11 +20,18 @@ Friend NotInheritable Class FenvoDexUi
 
     Private Shared Function Start() As Boolean
         Dim t As New Thread(Sub()
-                                ' 視窗程序內的例外記下來（Mono 沒有處理常式時會 Application.Exit）
-                                AddHandler Application.ThreadException, Sub(s, e) If StartError Is Nothing Then StartError = e.Exception
-                                Host = New Control()
-                                Host.CreateControl()
-                                Dim h = Host.Handle
+                                Try
+                                    ' 視窗程序內的例外記下來（Mono 沒有處理常式時會 Application.Exit）
+                                    AddHandler Application.ThreadException, Sub(s, e) If StartError Is Nothing Then StartError = e.Exception
+                                    Host = New Control()
+                                    Host.CreateControl()
+                                    Dim h = Host.Handle
+                                Catch ex As Exception
+                                    ' 視窗系統沒有起來：原因交給測試，而不是讓它一直等下去
+                                    StartError = New InvalidOperationException("視窗系統沒有起來", ex)
+                                    Ready.Set()
+                                    Return
+                                End Try
                                 Try
                                     For Each name In {"DB", "Log", "ErrLog", "SignalFile"}
                                         Dim folder = Path.Combine(Application.StartupPath, name)
@@ -45,7 +52,7 @@ Friend NotInheritable Class FenvoDexUi
         t.SetApartmentState(ApartmentState.STA)
         t.IsBackground = True
         t.Start()
-        Ready.Wait()
+        If Not Ready.Wait(TimeSpan.FromSeconds(120)) Then Throw New TimeoutException("視窗系統沒有起來：UI 執行緒 120 秒內沒有就緒")
         If StartError IsNot Nothing Then Throw New InvalidOperationException("UI 執行緒啟動失敗", StartError)
         Return True
     End Function

@@ -12,7 +12,6 @@ Imports Xunit
 ''' 主視窗（登入後）：登入主機替身一律拒絕，所以 Run 直接呼叫 CTLogin 驗證成功後的流程 LoginSuccess_EXE。
 ''' </summary>
 Friend NotInheritable Class CTTradingUi
-    Private Shared ReadOnly Ready As New ManualResetEventSlim()
     Private Shared Host As Control
     Friend Shared StartError As Exception
     Private Shared ReadOnly Started As New Lazy(Of Boolean)(AddressOf Start)
@@ -22,41 +21,18 @@ Friend NotInheritable Class CTTradingUi
     Private Shared Stuck As IAsyncResult
 
     Private Shared Function Start() As Boolean
-        Dim t As New Thread(Sub()
-                                Try
-                                    ' 視窗程序內的例外記下來（Mono 沒有處理常式時會 Application.Exit）
-                                    AddHandler Application.ThreadException, Sub(s, e) If StartError Is Nothing Then StartError = e.Exception
-                                    Host = New Control()
-                                    Host.CreateControl()
-                                    Dim h = Host.Handle
-                                Catch ex As Exception
-                                    ' 視窗系統沒有起來：原因交給測試，而不是讓它一直等下去
-                                    StartError = New InvalidOperationException("視窗系統沒有起來", ex)
-                                    Ready.Set()
-                                    Return
-                                End Try
-                                Try
-                                    ' 從乾淨的狀態開始：程式寫在 Application.StartupPath 下的資料夾在各次執行間共用
-                                    For Each name In {"DB", "Log", "ErrLog", "SignalFile"}
-                                        Dim folder = Path.Combine(Application.StartupPath, name)
-                                        If Directory.Exists(folder) Then Directory.Delete(folder, True)
-                                    Next
-                                    ' 台新替身在程式資料夾保存的未平倉部位也從無開始（各帳號無部位）
-                                    File.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TaishinSdk.positions"))
-                                    ' 程式連線的主機（驗證主機等）由伺服器替身回應，和實際執行時一樣先在線上
-                                    StandInServer.EnsureRunning()
-                                    FenvodexHostInstallationIdentityStore.Initialize()   ' 程式啟動守門（My/MyApplication）同樣先建立安裝識別
-                                Catch ex As Exception
-                                    StartError = ex
-                                End Try
-                                MessageBoxCloser.Start()
-                                Ready.Set()
-                                Application.Run()
-                            End Sub)
-        t.SetApartmentState(ApartmentState.STA)
-        t.IsBackground = True
-        t.Start()
-        If Not Ready.Wait(TimeSpan.FromSeconds(120)) Then Throw New TimeoutException("視窗系統沒有起來：UI 執行緒 120 秒內沒有就緒")
+        Host = UiThread.Start(Sub()
+                                ' 從乾淨的狀態開始：程式寫在 Application.StartupPath 下的資料夾在各次執行間共用
+                                For Each name In {"DB", "Log", "ErrLog", "SignalFile"}
+                                    Dim folder = Path.Combine(Application.StartupPath, name)
+                                    If Directory.Exists(folder) Then Directory.Delete(folder, True)
+                                Next
+                                ' 台新替身在程式資料夾保存的未平倉部位也從無開始（各帳號無部位）
+                                File.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TaishinSdk.positions"))
+                                ' 程式連線的主機（驗證主機等）由伺服器替身回應，和實際執行時一樣先在線上
+                                StandInServer.EnsureRunning()
+                                FenvodexHostInstallationIdentityStore.Initialize()   ' 程式啟動守門（My/MyApplication）同樣先建立安裝識別
+                              End Sub, Sub(ex) If StartError Is Nothing Then StartError = ex)
         If StartError IsNot Nothing Then Throw New InvalidOperationException("UI 執行緒啟動失敗", StartError)
         Return True
     End Function

@@ -159,6 +159,7 @@ Namespace BrokerSdks
                     u = New User With {.Key = key, .Password = pw, .Account = MakeAccount(key)}
                     For Each h In LoadKept(u.Account)
                         u.Holdings(h.Symbol) = h
+                        If Not LastPrice.ContainsKey(h.Symbol) Then LastPrice(h.Symbol) = h.AvgPrice   ' 啟動後尚未成交的留倉部位以均價計
                     Next
                     Users(key) = u
                 ElseIf u.Password <> pw Then

@@ -368,8 +368,8 @@ Namespace FubonNeo.Sdk
                 Dim floating As Double = 0, margin As Double = 0
                 For Each kv In user.Holdings
                     Dim h = kv.Value
-                    Dim mark As Double = h.AvgPrice
-                    LastPrice.TryGetValue(kv.Key, mark)
+                    Dim mark As Double
+                    If Not LastPrice.TryGetValue(kv.Key, mark) Then mark = h.AvgPrice   ' 啟動後尚未成交的留倉部位以均價計
                     floating += (mark - h.AvgPrice) * h.Qty * Multiplier(h.Product)
                     margin += Math.Abs(h.Qty) * mark * Multiplier(h.Product) * MarginRate
                 Next

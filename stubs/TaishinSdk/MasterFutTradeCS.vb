@@ -532,8 +532,8 @@ Namespace MasterFutTradeCS
                 Dim floating As Double = 0, margin As Double = 0
                 For Each kv In user.Positions
                     Dim p = kv.Value
-                    Dim mark As Double = p.AvgPrice
-                    LastPrice.TryGetValue(kv.Key, mark)
+                    Dim mark As Double
+                    If Not LastPrice.TryGetValue(kv.Key, mark) Then mark = p.AvgPrice   ' 啟動後尚未成交的留倉部位以均價計
                     floating += (mark - p.AvgPrice) * p.Qty * Multiplier(p.Product)
                     margin += Math.Abs(p.Qty) * mark * Multiplier(p.Product) * MarginRate
                 Next

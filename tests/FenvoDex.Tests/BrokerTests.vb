@@ -25,12 +25,18 @@ Public Class BrokerTests
                    End Function)
     End Function
 
-    ''' <summary>路由的下單入口：SetSendOrder(列, 口數)，列只需「代碼」。</summary>
-    Private Shared Sub SendOrder(window As Form, symbol As String, qty As Short)
+    ''' <summary>路由的下單入口：SetSendOrder(列, 口數) 市價；給了限價時 SetSendOrder(列, 口數, 價格, False)。</summary>
+    Private Shared Sub SendOrder(window As Form, symbol As String, qty As Short, Optional limit As Double = 0)
         Run(Function()
                 Dim dt As New DataTable()
-                dt.Columns.Add("代碼")
-                CallByName(window, "SetSendOrder", CallType.Method, dt.Rows.Add(symbol), qty)
+                For Each c In {"代碼", "委託方式", "市價平倉Switch", "讓點Switch", "讓點"}
+                    dt.Columns.Add(c)
+                Next
+                If limit = 0 Then
+                    CallByName(window, "SetSendOrder", CallType.Method, dt.Rows.Add(symbol), qty)
+                Else
+                    CallByName(window, "SetSendOrder", CallType.Method, dt.Rows.Add(symbol, "L", False, False, 0), qty, limit, False)
+                End If
                 Return True
             End Function)
     End Sub
@@ -115,13 +121,13 @@ Public Class BrokerTests
 
     ''' <summary>
     ''' 程式重新啟動：華南持有 3 口後關閉 API，另一個 AppDomain（測試輸出與程式資料夾內檔案的副本）從 FenvoDex.exe 的進入點再啟動，
-    ''' 同一帳號登入後券商回報的庫存仍是 3 口。
+    ''' 同一帳號登入後券商回報的庫存仍是 3 口，權益以均價計（限價 17100 成交，權益 1,000,000）。
     ''' </summary>
     <Fact>
     Public Sub Restart_BrokerStillHoldsThePositions()
         Dim window = OpenBroker("華南", "R100000001")
         Assert.True(WaitLog("華南[登入] 登入成功", 5))
-        SendOrder(window, "TXFC7", 3)
+        SendOrder(window, "TXFC7", 3, 17100)
         Assert.True(WaitLog("商品代碼:TXFC7 淨口數:3", 15), LastLog(10))
         Run(Function()
                 Forms.CTLogin.SetCloseAPI()
@@ -134,7 +140,9 @@ Public Class BrokerTests
         Dim domain = AppDomain.CreateDomain("FenvoDexRestart-" & Path.GetFileName(folder), Nothing, New AppDomainSetup With {.ApplicationBase = folder})
         Try
             Dim again = CType(domain.CreateInstanceFromAndUnwrap(GetType(BrokerRestart).Assembly.Location, GetType(BrokerRestart).FullName), BrokerRestart)
-            Assert.Contains("商品代碼:TXFC7 淨口數:3", again.StartAndReadPositions(Path.Combine(folder, "FenvoDex.exe"), "華南", "R100000001"))
+            Dim read = again.StartAndReadPositions(Path.Combine(folder, "FenvoDex.exe"), "華南", "R100000001")
+            Assert.Contains("商品代碼:TXFC7 淨口數:3", read)
+            Assert.Contains("權益總數:1000000", read)
         Finally
             AppDomain.Unload(domain)
         End Try
@@ -146,14 +154,7 @@ Public Class BrokerTests
         Dim window = OpenBroker("群益", "C300000001")
         Assert.True(WaitLog("群益[登入] 登入成功", 5))
         For Each price In {17500.0R, 17550.0R, 17550.0R}
-            Run(Function()
-                    Dim dt As New DataTable()
-                    For Each c In {"代碼", "委託方式", "市價平倉Switch", "讓點Switch", "讓點"}
-                        dt.Columns.Add(c)
-                    Next
-                    CallByName(window, "SetSendOrder", CallType.Method, dt.Rows.Add("MTX12", "L", False, False, 0), 1S, price, False)
-                    Return True
-                End Function)
+            SendOrder(window, "MTX12", 1, price)
         Next
         Assert.True(WaitFor(Function() Forms.CTTrading.Lab_Acc_Money_NTD.Text = "1002500", 15), Run(Function() Forms.CTTrading.Lab_Acc_Money_NTD.Text) & LastLog(10))
         Run(Function()
@@ -274,7 +275,7 @@ End Class
 Public Class BrokerRestart
     Inherits MarshalByRefObject
 
-    ''' <summary>回傳程式日誌中券商讀回的庫存列（「商品代碼:」）。</summary>
+    ''' <summary>回傳程式日誌中券商讀回的庫存列（「商品代碼:」）與登入後的權益總數。</summary>
     Public Function StartAndReadPositions(exe As String, broker As String, id As String) As String
         Dim result As String = ""
         Dim t As New Thread(Sub()
@@ -296,6 +297,7 @@ Public Class BrokerRestart
                                                         End If
                                                         result = String.Join(" / ", log.Skip(before).Where(Function(m) m.StartsWith("商品代碼:")))
                                                         If result = "" AndAlso ticks < 20 Then Return
+                                                        result &= " / 權益總數:" & FenvoDex.My.MyProject.Forms.CTTrading.Lab_Acc_Money_NTD.Text
                                                         ui.Stop()
                                                         login.SetCloseAPI()
                                                         Click(login.Btn_Close)

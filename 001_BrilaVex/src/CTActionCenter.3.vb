@@ -224,11 +224,11 @@ Partial Public Class CTActionCenter
     Function SetProblemMsg() As String
         Dim result As String = ""
         Try
-            ' Joins lines with "|" and skips empty ones. The separator depends on the index, so
-            ' "a","","b" gives "a|b", but "","a" gives "|a".
+            ' Joins lines with "|" and skips empty ones. The separator follows text already joined, so
+            ' "a","","b" gives "a|b", and "","a" gives "a".
             For i As Integer = 0 To TB_ProblemMsg.Lines.Length - 1
                 If TB_ProblemMsg.Lines(i) = "" Then Continue For
-                result &= If(i > 0, "|", "") & TB_ProblemMsg.Lines(i)
+                result &= If(result.Length > 0, "|", "") & TB_ProblemMsg.Lines(i)
             Next
         Catch ex As Exception
             ' On error, whatever was joined up to that point is returned.

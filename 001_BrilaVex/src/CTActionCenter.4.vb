@@ -172,10 +172,10 @@ Partial Public Class CTActionCenter
     Public Sub SetAddSignalClick(sender As Object, e As EventArgs)
         Try
             Dim cBtn = DirectCast(sender, Guna.UI2.WinForms.Guna2Button)
-            ' The key is the text after the first underscore in "AddSignal_<name>", so a group
-            ' name that holds "_" finds the wrong row or none. Rows.Find also needs a primary key
+            ' The key is all the text after the "AddSignal_" prefix, so a group name that holds
+            ' "_" is kept whole. Rows.Find also needs a primary key
             ' on the group name column, otherwise it throws and the Catch below logs it.
-            Dim cRow As DataRow = dt_GroupSignal.Rows.Find(cBtn.Name.Split("_"c)(1))
+            Dim cRow As DataRow = dt_GroupSignal.Rows.Find(cBtn.Name.Substring("AddSignal_".Length))
 
             If cRow Is Nothing Then Exit Sub
 

@@ -11,6 +11,7 @@ Public Class CTFollowTrading
     Dim Dir As String = Application.StartupPath & "\"
     Dim Noumber As String = 0
     Private MoveStatus As Boolean = False
+    Private ListLoadFailed As Boolean = False
     Private Sub CTFollowTrading_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' 42 is Btn_DownUp's height, so only the toggle bar shows; 220 is the full panel.
         Panel_Add.Height = 42
@@ -78,7 +79,9 @@ Public Class CTFollowTrading
             ' The list file has no extension and no schema. Column types come from the
             ' declarations above.
             If My.Computer.FileSystem.FileExists(Application.StartupPath & "/DB/" & TextXML_FollowList) Then
+                ListLoadFailed = True
                 dt_FollowList.ReadXml(Application.StartupPath & "/DB/" & TextXML_FollowList)
+                ListLoadFailed = False
             End If
             BindingSource_FollowList.DataSource = dt_FollowList
             SeteToroModel()
@@ -92,6 +95,8 @@ Public Class CTFollowTrading
     Sub SaveDataTable()
         ' The DB folder must already exist. This write has no Catch, so a failure reaches the
         ' caller.
+        ' A list file that could not be read is left as it is on disk.
+        If ListLoadFailed Then Exit Sub
         dt_FollowList.WriteXml(Application.StartupPath & "/DB/" & TextXML_FollowList)
     End Sub
 #End Region
@@ -328,7 +333,7 @@ Public Class CTFollowTrading
                 ' If the file rewrite throws, the row fields are already changed and
                 ' SetUpdateExchajge still saves them, but the form is not reset and no banner
                 ' shows.
-                SetText(dr_index)
+                If Not CTTrading.GetIsOptionSymb(dr_index("商品代碼").ToString()) Then SetText(dr_index)
             End If
             SetAddINI()
             SetSuccessINI()
@@ -631,6 +636,7 @@ Public Class CTFollowTrading
     Sub SeteToro(symb As String, Qty As Int16, myNote As String)
         Try
             For Each itemDR As DataRow In dt_FollowList.Rows
+                If itemDR.RowState = DataRowState.Deleted Then Continue For
                 Dim CompareSymb As String = itemDR("商品代碼").ToString()
                 ' Prefix match on the position symbol. The first row whose code starts it wins, so
                 ' row order decides between overlapping codes such as "TX" and "TXF".
@@ -647,6 +653,7 @@ Public Class CTFollowTrading
     Sub SeteToroDel(symb As String)
         Try
             For Each result As DataRow In dt_FollowList.Rows
+                If result.RowState = DataRowState.Deleted Then Continue For
                 Dim CompareSymb As String = result("商品代碼").ToString()
                 If symb.StartsWith(CompareSymb) Then
                     ' Deletes the file named after the full symbol, which is the name

@@ -56,6 +56,31 @@ Public Class PopupTests
         End Sub)
     End Sub
 
+    ' 跟單清單檔讀不出來時，新增一筆也不覆寫該檔（原有的跟單設定不被空表蓋掉）
+    <Fact>
+    Public Sub FollowList_UnreadableFileIsNotOverwritten()
+        CTTradingUi.OnUi(Sub()
+            Directory.CreateDirectory(Path.Combine(Application.StartupPath, "DB"))
+            Dim listFile = Application.StartupPath & "\DB\UserFollowList"
+            Dim before = If(File.Exists(listFile), File.ReadAllText(listFile), Nothing)
+            Try
+                File.WriteAllText(listFile, "<UserFollowList><UserFollowList>")
+                Using f As New CTFollowTrading()
+                    f.CreateModuleTable()
+                    f.TB_FollowName.Text = "acc2"
+                    f.TB_SymbName.Text = "TXF"
+                    f.TB_MaxQty.Text = "5"
+                    f.TB_AutoBackPath.Text = NewTempDir()
+                    Assert.True(f.CheckFunStatus())
+                    f.SetUpdateExchajge()
+                End Using
+                Assert.Equal("<UserFollowList><UserFollowList>", File.ReadAllText(listFile))
+            Finally
+                If before Is Nothing Then File.Delete(listFile) Else File.WriteAllText(listFile, before)
+            End Try
+        End Sub)
+    End Sub
+
     <Fact>
     Public Sub FollowEntry_EmptyMaxQtyIsRefused()
         CTTradingUi.OnUi(Sub()

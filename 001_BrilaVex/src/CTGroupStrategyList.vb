@@ -242,6 +242,7 @@ Public Class CTGroupStrategyList
                         End With
 
                         RemoveStrategy(DR)
+                        SetSelectField()
                 End Select
             End With
 
@@ -327,6 +328,11 @@ Public Class CTGroupStrategyList
 
     Public Sub SetDelStrategy()
         Try
+            If CTTrading.Btn_Start2.Checked Then
+                SetMessageDialog("提醒", "請先關閉交易開關。")
+                Exit Sub
+            End If
+
             ' 只處理執行策略選取欄位為 "1" 的行
             Dim rowsToProcess = dt_Strategy.Select($"{GroupName}='{GroupName}' AND 選取='1'")
 

@@ -188,10 +188,13 @@ Partial Public Class CTLogin
         For Each mo As Management.ManagementObject In moc
             If CBool(mo("IPEnabled")) Then
                 nic = mo("MacAddress").ToString
+                mo.Dispose()
                 Exit For
             End If
             mo.Dispose()
         Next
+        moc.Dispose()
+        mc.Dispose()
         '替換掉MAC中的冒號
         mac = nic.Replace(":", "-")
 

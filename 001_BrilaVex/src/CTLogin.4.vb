@@ -507,7 +507,7 @@ Partial Public Class CTLogin
     '-----Phone
 
     ' 計數簡訊寄送次數，達3次則顯示確認按鈕
-    Private Sub Btn_SendCode_Phone_Click(sender As Object, e As EventArgs) Handles Btn_SendCode_Phone.Click
+    Private Async Sub Btn_SendCode_Phone_Click(sender As Object, e As EventArgs) Handles Btn_SendCode_Phone.Click
         If Btn_SendCode_Phone.Checked Then
             Return
         End If
@@ -567,7 +567,23 @@ Partial Public Class CTLogin
             Else
                 PhoneSMSCount += 1
             End If
-            outputtext = SMSVerifier.SendVerifyCodeAsync(phone)
+            Dim sent As Boolean = False
+            Try
+                outputtext = SMSVerifier.SendVerifyCodeAsync(phone)
+                sent = Await outputtext
+            Catch
+                sent = False
+            End Try
+            If Not sent Then
+                SetMessageDialog("提醒", "❌ 寄送失敗， 請稍後再試", "info")
+                SetCloseVerifier_Phone()
+                ' The third send still offers the direct confirm, also when the send failed.
+                If PhoneSMSCount = 3 Then
+                    Panel_Verifier_Phone.Show()
+                    Btn_Confirm2_Phone.Show()
+                End If
+                Return
+            End If
             SetMessageDialog("提醒", "✅ 驗證碼已寄出，請查收手機簡訊", "info")
             StartCooldownTimer_Phone()
             Panel_Verifier_Phone.Show()

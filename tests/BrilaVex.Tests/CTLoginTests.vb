@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports BrilaVex
@@ -218,6 +219,29 @@ Public Class CTLoginTests
                 Assert.True(login.Timer_ReOpenBrokerAPI.Enabled)
                 login.Timer_ReOpenBrokerAPI.Stop()
             Finally
+                EndProgram()
+            End Try
+        End Sub)
+    End Sub
+
+    ' 簡訊寄不出去時（此處讓加密服務名稱的公鑰檔暫時不在）：提示寄送失敗，不開始冷卻倒數，按鈕可再按
+    <Fact>
+    Public Sub PhoneCode_SendFails_ToldFailed_NoCountdown()
+        Dim pem = Path.GetFullPath("public.pem")
+        CTTradingUi.OnUi(Sub()
+            Try
+                Dim login = StartProgram()
+                CTTradingUi.Messages.Clear()
+                File.Move(pem, pem & ".away")
+                login.TB_Apply_Phone.Text = "09" & New Random().Next(10000000, 99999999).ToString()
+                CTTradingUi.Click(login.Btn_SendCode_Phone)
+                PumpUntil(Function() CTTradingUi.Messages.Count > 0 AndAlso login.Btn_SendCode_Phone.Enabled, 15)
+
+                Assert.Equal("提醒|❌ 寄送失敗， 請稍後再試", CTTradingUi.Messages.FirstOrDefault())
+                Assert.False(login.Timer_Cooldown_Phone.Enabled)
+                Assert.True(login.Btn_SendCode_Phone.Enabled)
+            Finally
+                If File.Exists(pem & ".away") Then File.Move(pem & ".away", pem)
                 EndProgram()
             End Try
         End Sub)

@@ -243,14 +243,17 @@ Partial Public Class CTLogin
 
     Private Function GetWmi(className As String, prop As String) As String
         Try
-            Dim mc As New ManagementClass(className)
-            For Each mo As ManagementObject In mc.GetInstances()
-                Dim v As Object = mo.Properties(prop)?.Value
-                If v IsNot Nothing Then
-                    Dim s = v.ToString().Trim()
-                    If Not String.IsNullOrWhiteSpace(s) Then Return s
-                End If
-            Next
+            Using mc As New ManagementClass(className)
+                Using moc As ManagementObjectCollection = mc.GetInstances()
+                    For Each mo As ManagementObject In moc
+                        Dim v As Object = mo.Properties(prop)?.Value
+                        If v IsNot Nothing Then
+                            Dim s = v.ToString().Trim()
+                            If Not String.IsNullOrWhiteSpace(s) Then Return s
+                        End If
+                    Next
+                End Using
+            End Using
         Catch ex As Exception
         End Try
         Return ""
@@ -522,7 +525,7 @@ Partial Public Class CTLogin
 
     End Function
     Public Function GetCTHostConnectStatus() As Boolean
-        If websocket.State Then
+        If websocket IsNot Nothing AndAlso websocket.State = WebSocket4Net.WebSocketState.Open Then
             Return True
         End If
         Return False

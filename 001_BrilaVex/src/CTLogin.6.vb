@@ -574,6 +574,14 @@ Partial Public Class CTLogin
         AddHandler closeButton.Click, Sub(sender As Object, e As EventArgs)
                                           CloseMainTradingAdvisoryNotice()
                                       End Sub
+        ' The notice's fonts are not owned by its controls, so they are released with the panel.
+        AddHandler noticePanel.Disposed, Sub(sender As Object, e As EventArgs)
+                                             previewFont.Dispose()
+                                             titleLabel.Font.Dispose()
+                                             detailsButton.Font.Dispose()
+                                             laterButton.Font.Dispose()
+                                             closeButton.Font.Dispose()
+                                         End Sub
 
         ' The notice is recorded before being added, so CloseMainTradingAdvisoryNotice can always
         ' find it.

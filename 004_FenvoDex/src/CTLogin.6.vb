@@ -317,6 +317,14 @@ Partial Public Class CTLogin
         AddHandler btnView.Click, AddressOf MainTradingAdvisoryNotice_View_Click
         AddHandler btnLater.Click, Sub(s, args) CloseMainTradingAdvisoryNotice()
         AddHandler btnClose.Click, Sub(s, args) CloseMainTradingAdvisoryNotice()
+        ' The notice's fonts are not owned by its controls, so they are released with the panel.
+        AddHandler noticePanel.Disposed, Sub(s, args)
+                                             bodyFont.Dispose()
+                                             lbTitle.Font.Dispose()
+                                             btnView.Font.Dispose()
+                                             btnLater.Font.Dispose()
+                                             btnClose.Font.Dispose()
+                                         End Sub
 
         ' The field is set before the card is shown, so CloseMainTradingAdvisoryNotice can always
         ' find and remove it.

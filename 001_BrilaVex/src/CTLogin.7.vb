@@ -358,6 +358,7 @@ Partial Public Class CTLogin
                 SaveApply()
             End If
         Catch ex As Exception
+            SetApplyMsgBox(False, "與伺服器連線中斷!")
         End Try
     End Sub
 

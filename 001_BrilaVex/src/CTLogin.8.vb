@@ -247,6 +247,7 @@ Partial Public Class CTLogin
                                 .ForeColor = Color.FromArgb(65, 72, 82),
                                 .Location = New Point(476, contentHeight + 452),
                                 .Size = New Size(140, 42),
+                                .Text = If(required, "關閉", "稍後再說"),
                                 .TabIndex = If(required, 1, 0)
                             }
 

@@ -51,7 +51,7 @@ Partial Public Class CTLogin
     ''' MoveFileA is the ANSI entry point, so both paths are converted to the system code page, and
     ''' characters outside that code page cannot reach the file system intact.
     ''' </summary>
-    Declare Function MoveFile Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Long
+    Declare Function MoveFile Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Integer
     ''' <summary>
     ''' Version compares each part as a number, so 1.10 ranks above 1.9. Comparing the strings in
     ''' RequiredUpdateVersion or RequiredMinimumVersion would not give that order. This field is

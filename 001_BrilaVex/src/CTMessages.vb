@@ -218,6 +218,14 @@ Public Class CTMessages
         tip.SetToolTip(tmpNoticePanel, nMsg)
         '***api hover text display end***
 
+        ' The tooltip and the two fonts belong to this panel alone, so they go when it is disposed.
+        Dim dateFont = tmpNoticeDate.Font, msgFont = tmpNoticeMsg.Font
+        AddHandler tmpNoticePanel.Disposed, Sub()
+                                                tip.Dispose()
+                                                dateFont.Dispose()
+                                                msgFont.Dispose()
+                                            End Sub
+
     End Sub
 
     Public Sub SetDelNotice(sender As Object, e As EventArgs)
@@ -246,6 +254,9 @@ Public Class CTMessages
             CTTrading.SetMessagesTable_Clear()
 
             '清空所有訊息物件
+            For i As Integer = FlowLayoutPanel_Messages.Controls.Count - 1 To 0 Step -1
+                FlowLayoutPanel_Messages.Controls(i).Dispose()
+            Next
             FlowLayoutPanel_Messages.Controls.Clear()
 
         Catch ex As Exception
@@ -264,7 +275,17 @@ Public Class CTMessages
         End If
 
         '同時移除UI物件
+        Dim idx As Integer = FlowLayoutPanel_Messages.Controls.IndexOfKey("NoticePn_" & sCode)
+        Dim pn As Control = If(idx >= 0, FlowLayoutPanel_Messages.Controls(idx), Nothing)
         FlowLayoutPanel_Messages.Controls.RemoveByKey("NoticePn_" & sCode)
+        If pn IsNot Nothing Then
+            ' Deferred so the chip whose Click started this is not disposed inside its own handler.
+            If IsHandleCreated Then
+                BeginInvoke(New MethodInvoker(AddressOf pn.Dispose))
+            Else
+                pn.Dispose()
+            End If
+        End If
 
     End Sub
 

@@ -192,6 +192,20 @@ Public Class CTMessagesNotice
         mToolTip.SetToolTip(PicBox, nMsg)
         mToolTip.SetToolTip(NoticeLabel_DateTime, nMsg)
         mToolTip.SetToolTip(NoticePn, nMsg)
+        NoticePn.Tag = mToolTip
+    End Sub
+
+    Private Sub DisposeNoticePanel(pn As Control)
+        Dim ownedFonts As New List(Of Font)
+        For Each c As Control In pn.Controls
+            If TypeOf c Is Guna.UI2.WinForms.Guna2HtmlLabel OrElse TypeOf c Is Guna.UI2.WinForms.Guna2Chip Then ownedFonts.Add(c.Font)
+        Next
+        Dim tip = TryCast(pn.Tag, IDisposable)
+        If tip IsNot Nothing Then tip.Dispose()
+        pn.Dispose()
+        For Each f In ownedFonts
+            f.Dispose()
+        Next
     End Sub
 
     Sub SetDelNotice(sender As Object, e As EventArgs)
@@ -223,7 +237,11 @@ Public Class CTMessagesNotice
         Try
             CloseFrom(True)
             CTTrading.SetMessagesNoticeTable_Clear()
+            Dim noticePanels = FlowLayoutPanel_MessagesNotice.Controls.Cast(Of Control)().ToList()
             FlowLayoutPanel_MessagesNotice.Controls.Clear()
+            For Each pn In noticePanels
+                DisposeNoticePanel(pn)
+            Next
         Catch ex As Exception
             CTTrading.Log_Add("異常", "異常訊息全部刪除程序," & ex.Message, True, True)
         End Try
@@ -238,7 +256,15 @@ Public Class CTMessagesNotice
             Row.EndEdit()
         End If
 
+        Dim noticePanel = FlowLayoutPanel_MessagesNotice.Controls("NoticePn_" & sCode)
         FlowLayoutPanel_MessagesNotice.Controls.RemoveByKey("NoticePn_" & sCode)
+        If noticePanel IsNot Nothing Then
+            If IsHandleCreated Then
+                BeginInvoke(Sub() DisposeNoticePanel(noticePanel))
+            Else
+                DisposeNoticePanel(noticePanel)
+            End If
+        End If
     End Sub
 
     Private Sub Guna2Panel23_MouseDown(sender As Object, e As MouseEventArgs) Handles Guna2Panel23.MouseDown, MessagesNotice_Count.MouseDown, FlowLayoutPanel_MessagesNotice.MouseDown

@@ -35,13 +35,14 @@ Partial Public Class CTNotify
                 Next
             End If
 
-            ' These three tables are only created when loading succeeds. A failed ReadXml, such as
-            ' a duplicate 序號, jumps to the Catch and leaves them Nothing.
+        Catch ex As Exception
+            CTTrading.Log_Add("異常", "初始化簡訊推播元件，" & ex.Message, True, True)
+        Finally
+            ' These three tables are created whether or not loading succeeds. A failed ReadXml,
+            ' such as a duplicate 序號, is logged in the Catch first.
             SetNotifyTable_MsgCenter()
             SetNotifyTable_SendList()
             SetCheckQtyTable()
-        Catch ex As Exception
-            CTTrading.Log_Add("異常", "初始化簡訊推播元件，" & ex.Message, True, True)
         End Try
     End Sub
 

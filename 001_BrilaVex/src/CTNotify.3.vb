@@ -362,7 +362,7 @@ Partial Public Class CTNotify
             .ImageSize = New Point(19, 19)
             .ImageOffset = New Point(0, 5)
             .BorderRadius = 9
-            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.RadioButton
+            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.ToggleButton
             .Cursor = Cursors.Hand
             .FillColor = Color.FromArgb(212, 215, 224)
             .HoverState.ForeColor = Color.White
@@ -393,7 +393,7 @@ Partial Public Class CTNotify
             .ImageSize = New Point(19, 19)
             .ImageOffset = New Point(0, 5)
             .BorderRadius = 9
-            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.RadioButton
+            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.ToggleButton
             .Cursor = Cursors.Hand
             .FillColor = Color.FromArgb(212, 215, 224)
             .HoverState.ForeColor = Color.White
@@ -424,7 +424,7 @@ Partial Public Class CTNotify
             .ImageSize = New Point(19, 19)
             .ImageOffset = New Point(0, 5)
             .BorderRadius = 9
-            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.RadioButton
+            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.ToggleButton
             .Cursor = Cursors.Hand
             .FillColor = Color.FromArgb(212, 215, 224)
             .HoverState.ForeColor = Color.White
@@ -455,7 +455,7 @@ Partial Public Class CTNotify
             .ImageSize = New Point(19, 19)
             .ImageOffset = New Point(0, 5)
             .BorderRadius = 9
-            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.RadioButton
+            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.ToggleButton
             .Cursor = Cursors.Hand
             .FillColor = Color.FromArgb(212, 215, 224)
             .HoverState.ForeColor = Color.White
@@ -486,7 +486,7 @@ Partial Public Class CTNotify
             .ImageSize = New Point(19, 19)
             .ImageOffset = New Point(0, 5)
             .BorderRadius = 9
-            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.RadioButton
+            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.ToggleButton
             .Cursor = Cursors.Hand
             .FillColor = Color.FromArgb(212, 215, 224)
             .HoverState.ForeColor = Color.White

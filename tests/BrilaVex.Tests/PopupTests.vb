@@ -81,6 +81,26 @@ Public Class PopupTests
         End Sub)
     End Sub
 
+    ' 推播項目各自獨立：點系統、訊號，再點系統關掉，訊號仍開著，表格與按鈕一致
+    <Fact>
+    Public Sub NotifyItems_ToggleIndependently()
+        CTTradingUi.OnUi(Sub()
+            Using f As New CTNotify()
+                f.SetNotifyTable()
+                CTTradingUi.Click(f.ImgBtn_Add)
+                Dim table = CType(GetType(CTNotify).GetField("dt_Notify", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), DataTable)
+                Dim key = CStr(table.Rows(table.Rows.Count - 1)("序號"))
+                Dim tile = Function(name As String) CType(f.FlowLayoutPanel_Notify.Controls.Find(name & "_" & key, True).Single(), Guna.UI2.WinForms.Guna2TileButton)
+                CTTradingUi.Click(tile("NotifySystem"))
+                CTTradingUi.Click(tile("NotifySignal"))
+                CTTradingUi.Click(tile("NotifySystem"))
+                Dim row = table.Rows.Find(key)
+                Assert.Equal({"False", "True", "False", "True"},
+                             {tile("NotifySystem").Checked.ToString(), tile("NotifySignal").Checked.ToString(), row("系統").ToString(), row("訊號").ToString()})
+            End Using
+        End Sub)
+    End Sub
+
     <Fact>
     Public Sub FollowEntry_EmptyMaxQtyIsRefused()
         CTTradingUi.OnUi(Sub()

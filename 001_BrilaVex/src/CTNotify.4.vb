@@ -153,7 +153,9 @@ Partial Public Class CTNotify
         Del_Datatable(myNokey)
         ' The row goes first, then the panel. RemoveByKey does nothing when no control has that
         ' name.
+        Dim myPn As System.Windows.Forms.Control = FlowLayoutPanel_Notify.Controls("NotifyPn_" & myNokey)
         FlowLayoutPanel_Notify.Controls.RemoveByKey("NotifyPn_" & myNokey)
+        If myPn IsNot Nothing Then myPn.Dispose()
     End Sub
     Public Sub Del_Datatable(NoKey As String)
         Try

@@ -14,6 +14,8 @@ Imports Guna.UI2.WinForms
 Partial Public Class CTNotify
     Inherits System.Windows.Forms.Form
 
+    Private Shared ReadOnly TelegramSendLock As New Object()
+
     Public Sub SendLineNotifications2()
         Dim NotifyRows As DataRow() = dt_List.Select("APP='Line' and 已傳送='False'")
         Dim All_OK As Boolean = True
@@ -151,27 +153,26 @@ Partial Public Class CTNotify
 
     Private Sub BgWork_TGNotify_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BgWork_TGNotify.DoWork
         Try
-            Dim NotifyRows As DataRow() = dt_List.Select("APP='TG' and 已傳送='False'")
+            Dim NotifyRows As DataRow() = CType(Me.Invoke(New Func(Of DataRow())(Function() dt_List.Select("APP='TG' and 已傳送='False'"))), DataRow())
 
             For i As Integer = 0 To NotifyRows.Count - 1
                 ' Token and chat ID are written to shared Telegram.bot fields before every send,
                 ' because each row can target a different bot and chat.
-                Telegram.bot.token = NotifyRows(i)("TokenID")
-                Telegram.bot.chat_id = NotifyRows(i)("ChatID")
+                SyncLock TelegramSendLock
+                    Telegram.bot.token = NotifyRows(i)("TokenID")
+                    Telegram.bot.chat_id = NotifyRows(i)("ChatID")
 
-                Telegram.bot.sendMessage.send(Telegram.bot.chat_id, "【CTPro下單機】" & vbNewLine &
-                                          "推播日期 : " & Now.ToString("yyyy/MM/dd") & vbNewLine &
-                                          "推播時間 : " & Now.ToString("HH:mm:ss") & vbNewLine &
-                                          "帳戶暱稱 : " & NotifyRows(i)("NickName") & vbNewLine &
-                                          NotifyRows(i)("Msg")
-                                         )
+                    Telegram.bot.sendMessage.send(Telegram.bot.chat_id, "【CTPro下單機】" & vbNewLine &
+                                              "推播日期 : " & Now.ToString("yyyy/MM/dd") & vbNewLine &
+                                              "推播時間 : " & Now.ToString("HH:mm:ss") & vbNewLine &
+                                              "帳戶暱稱 : " & NotifyRows(i)("NickName") & vbNewLine &
+                                              NotifyRows(i)("Msg")
+                                             )
+                End SyncLock
 
                 ' A row is marked sent only after the send call returns without throwing. A failed
                 ' row stays unsent and is retried on the next tick.
-                NotifyRows(i)("已傳送") = True
-
-                NotifyRows(i).EndEdit()
-                NotifyRows(i).AcceptChanges()
+                UpdateUIAfterNotificationSent(NotifyRows(i))
                 ' Only the first unsent Telegram row is sent per worker run. The completed handler
                 ' restarts Timer_TG while unsent rows remain, so the queue drains one message per
                 ' timer interval.
@@ -200,13 +201,15 @@ Partial Public Class CTNotify
 
     Private Sub BgWork_CT_TGNotify_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BgWork_CT_TGNotify.DoWork
         Try
-            Telegram.bot.token = "YOUR_TELEGRAM_BOT_TOKEN"
-            Telegram.bot.chat_id = "YOUR_TELEGRAM_CHAT_ID"
+            SyncLock TelegramSendLock
+                Telegram.bot.token = "YOUR_TELEGRAM_BOT_TOKEN"
+                Telegram.bot.chat_id = "YOUR_TELEGRAM_CHAT_ID"
 
-            ' If there is no log file for that date, nothing is sent and nothing is logged.
-            If System.IO.File.Exists(SendObject) Then
-                Telegram.bot.SendFile.send(Telegram.bot.chat_id, SendObject)
-            End If
+                ' If there is no log file for that date, nothing is sent and nothing is logged.
+                If System.IO.File.Exists(SendObject) Then
+                    Telegram.bot.SendFile.send(Telegram.bot.chat_id, SendObject)
+                End If
+            End SyncLock
         Catch ex As Exception
             CTTrading.Log_Add("異常", "日誌上傳程序，" & ex.Message, False, True)
         End Try

@@ -17,9 +17,13 @@ Partial Public Class CTNotify
             ' 每日上限檢查一次
             If Not EmailVerifier.CanSendToself() Then
                 CTTrading.Log_Add("警告", "⚠️ 已達每日寄送上限，跳過此次批次發信", False, False)
-                ' The quota check clears the whole table, so every pending notification is
-                ' dropped, not only the Line rows.
-                dt_List.Clear()
+                ' The quota check marks every pending Line row as sent, so those rows are
+                ' dropped while rows for other apps stay.
+                For Each r As DataRow In dt_List.Select("APP='Line' and 已傳送='False'")
+                    r("已傳送") = True
+                    r.EndEdit()
+                    r.AcceptChanges()
+                Next
                 Exit Function
             End If
 
@@ -37,7 +41,11 @@ Partial Public Class CTNotify
                 ' 再次檢查每日限額（只在成功或出錯階段不會消耗，但保險起見）
                 If Not EmailVerifier.CanSendToself() Then
                     CTTrading.Log_Add("警告", "⚠️ 已達每日寄送上限，跳過此次批次發信", False, False)
-                    dt_List.Clear()
+                    For Each r As DataRow In dt_List.Select("APP='Line' and 已傳送='False'")
+                        r("已傳送") = True
+                        r.EndEdit()
+                        r.AcceptChanges()
+                    Next
                     Exit Function
                 End If
                 Dim TokenID As String = rows(n)("TokenID")
@@ -66,8 +74,9 @@ Partial Public Class CTNotify
             Next
 
         Catch ex As Exception
-            ' Any exception ends this call without logging. Rows not yet marked stay unsent and
+            ' Any exception is logged and ends this call. Rows not yet marked stay unsent and
             ' the next call picks them up.
+            CTTrading.Log_Add("異常", "Line簡訊推播程序，" & ex.Message, Nothing, True)
             Return
         End Try
         Return
@@ -150,9 +159,13 @@ Partial Public Class CTNotify
         Try
             ' 每日額度已用完時，清空待發清單
             If Not EmailVerifier.CanSendToself() Then
-                ' With no quota left, all pending rows are discarded before any send.
+                ' With no quota left, all pending Line rows are discarded before any send.
                 SyncLock dt_List
-                    dt_List.Clear()
+                    For Each r As DataRow In dt_List.Select("APP='Line' and 已傳送='False'")
+                        r("已傳送") = True
+                        r.EndEdit()
+                        r.AcceptChanges()
+                    Next
                 End SyncLock
                 Exit Function
             End If

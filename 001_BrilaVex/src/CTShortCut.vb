@@ -25,7 +25,7 @@ Public Class CTShortCut
         Btn_Ring_Error.Checked = My.Settings.ShortCut_Ring_Error
         Btn_Ring_Deal.Checked = My.Settings.ShortCut_Ring_Deal
         Btn_TotalStatusSwitch.Checked = My.Settings.ShortCut_TotalStatus
-        Btn_Hide_SimulationSwitch.Checked = My.Settings.SimulationSwitch
+        Btn_Hide_SimulationSwitch.Checked = My.Settings.Hide_SimulationSwitch
         Btn_LoginOutNotice.Checked = My.Settings.ShortCut_LoginOutNotice
     End Sub
     ''' <summary>

@@ -355,9 +355,9 @@ Partial Public Class CTTrading
             item.Add("correction", SafeBool(row("校正部位Switch")))
             item.Add("dayTradeHalf", SafeBool(row("當沖減半Switch")))
             ' Also true when the order method is "P", which keeps this flag consistent with
-            ' orderType "rangeMarket". This comparison is case-sensitive, while
-            ' NormalizeStrategyOrderType upper-cases its input.
-            item.Add("priceRangeMarket", SafeBool(row("範圍市價Switch")) OrElse orderMethod = "P")
+            ' orderType "rangeMarket". This comparison upper-cases its input, as
+            ' NormalizeStrategyOrderType does.
+            item.Add("priceRangeMarket", SafeBool(row("範圍市價Switch")) OrElse orderMethod.Trim().ToUpperInvariant() = "P")
             item.Add("marketClose", SafeBool(row("市價平倉Switch")))
             item.Add("enableConcession", SafeBool(row("讓點Switch")))
             ' The concession is sent as text, with blank or unparseable values becoming "0".

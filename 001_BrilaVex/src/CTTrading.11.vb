@@ -416,7 +416,7 @@ Partial Public Class CTTrading
         Dim selectedCategoryKey = SafeString(category).Trim()
         Dim selectedCategory = If(selectedCategoryKey = "", "全部", NormalizeMobileLogCategory(selectedCategoryKey))
         Dim searchText = SafeString(keyword).Trim()
-        If pageSize <= 0 Then pageSize = MobileOwnerRegistrationSyncWaitSeconds
+        If pageSize <= 0 Then pageSize = 30
         ' A page never holds more than 100 rows.
         If pageSize > 100 Then pageSize = 100
         ' "全部" means no category filter. Other keys are compared in their normalized form, as

@@ -415,9 +415,9 @@ Partial Public Class CTTrading
                     .Item("狀態Img") = mi.ConvertTo(My.Resources.information_line, GetType(Byte()))
                     .Item("補單Img") = mi.ConvertTo(My.Resources.information_line, GetType(Byte()))
                     .Item("清倉Img") = mi.ConvertTo(My.Resources.information_line, GetType(Byte()))
-                    ' The format has year, month, day, hour and second but no minutes. Within one
-                    ' hour the 序號 order follows the seconds, not the time the row was added.
-                    .Item("序號") = Now.ToString("yyyyMMddHHss")
+                    ' The format has year, month, day, hour, minute and second, so the 序號 order
+                    ' follows the time the row was added.
+                    .Item("序號") = Now.ToString("yyyyMMddHHmmss")
                 End With
                 dt_Acc_List.Rows.Add(dr)
                 Create_Acc_Object(dr)

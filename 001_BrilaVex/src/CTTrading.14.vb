@@ -158,7 +158,7 @@ Partial Public Class CTTrading
             .Image = My.Resources.close_fill_black_24
             .CheckedState.FillColor = Color.FromArgb(241, 245, 254)
             .CheckedState.Image = My.Resources.check_line_black_24
-            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.RadioButton
+            .ButtonMode = Guna.UI2.WinForms.Enums.ButtonMode.CheckBox
             .ImageAlign = HorizontalAlignment.Center
             .ImageSize = New Size(20, 20)
             .Width = 28

@@ -42,7 +42,7 @@ Partial Public Class CTTrading
                 .Labels = New List(Of String)(symbName),
                 .Separator = New Separator With {
                         .Step = 1,
-                        .StrokeDashArray = New System.Windows.Media.DoubleCollection(2),
+                        .StrokeDashArray = New System.Windows.Media.DoubleCollection From {2},
                         .StrokeThickness = 1,
                         .Stroke = New System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromRgb(193, 200, 207)),
                         .IsEnabled = False

@@ -102,7 +102,7 @@ Partial Public Class CTTrading
             Dim StatusRe As String = ""
             If origStatus <> "成交" AndAlso origStatus <> "部份成交" Then StatusRe = newOrigstatus
             If matchQty = orderQty Then StatusRe = "成交"
-            If matchQty <> orderQty Then StatusRe = "部份成交"
+            If matchQty <> orderQty AndAlso matchQty <> 0 Then StatusRe = "部份成交"
             If newOrigstatus = "刪單" AndAlso StatusRe <> "刪單" Then StatusRe = "刪單" '確認刪單
 
             Return StatusRe

@@ -95,6 +95,7 @@ Partial Public Class CTTrading
                 ' Only the time of day is compared, as both sides are parsed from HH:mm:ss. For
                 ' example, a stored 09:00:00 against now 09:00:06 gives 6 seconds.
                 Dim elapsed As TimeSpan = CDate(Date.Now.ToString("HH:mm:ss")) - CDate(row("更新時間").ToString)
+                If elapsed.TotalSeconds < 0 Then elapsed = elapsed.Add(TimeSpan.FromDays(1))
                 ' The test is strictly greater, so with ROD秒數 = 5 the action fires on the first
                 ' tick at 6 seconds or later.
                 If elapsed.TotalSeconds > Convert.ToInt32(row("ROD秒數")) Then
@@ -122,7 +123,7 @@ Partial Public Class CTTrading
     Private Sub ProcessUnexecutedOrders(ByRef row As DataRow)
         Try
             ' The flag is cleared before acting, so a row is handled at most once even when the
-            ' action throws and the error is swallowed below.
+            ' action throws.
             row("ROD確認") = False
 
             Select Case row("狀態").ToString
@@ -159,6 +160,7 @@ Partial Public Class CTTrading
             End Select
 
         Catch ex As Exception
+            Log_Add("異常", "ROD執行程序，" & ex.Message, False, True)
         End Try
     End Sub
 
@@ -188,7 +190,7 @@ Partial Public Class CTTrading
                     ' The quantities are compared as text here.
                     If Rows(i)("委託數量").ToString <> Rows(i)("成交數量").ToString Then '未全成交
                         Log_Add("訊號", "【交易商品 : " & symbCode & "】【取消掛單】【委託方式 : " & Rows(i)("委託方式").ToString & "、委託價格 : " & Rows(i)("委託價格").ToString & "、委託數量 : " & Rows(i)("委託數量").ToString & "】校正歸零取消掛單", True, False)
-                        SetSendBorkerOrder_CloseOrder(Rows(i), Rows(i)("委託數量") - Rows(i)("成交數量"))
+                        SetSendBorkerOrder_CloseOrder(Rows(i), Convert.ToInt32(GetNullChange(Rows(i)("委託數量"))) - Convert.ToInt32(GetNullChange(Rows(i)("成交數量"))))
                     End If
                 End If
             Next
@@ -207,9 +209,9 @@ Partial Public Class CTTrading
             For i = 0 To Rows.Count - 1
                 Rows(i)("狀態") = "刪單"
                 If Rows(i)("委託書號").ToString <> "" Then
-                    If Rows(i)("委託數量") <> Rows(i)("成交數量") Then '未全成交
+                    If Convert.ToInt32(GetNullChange(Rows(i)("委託數量"))) <> Convert.ToInt32(GetNullChange(Rows(i)("成交數量"))) Then '未全成交
                         Log_Add("訊號", "【交易商品 : " & symbCode & "】【取消掛單】【委託方式 : " & Rows(i)("委託方式") & "、委託價格 : " & Rows(i)("委託價格") & "、委託數量 : " & Rows(i)("委託數量") & "】" & StatusName & "前取消預掛單", True, False)
-                        SetSendBorkerOrder_CloseOrder(Rows(i), Rows(i)("委託數量") - Rows(i)("成交數量"))
+                        SetSendBorkerOrder_CloseOrder(Rows(i), Convert.ToInt32(GetNullChange(Rows(i)("委託數量"))) - Convert.ToInt32(GetNullChange(Rows(i)("成交數量"))))
                     End If
                 End If
             Next

@@ -53,10 +53,10 @@ Partial Public Class CTTrading
             DataGridView_Group_Signal.Columns(14).Visible = Status(3)
             DataGridView_Group_Signal.Columns(15).Visible = Status(4)
             DataGridView_Group_Signal.Columns(18).Visible = Status(5)
-            ' Entry 6 drives both column 19 and column 20, so those two are always shown or hidden
-            ' together.
+            ' Entry 6 drives column 19 and entry 7 drives column 20, so each can be shown or hidden
+            ' on its own.
             DataGridView_Group_Signal.Columns(19).Visible = Status(6)
-            DataGridView_Group_Signal.Columns(20).Visible = Status(6)
+            DataGridView_Group_Signal.Columns(20).Visible = Status(7)
 
             With ContextMenuStrip_GroupList
                 ' Menu item i mirrors entry i, so the item order in ContextMenuStrip_GroupList

@@ -310,13 +310,16 @@ Partial Public Class CTTrading
                          Exit Function
                      End Try
                      If token.IsCancellationRequested Then Exit Function
-                     CompleteMobileBindingSendFailure(_mobileBindingRemovalTracker.PendingRequestId)
-                     ' Clears the field only if it still holds this timeout's source. A newer
-                     ' timeout started meanwhile is left alone.
-                     If _mobileBindingRemovalTimeoutCts IsNot Nothing AndAlso _mobileBindingRemovalTimeoutCts.Token = token Then
-                         _mobileBindingRemovalTimeoutCts.Dispose()
-                         _mobileBindingRemovalTimeoutCts = Nothing
-                     End If
+                     SafeMobileBindingOwnerUi(Sub()
+                                                  If token.IsCancellationRequested Then Exit Sub
+                                                  CompleteMobileBindingSendFailure(_mobileBindingRemovalTracker.PendingRequestId)
+                                                  ' Clears the field only if it still holds this timeout's source. A newer
+                                                  ' timeout started meanwhile is left alone.
+                                                  If _mobileBindingRemovalTimeoutCts IsNot Nothing AndAlso _mobileBindingRemovalTimeoutCts.Token = token Then
+                                                      _mobileBindingRemovalTimeoutCts.Dispose()
+                                                      _mobileBindingRemovalTimeoutCts = Nothing
+                                                  End If
+                                              End Sub)
                  End Function)
     End Sub
 

@@ -347,9 +347,9 @@ Partial Public Class CTTrading
     Public Sub SetSimulation(ByVal sender As Object, ByVal e As EventArgs)
         Try
             Dim btn As Guna2CircleButton = CType(sender, Guna2CircleButton)
-            ' Element 1 is the text between the first and second "_". A group name containing "_"
-            ' is therefore read only up to that underscore.
-            Dim ButtonName() As String = btn.Name.Split("_")
+            ' Element 1 is all the text after the first "_", so a group name containing "_" is
+            ' read whole.
+            Dim ButtonName() As String = btn.Name.Split(New Char() {"_"c}, 2)
             ' The button's Checked value at click time is written to the row as the simulation
             ' state.
             SetSimulationProgram(ButtonName(1), btn.Checked)
@@ -382,7 +382,7 @@ Partial Public Class CTTrading
     Public Sub SetSignalLook(ByVal sender As Object, ByVal e As EventArgs)
         Try
             Dim btn As Guna2CircleButton = CType(sender, Guna2CircleButton)
-            Dim ButtonName() As String = btn.Name.Split("_")
+            Dim ButtonName() As String = btn.Name.Split(New Char() {"_"c}, 2)
             SetSelectedGroup(ButtonName(1))
         Catch ex As Exception
             Log_Add("異常", "查看訊號事件，" & ex.Message, False, True)
@@ -417,7 +417,7 @@ Partial Public Class CTTrading
     Public Sub SetSignalDel(ByVal sender As Object, ByVal e As EventArgs)
         Try
             Dim btn As Guna2CircleButton = CType(sender, Guna2CircleButton)
-            Dim ButtonName() As String = btn.Name.Split("_")
+            Dim ButtonName() As String = btn.Name.Split(New Char() {"_"c}, 2)
             ' Deletion goes through the action center instead of calling Del_Signal_Action
             ' directly.
             CTActionCenter.SetActionCenter("刪除訊號", ButtonName(1), "")
@@ -455,7 +455,14 @@ Partial Public Class CTTrading
 
         ' The key must match the panel name set in Create_Signal_Object. If no control has that
         ' name, nothing is removed.
+        Dim pn As Control = FlowLayoutPanel_Signal_Chart.Controls("SignalPn_" & [Group])
         FlowLayoutPanel_Signal_Chart.Controls.RemoveByKey("SignalPn_" & [Group])
+        If pn IsNot Nothing Then
+            For Each c As Control In pn.Controls
+                Guna2HtmlToolTip1.SetToolTip(c, Nothing)
+            Next
+            pn.Dispose()
+        End If
         SetSelectCmbSymb("Del", Symb)
         ' The backup is written only after the row and the card are gone, so it no longer contains
         ' the group.

@@ -94,10 +94,9 @@ Partial Public Class CTTrading
                 If obj.Name.StartsWith("SignalPn") Then
                     Dim SymbCodeControl = obj.Controls.Cast(Of Control)().FirstOrDefault(Function(c) c.Name.StartsWith("SignalSymbCode"))
                     If SymbCodeControl IsNot Nothing Then
-                        ' The group is the text between the first and second underscore of
-                        ' SignalSymbCode_<group>. A group name containing "_" finds no row, and
-                        ' the panel keeps its current visibility.
-                        Dim sGroup As String = SymbCodeControl.Name.Split("_")(1)
+                        ' The group is all the text after the first underscore of
+                        ' SignalSymbCode_<group>, so a group name containing "_" is read whole.
+                        Dim sGroup As String = SymbCodeControl.Name.Split(New Char() {"_"c}, 2)(1)
                         Dim rowGroup As DataRow = dt_Group_Signal.Select("群組='" & sGroup & "'").FirstOrDefault
                         If rowGroup IsNot Nothing Then
                             Dim ShowBSymb = (bSymb Or (rowGroup("代碼").ToString = sSymb))

@@ -140,13 +140,14 @@ Partial Public Class CTTrading
         ' RowIndex is zero-based, so the first row is labelled "1".
         Dim strRowNumber As String = (e.RowIndex + 1).ToString
         Dim font As Font = e.InheritedRowStyle.Font
-        Dim sf As New StringFormat()
+        Using sf As New StringFormat()
         sf.Alignment = StringAlignment.Center
         sf.LineAlignment = StringAlignment.Center
         ' The rectangle covers only the row header width, so the number is centred in the header
         ' and not over the cells.
         Dim headerBounds As New Rectangle(e.RowBounds.Left, e.RowBounds.Top, Me.DataGridView_Group_Signal.RowHeadersWidth, e.RowBounds.Height)
         e.Graphics.DrawString(strRowNumber, font, SystemBrushes.ControlText, headerBounds, sf)
+        End Using
     End Sub
     Public Function GetFontColorMonitor(value As String) As Color
         ' The string is compared as a Boolean: "True" gives the warm tone and "False" gives the
@@ -279,6 +280,7 @@ Partial Public Class CTTrading
                                               End Sub))
                     SetDelStrategyGroupName(GroupName)
                     SetDelStrategyALL(GroupName)
+                    CTTradingModule2.ClearSettlement(GroupName)
                     Log_Add("系統", "手動刪除了一個群組，【群組名稱 : " & GroupName & "】", True, True)
                     SetStrategyConnect()
 
@@ -377,6 +379,7 @@ Partial Public Class CTTrading
 
 
         Catch ex As Exception
+            Log_Add("異常", $"刪除群組策略時發生錯誤: {ex.Message}", False, True)
         End Try
 
     End Sub

@@ -36,7 +36,7 @@ Partial Public Class CTTrading
                 '計數=1時可以移除未被使用的策略
                 If iSTCount = 1 Then
                     DelStrategyUsed(rowsST(Y)("策略"))
-                    DelStrategyList(rowsST(Y)("策略"), sGname)
+                    DelStrategyList(rowsST(Y)("策略"), GName)
                 End If
             Next
         Catch ex As Exception

@@ -49,10 +49,10 @@ Partial Public Class CTTrading
 		If TB_SignalPath.Text = "" Then Return
 		Btn_List_SelectAll.Image = My.Resources.checkbox_blank_line
 		If Btn_AddStrategyMsg.Visible Then Btn_AddStrategyMsg.Visible = False
-		dt_SignalSetup.Clear()
 		' RunWorkerAsync throws if the worker is still running, so the reload is skipped while
 		' busy.
 		If BackgroundWorker1.IsBusy = False Then
+			dt_SignalSetup.Clear()
 			SetAddConnectList(TB_SignalPath.Text)
 		End If
 	End Sub
@@ -67,8 +67,7 @@ Partial Public Class CTTrading
 				End If
 
 			Next
-			Dim SelectQty As Int16 = GetSelectCount()
-			Lab_List_SelectQty.Text = "選取" & SelectQty & "個項目"
+			SetSelectField()
 		End With
 	End Sub
 	Public Sub SetUploadINI()
@@ -111,7 +110,7 @@ Partial Public Class CTTrading
 	End Sub
 	Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles BackgroundWorker1.DoWork
 		Dim info As DirectoryInfo = New DirectoryInfo(e.Argument)
-		Dim totalCount As Int16 = info.GetFiles().Count
+		Dim totalCount As Int16 = info.GetFiles("*.txt").Count
 		For Each file In info.GetFiles("*.txt")
 			Dim ctMsg As String = TryReadStrategyListFile(e.Argument & file.Name)
 			' Nothing means all four reads hit an IOException; the file is skipped but still
@@ -222,6 +221,7 @@ Partial Public Class CTTrading
 	End Sub
 	Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
 		' 完成後事件
+		If e.Error IsNot Nothing Then Log_Add("異常", "策略讀取清單事件，" & e.Error.Message, False, True)
 		ProgressBar_Load.Hide()
 		ProgressBar_Load.Value = 0
 		If BackgroundWorker1.CancellationPending = False Then BackgroundWorker1.CancelAsync()
@@ -254,7 +254,7 @@ Partial Public Class CTTrading
 		Try
 			If Name = "" Then Return
 			Dim Signal() As String = Name.Split(",")
-			Dim DR As Data.DataRow = dt_SignalError.Rows.Find(Signal(1))
+			Dim DR As Data.DataRow = dt_SignalError.Rows.Find(If(Signal.Length > 1, Signal(1), Name))
 			SetAddErrorSignal(False, Signal, Name)
 		Catch ex As Exception
 
@@ -262,12 +262,13 @@ Partial Public Class CTTrading
 	End Sub
 	Public Sub SetAddErrorSignal(bSelect As Boolean, SignalData() As String, CTMsg As String)
 		Try
-			Dim DR As Data.DataRow = dt_SignalError.Rows.Find(SignalData(1))
+			Dim Key As String = If(SignalData.Length > 1, SignalData(1), CTMsg)
+			Dim DR As Data.DataRow = dt_SignalError.Rows.Find(Key)
 			If DR IsNot Nothing Then Return
 			Dim NewRow As Data.DataRow = dt_SignalError.NewRow
 			NewRow("選取") = If(bSelect, -1, 0)
 			NewRow("商品") = SignalData(0)
-			NewRow("策略") = SignalData(1)
+			NewRow("策略") = Key
 			' Stores the field count so the error view can show how many fields the line had.
 			NewRow("格式") = SignalData.Count
 			NewRow("CTMsg") = CTMsg

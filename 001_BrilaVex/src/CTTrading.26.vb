@@ -277,11 +277,11 @@ Partial Public Class CTTrading
         Dim GroupDt As DataRow = dt_Group_Signal.Rows.Find(GroupName)  '策略表的某行
         If GroupDt Is Nothing Then Exit Sub
         If GroupDt("代碼").ToString = "" Then Exit Sub
-        Dim GroupStrategyDt As DataRow = dt_Strategy.Select(GroupName + "='" + GroupName + "'", "更新時間 ASC").LastOrDefault '資料表的某行 
-        If GroupDt("報價") <> GroupStrategyDt("報價") Then GroupDt("報價") = GroupStrategyDt("報價")
+        Dim GroupStrategyDt As DataRow = dt_Strategy.Select(GroupFilter(GroupName), "更新時間 ASC").LastOrDefault '資料表的某行 
+        If GroupStrategyDt IsNot Nothing AndAlso GroupDt("報價") <> GroupStrategyDt("報價") Then GroupDt("報價") = GroupStrategyDt("報價")
 
         '--------------- 群組信號新舊對比，若有不同追蹤報價
-        Dim SignalQty = GetNullChange(dt_Strategy.Compute("Sum(當前部位)", GroupName + "='" + GroupName + "'").ToString)
+        Dim SignalQty = GetNullChange(dt_Strategy.Compute("Sum(當前部位)", GroupFilter(GroupName)).ToString)
         If GroupDt("Qty") <> SignalQty Then GroupDt("Qty") = SignalQty : IsingUpdate = True
 
         '對比之前的信號口數，若有變化才觸發播單
@@ -324,7 +324,7 @@ Partial Public Class CTTrading
             End If
 
             ' 獲取群組的最新策略數據
-            Dim groupStrategyDataRow As DataRow = dt_Strategy.Select($"{GroupName}='{GroupName}'", "更新時間 ASC").LastOrDefault
+            Dim groupStrategyDataRow As DataRow = dt_Strategy.Select(GroupFilter(GroupName), "更新時間 ASC").LastOrDefault
 
             If groupStrategyDataRow Is Nothing Then Exit Sub
 
@@ -332,11 +332,11 @@ Partial Public Class CTTrading
             UpdateFieldIfChanged(groupRow, "報價", groupStrategyDataRow("報價"))
 
             ' 計算新的實單信號總口數
-            Dim signalQty As Decimal = GetNullChange(dt_Strategy.Compute("Sum(當前部位)", $"{GroupName}='{GroupName}'").ToString)
+            Dim signalQty As Decimal = GetNullChange(dt_Strategy.Compute("Sum(當前部位)", GroupFilter(GroupName)).ToString)
             groupRow("Qty") = signalQty
 
             ' 應用倍數、比例和最大部位
-            signalQty = signalQty * Int(groupRow("倍數")) * Int(groupRow("Ratio"))
+            signalQty = Math.Round(CDec(signalQty * Int(groupRow("倍數")) * If(groupRow("Ratio").ToString = "N", 1D, CDec(groupRow("Ratio")))), 0, MidpointRounding.AwayFromZero)
 
             If groupRow("Max").ToString <> "N" Then
                 Dim maxQty As Decimal = Convert.ToDecimal(groupRow("Max"))
@@ -376,13 +376,13 @@ Partial Public Class CTTrading
 
             ' Sorted ascending, the last row is the group's most recently changed strategy, and
             ' its 報價 becomes the group quote.
-            Dim groupStrategyDataRow As DataRow = dt_Strategy.Select($"{groupName}='{groupName}'", "更新時間 ASC").LastOrDefault
+            Dim groupStrategyDataRow As DataRow = dt_Strategy.Select(GroupFilter(groupName), "更新時間 ASC").LastOrDefault
             If groupStrategyDataRow Is Nothing OrElse groupStrategyDataRow.RowState = DataRowState.Deleted Then Exit Sub  ' 若groupStrategyDataRow無效，提早退出
 
             UpdateFieldIfChanged(groupRow, "報價", groupStrategyDataRow("報價"))
 
             Dim currentQty As Decimal = CType(groupRow("訊號"), Decimal)
-            Dim signalQty As Decimal = GetNullChange(dt_Strategy.Compute("Sum(當前部位)", $"{groupName}='{groupName}'").ToString)
+            Dim signalQty As Decimal = GetNullChange(dt_Strategy.Compute("Sum(當前部位)", GroupFilter(groupName)).ToString)
             ' "N" means no ratio and is treated as 1.
             Dim ratio As Double = If(groupRow("Ratio").ToString = "N", 1, CType(groupRow("Ratio"), Double))
             Dim multiplier As Integer = Int(groupRow("倍數"))
@@ -471,6 +471,10 @@ Partial Public Class CTTrading
         End Try
     End Sub
 
+
+    Private Function GroupFilter(groupName As String) As String
+        Return $"[{groupName.Replace("\", "\\").Replace("]", "\]")}]='{groupName.Replace("'", "''")}'"
+    End Function
 
     Public Sub ToAPPNotify(groupRow As DataRow, newQty As Int16)
         ' Only one prefix is added, in priority order: simulation, then trading switched off, then

@@ -117,7 +117,7 @@ Partial Public Class CTTrading
                 reEhangeName = rows(0)("交易所").ToString
                 Return (rows(0)("市場").ToString = "TF") '台股時間
             Else
-                reEhangeName = rows(0)("交易所").ToString
+                reEhangeName = ""
                 Return False
             End If
         Catch ex As Exception
@@ -279,7 +279,7 @@ Partial Public Class CTTrading
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub SetjinakongQty()
-        ' Only empty text and "1" are rejected here.
+        ' Only empty text and counts below 2 are rejected here.
         Select Case TB_Continuous.Text
             Case Is = ""
                 SetMessageDialog("監控設定", "筆數欄位不可空格")
@@ -288,10 +288,12 @@ Partial Public Class CTTrading
                 ' False.
                 Me.BeginInvoke(Sub() TB_Continuous.Enabled = True)
                 Me.BeginInvoke(Sub() Switch_ContinuousSwitch.Checked = False)
-            Case Is = "1"
-                SetMessageDialog("監控設定", "筆數欄位數值不可小於2")
-                Me.BeginInvoke(Sub() TB_Continuous.Enabled = True)
-                Me.BeginInvoke(Sub() Switch_ContinuousSwitch.Checked = False)
+            Case Else
+                If Val(TB_Continuous.Text) < 2 Then
+                    SetMessageDialog("監控設定", "筆數欄位數值不可小於2")
+                    Me.BeginInvoke(Sub() TB_Continuous.Enabled = True)
+                    Me.BeginInvoke(Sub() Switch_ContinuousSwitch.Checked = False)
+                End If
         End Select
     End Sub
 

@@ -176,7 +176,7 @@ Public Class CTFollowTrading
         Try
             ' Doubling quotes keeps the typed text inside the expression string. The % on both
             ' sides matches the text anywhere in the code, e.g. "TX" shows TXF and MTX.
-            BindingSource_FollowList.Filter = $"convert(商品代碼, 'System.String') Like '%{TB_SerachSymb.Text.Replace("'", "''")}%' "
+            BindingSource_FollowList.Filter = $"convert(商品代碼, 'System.String') Like '%{CTTrading.EscapeLikeValue(TB_SerachSymb.Text)}%' "
 
         Catch ex As Exception
 

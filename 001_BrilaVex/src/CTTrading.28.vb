@@ -239,7 +239,7 @@ Partial Public Class CTTrading
         Select Case sItem
             Case = "全部"
                 Dim sWord As String = TB_SerachStrategy.Text
-                sWord = sWord.Replace("'", "''")
+                sWord = EscapeLikeValue(sWord)
                 ' "全部" still hides 【APP】 entries, which only appear under the APP button. Doubled
                 ' quotes keep the keyword inside the filter literal, and an empty keyword gives
                 ' LIKE '%%', which matches every message.
@@ -249,11 +249,26 @@ Partial Public Class CTTrading
             Case Else
                 ' Categories are stored wrapped in 【】, so the bare button text is wrapped the same
                 ' way here.
-                BindingSource_Log.Filter = If(TB_SerachStrategy.Text = "", "類別='【" & sItem & "】'", String.Format("convert(訊息, 'System.String') Like '%{0}%' and  類別='【" & sItem & "】'", TB_SerachStrategy.Text.Replace("'", "''")))
-                BindingSource_Log_Filter.Filter = If(TB_SerachStrategy.Text = "", "類別='【" & sItem & "】'", String.Format("convert(訊息, 'System.String') Like '%{0}%' and  類別='【" & sItem & "】'", TB_SerachStrategy.Text.Replace("'", "''")))
+                BindingSource_Log.Filter = If(TB_SerachStrategy.Text = "", "類別='【" & sItem & "】'", String.Format("convert(訊息, 'System.String') Like '%{0}%' and  類別='【" & sItem & "】'", EscapeLikeValue(TB_SerachStrategy.Text)))
+                BindingSource_Log_Filter.Filter = If(TB_SerachStrategy.Text = "", "類別='【" & sItem & "】'", String.Format("convert(訊息, 'System.String') Like '%{0}%' and  類別='【" & sItem & "】'", EscapeLikeValue(TB_SerachStrategy.Text)))
 
         End Select
     End Sub
+
+    Friend Function EscapeLikeValue(s As String) As String
+        Dim sb As New StringBuilder()
+        For Each c As Char In s
+            Select Case c
+                Case "["c, "]"c, "*"c, "%"c
+                    sb.Append("[").Append(c).Append("]")
+                Case "'"c
+                    sb.Append("''")
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString()
+    End Function
 
     Public Sub SetLogFlag(iLeft As Short)
         CircleBtn_Log.Left = iLeft
@@ -279,7 +294,11 @@ Partial Public Class CTTrading
             dt_Log.Rows.Add(dr)
             SetSelectLast()
 
-            Log_Save()
+            Try
+                Log_Save()
+            Catch ex As Exception
+                WriteLogBackup("Log_Save Error：" & ex.Message & "，原始訊息：" & sMsg)
+            End Try
 
             ' During quiet hours the row is still added and saved. Notices, sounds and the filter
             ' refresh are skipped.
@@ -322,6 +341,7 @@ Partial Public Class CTTrading
             SetLogShowItem(GetCurrentSelectLogItem())
 
         Catch ex As Exception
+            WriteLogBackup("Log_Add Error：" & ex.Message & Chr(13) & Chr(10) & "原始訊息：" & sMsg)
         End Try
     End Sub
 
@@ -515,7 +535,7 @@ Partial Public Class CTTrading
         If drResult.Count = 0 Then
             Return True
         Else
-            Dim crt = CType(drResult(drResult.Count - 1)("時間"), Date)
+            Dim crt = CType(drResult(drResult.Count - 1)("日期") & " " & drResult(drResult.Count - 1)("時間"), Date)
             Dim current = DateTime.Now
             Dim diff = current - crt
             Return diff.TotalMinutes > 10

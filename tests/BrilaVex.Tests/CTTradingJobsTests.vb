@@ -198,4 +198,21 @@ Public Class CTTradingJobsTests
                                      End Function)
         Assert.Equal({"", "暱稱", "False"}, result)
     End Sub
+
+    ' 日誌搜尋：關鍵字含 *（例如口數 2*3），按下類別按鈕後只列出含這段文字的訊息
+    <Fact>
+    Public Sub LogSearch_KeywordWithAsterisk_FiltersCategory()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         f.Log_Add("系統", "搜尋測試 口數 2*3 已更新")
+                                         f.TB_SerachStrategy.Text = "2*3"
+                                         Try
+                                             CTTradingUi.Click(f.Btn_Log_System)
+                                             Return f.BindingSource_Log.Cast(Of DataRowView)().Select(Function(r) r("訊息").ToString()).ToArray()
+                                         Finally
+                                             f.TB_SerachStrategy.Text = ""
+                                             CTTradingUi.Click(f.Btn_Log_ALL)
+                                         End Try
+                                     End Function)
+        Assert.Equal({"搜尋測試 口數 2*3 已更新"}, result)
+    End Sub
 End Class

@@ -161,8 +161,8 @@ Partial Public Class CTTrading
             Dim logFolder = IO.Path.Combine(Application.StartupPath, "Log")
             If Not Directory.Exists(logFolder) Then Directory.CreateDirectory(logFolder)
 
-            ' The file is named by the current date, while the check above uses TodayDate.
-            Dim filePath = IO.Path.Combine(logFolder, Now.ToString("yyyyMMdd"))
+            ' The file is named by TodayDate, the same day the check above uses.
+            Dim filePath = IO.Path.Combine(logFolder, Format(TodayDate, "yyyyMMdd"))
             dt_Log.WriteXml(filePath, XmlWriteMode.WriteSchema)
         Catch ex As Exception
             WriteLogBackup("Log_Save：" & ex.Message)
@@ -300,8 +300,8 @@ Partial Public Class CTTrading
                         ' convert() turns the column into text so Like works whatever the column
                         ' type. Both sources get the same filter, so it stays applied when
                         ' switching between today's log and a saved day.
-                        BindingSource_Log.Filter = $"convert(訊息, 'System.String') Like '%{TB_SerachStrategy.Text}%' "
-                        BindingSource_Log_Filter.Filter = $"convert(訊息, 'System.String') Like '%{TB_SerachStrategy.Text}%' "
+                        BindingSource_Log.Filter = $"convert(訊息, 'System.String') Like '%{EscapeLikeValue(TB_SerachStrategy.Text)}%' "
+                        BindingSource_Log_Filter.Filter = $"convert(訊息, 'System.String') Like '%{EscapeLikeValue(TB_SerachStrategy.Text)}%' "
                     Else
                         If TB_SerachStrategy.Text = "" Then
                             ' Categories are stored wrapped in 【】, so the bare LogItem is wrapped
@@ -310,8 +310,8 @@ Partial Public Class CTTrading
                             BindingSource_Log_Filter.Filter = "類別='【" & LogItem & "】'"
 
                         Else
-                            BindingSource_Log.Filter = $"convert(訊息, 'System.String') Like '%{TB_SerachStrategy.Text}%' and  類別='【{LogItem}】'"
-                            BindingSource_Log_Filter.Filter = $"convert(訊息, 'System.String') Like '%{TB_SerachStrategy.Text}%' and  類別='【{LogItem}】'"
+                            BindingSource_Log.Filter = $"convert(訊息, 'System.String') Like '%{EscapeLikeValue(TB_SerachStrategy.Text)}%' and  類別='【{LogItem}】'"
+                            BindingSource_Log_Filter.Filter = $"convert(訊息, 'System.String') Like '%{EscapeLikeValue(TB_SerachStrategy.Text)}%' and  類別='【{LogItem}】'"
                         End If
                     End If
 
@@ -321,7 +321,7 @@ Partial Public Class CTTrading
                     Else
                         ' The combo text is used as the column name, so the items must match the
                         ' column names exactly.
-                        BindingSource_Group_Signal.Filter = $"convert({Cmb_Search.Text}, 'System.String') Like '%{TB_SerachStrategy.Text}%' "
+                        BindingSource_Group_Signal.Filter = $"convert({Cmb_Search.Text}, 'System.String') Like '%{EscapeLikeValue(TB_SerachStrategy.Text)}%' "
                     End If
                     ' The panels are refreshed after the filter so their visibility follows the
                     ' filtered rows.

@@ -295,14 +295,21 @@ Partial Public Class CTTrading
     '選用設定檔
     '記錄備份檔
     Sub SetImBackup()
-        ' Each failing write is skipped and the remaining writes still run.
-        On Error Resume Next
-        dt_Acc_List.WriteXml(Application.StartupPath & "/DB/" & TextXML_Acc_List)
-        dt_Acc_ListOP.WriteXml(Application.StartupPath & "/DB/" & TextXML_Acc_ListOP)
-        dt_Group_Signal.WriteXml(Application.StartupPath & "/DB/GroupSignalNew")
-        dt_Acc_ListOP.WriteXml(Application.StartupPath & "/DB/" & TextXML_Acc_ListOP)
-        dt_OrderNo.WriteXml(Application.StartupPath & "/DB/UserOrderNO")
-        dt_Strategy.WriteXml(Application.StartupPath & "/DB/" & TextXML_Strategy)
+        ' Each failing write is logged and skipped, and the remaining writes still run.
+        WriteBackupXml(dt_Acc_List, Application.StartupPath & "/DB/" & TextXML_Acc_List)
+        WriteBackupXml(dt_Acc_ListOP, Application.StartupPath & "/DB/" & TextXML_Acc_ListOP)
+        WriteBackupXml(dt_Group_Signal, Application.StartupPath & "/DB/GroupSignalNew")
+        WriteBackupXml(dt_Acc_ListOP, Application.StartupPath & "/DB/" & TextXML_Acc_ListOP)
+        WriteBackupXml(dt_OrderNo, Application.StartupPath & "/DB/UserOrderNO")
+        WriteBackupXml(dt_Strategy, Application.StartupPath & "/DB/" & TextXML_Strategy)
+    End Sub
+
+    Private Sub WriteBackupXml(table As DataTable, path As String)
+        Try
+            table.WriteXml(path)
+        Catch ex As Exception
+            Log_Add("異常", "備份檔寫入失敗：" & path & "，" & ex.Message, True, True)
+        End Try
     End Sub
 
     Sub CreatChangeSettlementData()

@@ -52,6 +52,7 @@ Partial Public Class CTTrading
 
 
         Catch ex As Exception
+            Log_Add("異常", $"執行市價轉倉作業時發生錯誤: {ex.Message}", False, True)
             dt_ChangeSettlement.Clear()
         End Try
 
@@ -69,7 +70,7 @@ Partial Public Class CTTrading
             Log_Add("系統", "換倉完成後，已透過券商 API 重新取得帳戶庫存資料", False, False)
 
         Catch ex As Exception
-
+            Log_Add("異常", $"重新取得帳戶庫存資料時發生錯誤: {ex.Message}", False, True)
         End Try
     End Sub
 
@@ -466,7 +467,7 @@ Partial Public Class CTTrading
         Dim Drs() As DataRow = dt_Group_Signal.Select
 
         For Each dr As DataRow In Drs
-            If dr("換倉日期") = DBNull.Value Or dr("換倉時間") = DBNull.Value Then
+            If IsDBNull(dr("換倉日期")) OrElse IsDBNull(dr("換倉時間")) Then
                 Log_Add("系統", $"{dr("群組")} - 無次月換倉時間,請盡速建立換倉資訊", False, True)
                 GoTo NextGroup
             End If
@@ -478,9 +479,9 @@ Partial Public Class CTTrading
             If nextsymbDate Is Nothing Then GoTo NextGroup
 
             '自動校正換倉日期
-            If dr("換倉日期") <> nextsymbDate("換倉日期") Then dr("換倉日期") = nextsymbDate("換倉日期")
-            If dr("換倉時間") <> nextsymbDate("換倉時間") Then dr("換倉時間") = nextsymbDate("換倉時間")
-            If dr("市價轉倉Boolean") <> nextsymbDate("市價轉倉Boolean") Then dr("市價轉倉Boolean") = nextsymbDate("市價轉倉Boolean")
+            If dr("換倉日期") <> symbDate("換倉日期") Then dr("換倉日期") = symbDate("換倉日期")
+            If dr("換倉時間") <> symbDate("換倉時間") Then dr("換倉時間") = symbDate("換倉時間")
+            If dr("市價轉倉Boolean") <> symbDate("市價轉倉Boolean") Then dr("市價轉倉Boolean") = symbDate("市價轉倉Boolean")
 
 NextGroup:
 
@@ -519,12 +520,12 @@ NextGroup:
                     ' fields stale.
                     updated = UpdateFieldIfDifferent(dr, "換倉日期", symbDate) OrElse updated
                     updated = UpdateFieldIfDifferent(dr, "換倉時間", symbDate) OrElse updated
-                    ' The date, time and market-rollover flag come from both rows in different
-                    ' places, but the contract month and code always come from the following
+                    ' The date, time and market-rollover flag come from the current month's
+                    ' entry, but the contract month and code always come from the following
                     ' month's entry.
                     updated = UpdateFieldIfDifferent(dr, "次月合約", "合約月份", nextsymbDate) OrElse updated
                     updated = UpdateFieldIfDifferent(dr, "次月代碼", "交易代碼", nextsymbDate) OrElse updated
-                    updated = UpdateFieldIfDifferent(dr, "市價轉倉Boolean", nextsymbDate) OrElse updated
+                    updated = UpdateFieldIfDifferent(dr, "市價轉倉Boolean", symbDate) OrElse updated
 
                     '自動校正換倉
                     If updated Then
@@ -576,7 +577,9 @@ NextGroup:
 
                 Dim AccSymb As Object = dr("代碼")
                 Dim AccMonth As Object = dr("合約月份")
-                Dim SignalMonth As Object = dt_Group_Signal.Select($"代碼='{AccSymb}'").FirstOrDefault()("合約月份")
+                Dim SignalRow As DataRow = dt_Group_Signal.Select($"代碼='{AccSymb}'").FirstOrDefault()
+                If SignalRow Is Nothing Then Continue For
+                Dim SignalMonth As Object = SignalRow("合約月份")
 
                 If AccMonth <> SignalMonth Then
                     dr("合約月份") = SignalMonth

@@ -74,7 +74,7 @@ Partial Public Class CTTrading
             End With
             ' With no saved file the table starts empty.
             If My.Computer.FileSystem.FileExists(Application.StartupPath & "/DB/" & TextXML_Acc_ListOP) Then dt_Acc_ListOP.ReadXml(Application.StartupPath & "/DB/" & TextXML_Acc_ListOP)                      '若檔案存在執行載入
-            dt_Acc_ListOP.Select("", "序號 ASC")                                                      '排序
+            dt_Acc_ListOP.DefaultView.Sort = "序號 ASC"                                               '排序
             BindingSource_Account_OP.DataSource = dt_Acc_ListOP                                       '帳戶清單
             SetUpdateOPNoticyQty()
         Catch ex As Exception
@@ -115,7 +115,7 @@ Partial Public Class CTTrading
         Try
             Dim DR As DataRow
             For Each DR In dt_Acc_ListOP.Rows
-                DR("群組") = 0
+                DR("庫存") = 0
             Next
         Catch ex As Exception
 
@@ -212,10 +212,9 @@ Partial Public Class CTTrading
                 DR("清倉Img") = imageConverter.ConvertTo(My.Resources.arrow_right_circle_fill_24px, GetType(System.Byte()))       '反向交易顯示圖片
                 dt_Acc_ListOP.Rows.Add(DR)                                                                                        '新增記錄
             End If
-            If Qty <> 0 Then
-                ' Exiting here also skips the XML save and badge update below. The new signal then
-                ' stays only in memory until a later write.
-                If Not My.Settings.Switch_OPCopyTradingSwitch Then Exit Sub
+            ' With the copy-trading switch off no order is sent, and the XML save and badge update
+            ' below still run.
+            If Qty <> 0 AndAlso My.Settings.Switch_OPCopyTradingSwitch Then
                 ' The order is sent before it is logged.
                 SetSendBorkerOrder_OP(sSymbCode, Qty, sAvgPrice, GetCloseStatus(VDiff, vNew))                  '來源 : 信號，後端下單
                 Str.Insert(0, "【交易商品 : " & sSymbCode & "】【委託方式 : 範圍市價、" & GetentryOrderStatus(vNew, VDiff) & " : " & VDiff & " → " & vNew & "、觸發價格 : " & sAvgPrice & "】")  '記錄下單資訊
@@ -243,7 +242,7 @@ Partial Public Class CTTrading
             DR.Delete()                                                                                           '刪除該項目
         Next
         For Each DR As DataRow In dt_Acc_ListOP.Rows
-            DR("更新狀態") = False
+            If DR.RowState <> DataRowState.Deleted Then DR("更新狀態") = False
         Next
         ' Deletions are not saved here. The file is rewritten on the next update.
         SetUpdateOPNoticyQty()                                                                                    '更新選選擇權庫存數量

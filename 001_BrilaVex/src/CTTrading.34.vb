@@ -171,7 +171,7 @@ Partial Public Class CTTrading
         ''' line invalid.
         ''' </summary>
         Private Shared Function IsNoticeHash(value As String) As Boolean
-            If value.Length <> MaximumBridgeSharedCodeNotices Then
+            If value.Length <> 64 Then
                 Return False
             End If
             For Each character As Char In value
@@ -306,10 +306,12 @@ Partial Public Class CTTrading
         ''' AddLog still counts the message while this method resets.
         ''' </summary>
         Public Shared Sub SetReSet()
-            If DateTime.Now.Subtract(_lastDisconnectTime).TotalSeconds >= 180 Then
-                _disconnectCount = 0
-                _lastDisconnectTime = DateTime.Now
-            End If
+            SyncLock _lockObj
+                If DateTime.Now.Subtract(_lastDisconnectTime).TotalSeconds >= 180 Then
+                    _disconnectCount = 0
+                    _lastDisconnectTime = DateTime.Now
+                End If
+            End SyncLock
         End Sub
     End Class
 

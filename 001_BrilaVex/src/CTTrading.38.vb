@@ -44,6 +44,8 @@ Partial Public Class CTTrading
             Debug.WriteLine("手機 Web 同步：WebSocket 已連線，開始同步帳號")
             Await SetupAccountAsync()
         Catch ex As Exception
+            Log_Add("系統", "手機 Web 同步啟動失敗：" & ex.Message, False, True)
+            MessageBox.Show("手機 Web 同步啟動失敗：" & ex.Message)
         End Try
     End Sub
 

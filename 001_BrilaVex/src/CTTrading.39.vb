@@ -70,6 +70,7 @@ Partial Public Class CTTrading
             Await _sync.RequestBindingListAsync()
             SchedulePublishPerformanceSnapshot()
         Catch ex As Exception
+            Throw
         End Try
     End Function
 

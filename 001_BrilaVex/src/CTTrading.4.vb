@@ -129,7 +129,7 @@ Partial Public Class CTTrading
                 row(fieldNames(index)) = Decimal.Parse(position.Fields(index), CultureInfo.InvariantCulture)
             End If
         Next
-        Dim rawName = position.StrategyName.Substring("橋接_".Length + MaximumBridgeExpiryNotices + 1)
+        Dim rawName = position.StrategyName.Substring("橋接_".Length + GetBridgeSourceKey(position.StrategyName).Length + 1)
         ' Characters other than letters, digits and underscore are dropped. For example, "A-B 1"
         ' becomes "AB1".
         Dim groupName = "橋接_" & Regex.Replace(rawName, "[^\p{L}\p{Nd}_]", String.Empty)

@@ -80,6 +80,8 @@ Partial Public Class CTTrading
                 Await _sync.PublishPositionsSnapshotAsync(BuildPositionItems(accountId))
             End If
         Catch ex As TaskCanceledException
+        Catch ex As Exception
+            System.Diagnostics.Debug.WriteLine(ex)
         End Try
     End Sub
 
@@ -105,6 +107,8 @@ Partial Public Class CTTrading
             If _sync Is Nothing OrElse Not _sync.IsConnected Then Exit Sub
             Await PublishCurrentStrategyGroupsAsync()
         Catch ex As TaskCanceledException
+        Catch ex As Exception
+            System.Diagnostics.Debug.WriteLine(ex)
         End Try
     End Sub
 

@@ -77,7 +77,16 @@ Partial Public Class CTTrading
             Return FenvodexCommandExecutionResult.Fail("策略模式切換失敗：缺少策略群組。")
         End If
 
-        Await RunOnUiThreadAsync(Sub() ApplyStrategyMode(strategyGroupId, target, simulated))
+        Dim setupTask As Task = Nothing
+        Try
+            Await RunOnUiThreadAsync(Sub()
+                                         SetSimulationProgram(target, simulated)
+                                         setupTask = SetupAccountAsync()
+                                     End Sub)
+            Await setupTask
+        Catch ex As Exception
+            Return FenvodexCommandExecutionResult.Fail("策略模式切換失敗：" & ex.Message)
+        End Try
         Dim modeText As String = If(simulated, "模擬", "正式")
         Return FenvodexCommandExecutionResult.Ok("AP 已切換策略為" & modeText & "。")
     End Function
@@ -170,7 +179,14 @@ Partial Public Class CTTrading
             Return FenvodexCommandExecutionResult.Fail("策略參數更新失敗：缺少 settings。")
         End If
 
-        Await RunOnUiThreadAsync(Sub() ApplyStrategySettings(strategyGroupId, groupName, settings))
+        Dim found As Boolean = False
+        Await RunOnUiThreadAsync(Sub()
+                                     found = dt_Group_Signal IsNot Nothing AndAlso FindGroupSignalRow(groupName) IsNot Nothing
+                                     If found Then ApplyStrategySettings(strategyGroupId, groupName, settings)
+                                 End Sub)
+        If Not found Then
+            Return FenvodexCommandExecutionResult.Fail("策略參數更新失敗：找不到策略群組：" & groupName)
+        End If
         Return FenvodexCommandExecutionResult.Ok("AP 已更新策略參數。")
     End Function
 

@@ -121,9 +121,12 @@ Partial Public Class CTTrading
                 Case 15 '刪除交易 
                     SetDelSignal(row)
                     ' Accounts are rebuilt after the signal is deleted and before its file is
-                    ' removed.
-                    Await SetupAccountAsync()
-                    SetRemoveFile(CStr(策略))
+                    ' removed, which also happens when the rebuild throws.
+                    Try
+                        Await SetupAccountAsync()
+                    Finally
+                        SetRemoveFile(CStr(策略))
+                    End Try
 
                 Case 14 '修改交易
             End Select
@@ -131,7 +134,8 @@ Partial Public Class CTTrading
 
         End If
         Catch ex As Exception
-
+            Log_Add("異常", $"策略操作失敗：{ex.Message}", False, True)
+            SetMessageDialog("異常", $"策略操作失敗：{ex.Message}")
         End Try
     End Sub
 

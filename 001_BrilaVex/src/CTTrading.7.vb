@@ -232,8 +232,11 @@ Partial Public Class CTTrading
                         deletedCount += 1
                     End If
                 Catch ex2 As Exception
-                    File.Delete(configPath)
-                    deletedCount += 1
+                    Try
+                        File.Delete(configPath)
+                        deletedCount += 1
+                    Catch
+                    End Try
                 End Try
             Next
             ' The message box appears only when something was deleted. The log entry is always
@@ -582,9 +585,8 @@ Partial Public Class CTTrading
     Protected Overrides ReadOnly Property CreateParams As CreateParams
         Get
             Dim cp = MyBase.CreateParams
-            ' &H20000 is CS_DROPSHADOW. Assigning it replaces the base class styles instead of
-            ' adding to them.
-            cp.ClassStyle = &H20000
+            ' &H20000 is CS_DROPSHADOW. It is added to the base class styles, which are kept.
+            cp.ClassStyle = cp.ClassStyle Or &H20000
             Return cp
         End Get
     End Property

@@ -523,7 +523,8 @@ Partial Public Class CTTrading
                 If hasReceivedAt Then LastReceivedAtBySignalKey(fullKey) = receivedAt
 
                 Dim lastPosition As String = Nothing
-                If CDbl(entryPriceText) > 0 AndAlso LastPositionBySignalKey.TryGetValue(fullKey, lastPosition) Then
+                Dim entryPrice As Double
+                If Double.TryParse(entryPriceText, entryPrice) AndAlso entryPrice > 0 AndAlso LastPositionBySignalKey.TryGetValue(fullKey, lastPosition) Then
                     If positionText <> "" AndAlso positionText = lastPosition Then Continue For
                 End If
                 If positionText <> "" Then
@@ -588,6 +589,7 @@ Partial Public Class CTTrading
             Dim jarray As JArray = JArray.Parse(strMsg)
 
             For Each jobj As JObject In jarray
+                Try
                 Dim Position As String = Math.Floor(Convert.ToDouble(jobj("entry_qty").ToString())).ToString()
                 Dim OrderPosition As String = jobj("entry_price").ToString()
                 Dim Mail As String = jobj("mail").ToString()
@@ -644,6 +646,9 @@ Partial Public Class CTTrading
                 ApplyStrategyUpdates(StrategyName, StrategyTime_Bar, Position, dts, fileHeader.Split(","c))
                 UpdateSignalSetup(StrategyName, StrategyTime, StrategyTime_Bar, Position, StrategyTime_Sec, StrategyNum)
 
+                Catch itemEx As Exception
+                    Log_Add("異常", $"策略訊號處理發生錯誤：{itemEx.Message}", True, False)
+                End Try
             Next
 
         Catch ex As Exception

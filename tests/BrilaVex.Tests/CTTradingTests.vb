@@ -107,6 +107,21 @@ Public Class CTTradingTests
         Assert.Equal("True", result(4))
     End Sub
 
+    ' TradingView 快訊的進場價格空白：訊號照常寫入策略檔，不因去重檢查而整筆丟棄
+    <Fact>
+    Public Sub TradingViewAlert_WithBlankEntryPrice_IsStillApplied()
+        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "BrilaVexTvBlank-" & Guid.NewGuid().ToString("N"))).FullName & Path.DirectorySeparatorChar
+        Dim name = "空價" & New Random().Next(1000, 9999)
+        CTTradingUi.Run(Function(f)
+                            BrilaVex.My.MySettings.Default.AddStrategy_Path = folder
+                            f.SetAddSignal(False, ("TXF," & name & "(TXF),2024/01/02 09:00:00,17000,0,0,0,3,0").Split(","c))
+                            Dim alert = "[{""mail"":""test@example.com"",""strategy_name"":""" & name & """,""symb_name"":""TXF"",""entry_qty"":""2"",""entry_price"":"""",""msg_str"":"""",""received_order"":""1""}]"
+                            GetType(CTTrading).GetMethod("HandleTradingViewMessageOnUi", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {alert})
+                            Return True
+                        End Function)
+        Assert.Equal("2", File.ReadAllText(folder & name & "(TXF).txt").Split(","c)(4))
+    End Sub
+
     Private Shared Sub SendKeysEnter(box As Control)
         box.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Enter)})
     End Sub

@@ -64,6 +64,7 @@ Partial Public Class CTTrading
             End If
         Catch ex As Exception
             ' 異常處理，確保定時器在異常情況下也能重新啟動
+            Log_Add("異常", $"策略更新失敗【{strategy_name}】：{ex.Message}", False, False)
             Timer_Runing.Start() ' 確保定時器始終啟動
         End Try
     End Sub
@@ -107,7 +108,7 @@ Partial Public Class CTTrading
         Try
             Return Convert.ToDecimal(value).ToString("G")
         Catch ex As Exception
-            Return value
+            Return 0D
         End Try
     End Function
     Public Function FormatPrice2(value As String) As String
@@ -177,6 +178,7 @@ Partial Public Class CTTrading
             End If
 
         Catch ex As Exception
+            Log_Add("異常", $"更新策略設定失敗【{strategy_name}】：{ex.Message}", False, False)
         End Try
     End Sub
 
@@ -208,6 +210,7 @@ Partial Public Class CTTrading
             netpercent = netpercent.Replace(",", "")
             maxQty = msgstrArray(7)
         Catch ex As Exception
+            Result = False
 
         End Try
         Return Result

@@ -325,7 +325,11 @@ Partial Public Class CTTrading
     ''' result means failure, and Declare keeps the last Win32 error readable through
     ''' Marshal.GetLastWin32Error.
     ''' </summary>
-    Public Declare Function MoveFile Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Long
+    Public Shared Function MoveFile(ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Long
+        Return MoveFileNative(lpExistingFileName, lpNewFileName)
+    End Function
+
+    Private Declare Function MoveFileNative Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Integer
 
     ''' <summary>
     ''' 釋放記憶體工作

@@ -35,7 +35,7 @@ Partial Public Class CTTrading
                         ElseIf cName = "AccQty_" & sSymbCode Then
                             If TcpControl.text <> AccountQty Then TcpControl.text = AccountQty
                         ElseIf cName = "AccTime_" & sSymbCode Then
-                            Dim NowDate As Date = Now.ToString("HH:mm:ss")
+                            Dim NowDate As String = Now.ToString("HH:mm:ss")
                             If TcpControl.text <> NowDate Then TcpControl.text = NowDate
                         ElseIf cName = "AccStatus_" & sSymbCode Then
                             Dim chk As Guna2CircleButton = TcpControl
@@ -95,7 +95,8 @@ Partial Public Class CTTrading
             For i = DRs.Count - 1 To 0 Step -1
                 ' 序號 is 1-based and follows the sorted order, so the first row gets 1.
                 DRs(i)("序號") = i + 1
-                FlowLayoutPanel_Account_List.Controls.SetChildIndex(GetSortChart(DRs(i)), 0)
+                Dim sortChart = TryCast(GetSortChart(DRs(i)), Control)
+                If sortChart IsNot Nothing Then FlowLayoutPanel_Account_List.Controls.SetChildIndex(sortChart, 0)
             Next
         Catch ex As Exception
             Log_Add("異常", "帳戶物件排序，" & ex.Message, False, True)
@@ -127,7 +128,8 @@ Partial Public Class CTTrading
         ' Same backward front-insertion as the sort buttons, but in the table's current row order.
         For i = DRs.Count - 1 To 0 Step -1
             DRs(i)("序號") = i + 1
-            FlowLayoutPanel_Account_List.Controls.SetChildIndex(GetSortChart(DRs(i)), 0)
+            Dim sortChart = TryCast(GetSortChart(DRs(i)), Control)
+            If sortChart IsNot Nothing Then FlowLayoutPanel_Account_List.Controls.SetChildIndex(sortChart, 0)
         Next
     End Sub
     Private Sub Btn_AccErrorListFun_Click(sender As Object, e As EventArgs) Handles Btn_AccErrorListFun.Click, Lab_AccErrorListFun.Click
@@ -167,8 +169,9 @@ Partial Public Class CTTrading
     End Sub
     Public Sub SetShowCheckAccSymbQty(sStatus As Boolean)
         Dim ErrorQty As Short = GetNullChange(dt_Acc_List.Compute("Count(狀態)", "狀態='False'").ToString)
-        ' With no faulty rows, panel visibility and the filter are left as they are.
-        If ErrorQty = 0 Then Exit Sub
+        ' With no faulty rows and a status that is not normal, panel visibility and the filter
+        ' are left as they are.
+        If ErrorQty = 0 AndAlso Not sStatus Then Exit Sub
         Panel_CheckErrorListSymb.Visible = If(Btn_TotalStatus.Checked, 0, 1)
         If sStatus = True Then
             Btn_AccErrorListFun.Checked = False

@@ -409,6 +409,12 @@ Partial Public Class CTTradingModule2
             ComboBox_Product.DataSource = filteredProducts
             ComboBox_Product.DisplayMember = "Display"
             ComboBox_Product.ValueMember = "Value"
+
+            ' 設置默認選中的商品
+            Dim defaultIndex As Integer = filteredProducts.FindIndex(Function(x) x.Value.ToString() = defaultSymbol)
+            If defaultIndex >= 0 Then
+                ComboBox_Product.SelectedIndex = defaultIndex
+            End If
             SetDelImg2()
 
         Catch ex As Exception

@@ -14,6 +14,15 @@ Public Class ProductListTests
         Return CType(GetType(CTTradingModule2).GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(m), DataTable)
     End Function
 
+    ' 國內商品檔（與程式附上的 DB\FProduct 相同順序：TXF、MXF、TMF）
+    Private Shared Sub FillDomesticProducts(m As CTTradingModule2)
+        Dim products = ModuleTable(m, "dt_FProduct")
+        products.Clear()
+        products.Rows.Add("1", "TAIFEX", "期交所", "TXF", "臺股期貨")
+        products.Rows.Add("2", "TAIFEX", "期交所", "MXF", "小型臺指期貨")
+        products.Rows.Add("3", "TAIFEX", "期交所", "TMF", "微型臺指期貨")
+    End Sub
+
     ' 更新商品檔：開啟下單設定，按下更新，國內商品與海外換倉明細由伺服器下載填入
     <Fact>
     Public Sub UpdateSymbList_FillsProductsFromServer()
@@ -80,5 +89,29 @@ Public Class ProductListTests
         Assert.Equal(OldList, result(0))
         Assert.False(CBool(result(1)))
         Assert.Equal(1, CInt(result(2)))
+    End Sub
+
+    ' 切換國內 / 海外商品：商品選單選在模式的預設商品（國內為 TMF），不是清單的第一個
+    <Fact>
+    Public Sub SwitchToDomestic_SelectsDefaultProduct()
+        Dim selected = CTTradingUi.Run(Function(f)
+                                           Dim file = Application.StartupPath & "/DB/UserSettlementNew"
+                                           Dim before = If(IO.File.Exists(file), IO.File.ReadAllBytes(file), Nothing)
+                                           Try
+                                               Using m As New CTTradingModule2()
+                                                   m.CreateSettlementTable()
+                                                   m.CreateFProduct()
+                                                   FillDomesticProducts(m)
+                                                   m.Show()
+                                                   For i = 1 To 10 : Application.DoEvents() : Next
+                                                   CTTradingUi.Click(m.Btn_FFProduct)
+                                                   CTTradingUi.Click(m.Btn_FProduct)
+                                                   Return CStr(m.ComboBox_Product.SelectedValue)
+                                               End Using
+                                           Finally
+                                               If before Is Nothing Then IO.File.Delete(file) Else IO.File.WriteAllBytes(file, before)
+                                           End Try
+                                       End Function)
+        Assert.Equal("TMF", selected)
     End Sub
 End Class

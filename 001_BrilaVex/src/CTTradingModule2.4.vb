@@ -105,10 +105,15 @@ Partial Public Class CTTradingModule2
 
         ' 檢查是否已有指定群組的換倉資料
         Dim drArray As DataRow() = dt_Settlement.Select($"群組名稱='{groupName}'")
-        ' A group with no rows gets a fresh twelve-month list of third-Wednesday settlements.
+        ' A group with no rows gets a fresh list: third-Wednesday settlements for TAIFEX, the
+        ' symbol's own list for other exchanges.
         If drArray.Count() <= 0 Then
             ClearSettlement(groupName)
-            CreateSettlementList(3, 3) ' 建立新的換倉清單
+            If CStr(ComboBox_Exchange.SelectedValue) = "TAIFEX" Then
+                CreateSettlementList(3, 3) ' 建立新的換倉清單
+            Else
+                CreateSettlementList_OF(ComboBox_Product.SelectedValue?.ToString())
+            End If
             ApplyButtonShadow(Btn_Normal)
         End If
 
@@ -434,7 +439,7 @@ Partial Public Class CTTradingModule2
             newRow("提前天數") = Val(groupDR("提前天數"))
             ' The early days come from the value just stored from the group row.
             newRow("換倉日期") = settlementDate.AddDays(-newRow.Item("提前天數")).ToString("yyyy/MM/dd")
-            newRow("換倉時間") = GetEndTime()
+            newRow("換倉時間") = If(groupDR("市場").ToString() = "OF", "21:00", "13:25")
             newRow("合約月份") = $"{nextYear}{nextMonth}"
             newRow("商品代碼") = lastProductCode
             newRow("交易代碼") = GetSymbCode(groupDR("交易所"), lastProductCode, nextMonth, nextYear)

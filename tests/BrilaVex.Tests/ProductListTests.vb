@@ -114,4 +114,44 @@ Public Class ProductListTests
                                        End Function)
         Assert.Equal("TMF", selected)
     End Sub
+
+    ' 換倉清單：海外群組沒有換倉資料時依海外換倉明細建立（換倉時間 21:00）；
+    ' 之後為國內群組接續下一個月時，即使畫面顯示海外交易所，換倉時間仍為 13:25
+    <Fact>
+    Public Sub SettlementList_OverseasGroupUsesOverseasList_DomesticAppendKeepsDomesticTime()
+        Dim year = Date.Today.Year + 1
+        Dim result = CTTradingUi.Run(Function(f)
+                                         Dim file = Application.StartupPath & "/DB/UserSettlementNew"
+                                         Dim before = If(IO.File.Exists(file), IO.File.ReadAllBytes(file), Nothing)
+                                         Try
+                                             CTTradingUi.AddGroup(f, "海外換倉群組")
+                                             CTTradingUi.AddGroup(f, "國內換倉群組")
+                                             Dim groups = CType(CTTradingUi.Field(f, "dt_Group_Signal"), DataTable)
+                                             Dim overseas = groups.Rows.Find("海外換倉群組")
+                                             overseas("市場") = "OF" : overseas("交易所") = "CBOT" : overseas("商品") = "MYM"
+                                             Using m As New CTTradingModule2()
+                                                 m.CreateSettlementTable()
+                                                 m.CreateFProduct()
+                                                 FillDomesticProducts(m)
+                                                 ModuleTable(m, "dt_FFProduct").Clear()
+                                                 ModuleTable(m, "dt_FFProduct").Rows.Add("1", "CBOT", "芝加哥期交所", "MYM", "微型道瓊")
+                                                 Dim ofList = ModuleTable(m, "dt_OFSymbselttlenmtRowData")
+                                                 ofList.Clear()
+                                                 ofList.Rows.Add("1", "CBOT", "MYM", $"{year}03", "N", "N", $"{year}/03/20", "0", "N", "0")
+                                                 ofList.Rows.Add("2", "CBOT", "MYM", $"{year}06", "N", "N", $"{year}/06/18", "0", "N", "0")
+                                                 m.HandleSettlementData("國內換倉群組")
+                                                 m.HandleSettlementData("海外換倉群組")
+                                                 m.CreateSettlementOnlyLastOne(groups.Rows.Find("國內換倉群組"))
+                                                 Dim settlement = ModuleTable(m, "dt_Settlement")
+                                                 Dim ofRows = settlement.Select("群組名稱='海外換倉群組'", "合約月份 ASC").Select(Function(r) r("合約月份").ToString() & " " & r("換倉時間").ToString())
+                                                 Dim appended = settlement.Select("群組名稱='國內換倉群組'", "換倉日期 DESC").First()
+                                                 Return New Object() {String.Join(",", ofRows), appended("換倉時間").ToString()}
+                                             End Using
+                                         Finally
+                                             If before Is Nothing Then IO.File.Delete(file) Else IO.File.WriteAllBytes(file, before)
+                                         End Try
+                                     End Function)
+        Assert.Equal($"{year}03 21:00,{year}06 21:00", result(0))
+        Assert.Equal("13:25", result(1))
+    End Sub
 End Class

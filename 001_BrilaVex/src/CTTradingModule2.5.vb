@@ -156,6 +156,7 @@ Partial Public Class CTTradingModule2
         Dim headerBounds As New Rectangle(e.RowBounds.Left, e.RowBounds.Top,
                                  DataGridView_Settlement.RowHeadersWidth, e.RowBounds.Height)
         e.Graphics.DrawString(rowNumber, rowFont, SystemBrushes.ControlText, headerBounds, centerFormat)
+        centerFormat.Dispose()
     End Sub
 
 
@@ -544,7 +545,7 @@ Partial Public Class CTTradingModule2
             dt_Settlement.WriteXml(Application.StartupPath & "/DB/UserSettlementNew")
 
         Catch ex As Exception
-
+            CTTrading.Log_Add("異常", "移除換倉事項失敗，" & ex.Message, False, True)
         End Try
     End Sub
 

@@ -225,7 +225,7 @@ Partial Public Class CTTradingModule2
 
     End Sub
 
-#If False Then ' 不編譯：改用下方 SetSymbByOF(Optional ForceReload)
+#If False Then ' 不編譯：改用下方 SetSymbByOF(ForceReload)
     Public Sub SetSymbByOF()
         Dim brokerName As String = CTTrading.CircleBtn_Broker.Text
         Dim targetRows = CTTrading.GetGroupSignalDataTable.AsEnumerable().Where(Function(r) r("工作站") = brokerName).ToList()
@@ -251,7 +251,7 @@ Partial Public Class CTTradingModule2
 
 #End If
 
-    Public Sub SetSymbByOF(Optional ForceReload As Boolean = False)
+    Public Sub SetSymbByOF(ForceReload As Boolean)
         Dim brokerName As String = CTTrading.CircleBtn_Broker.Text
         Dim targetRows = CTTrading.GetGroupSignalDataTable.AsEnumerable().Where(Function(r) r("Broker").ToString() = brokerName).ToList()
         ' ForceReload skips the early exit taken when the form is shown and no group signal row
@@ -311,6 +311,7 @@ Partial Public Class CTTradingModule2
             Dim dataRows As DataRow() = dt_FFProduct.Select()
             dt_FFProduct.WriteXml(Application.StartupPath & $"/DB/FFProduct_{GetBrokerAPIName()}")
         Catch ex As Exception
+            CTTrading.Log_Add("異常", $"儲存商品檔案時發生錯誤: {ex.Message}", False, True)
         End Try
 
     End Sub
@@ -371,6 +372,7 @@ Partial Public Class CTTradingModule2
             Dim dataRows As DataRow() = dt_FFProduct.Select()
             dt_FFProduct.WriteXml(Application.StartupPath & $"/DB/FFProduct_{GetBrokerAPIName()}")
         Catch ex As Exception
+            CTTrading.Log_Add("異常", $"合併商品檔案時發生錯誤: {ex.Message}", False, True)
         End Try
 
     End Sub
@@ -430,6 +432,7 @@ Partial Public Class CTTradingModule2
             dt_OFSymbselttlenmtRowData = mainTable.Copy()
             dt_OFSymbselttlenmtRowData.WriteXml(Application.StartupPath & "/DB/OFSettlementList")
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 

@@ -91,13 +91,22 @@ Public Class CTTradingViewErrorSignal
         Try
             ' 遍歷錯誤清單的每一行，移除對應策略
             Dim rows As DataRow() = dt_ErrorList.Select()
+            Dim failed As New List(Of String)
             For Each row As DataRow In rows
-                CTTrading.SetKillStrategyTxtError(My.Settings.Apply_Mail, row.Item("策略").ToString, row.Item("商品").ToString, True)
-                row.Delete()
+                Dim strategyName As String = row.Item("策略").ToString
+                Try
+                    CTTrading.SetKillStrategyTxtError(My.Settings.Apply_Mail, strategyName, row.Item("商品").ToString, True)
+                    row.Delete()
+                Catch ex As Exception
+                    failed.Add(strategyName & ": " & ex.Message)
+                End Try
             Next
             ' Delete() only marks rows; AcceptChanges removes them, so the row count checked when
             ' closing drops to zero.
             dt_ErrorList.AcceptChanges()
+            If failed.Count > 0 Then
+                MessageBox.Show(String.Join(Environment.NewLine, failed), "移除策略", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End If
         Catch ex As Exception
         End Try
     End Sub

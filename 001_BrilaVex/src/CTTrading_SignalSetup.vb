@@ -92,23 +92,27 @@ Partial Public Class CTTrading
         Try
             Dim 檢查DRs = dt_Group_Signal.Select()
             For i = 0 To 檢查DRs.Count - 1
-                Dim groupName As String = 檢查DRs(i)("群組")
-                ' The group name is also a column of dt_Strategy, and a strategy belongs to the
-                ' group when that column holds the group name. A count of zero therefore means the
-                ' group has no strategies.
-                Dim nothingList As Boolean = dt_Strategy.Select($"{groupName}='{groupName}'").Count() = 0
-                Dim isNotificationNeeded As Boolean = UpdateSignalListIcon(groupName, nothingList)
-                If isNotificationNeeded Then
-                    Dim EmptyMessage As String = $"系統偵測到{groupName}群組内無策略清單，請盡速前往確認！"
-                    Dim NoEmptyMessage As String = $"系統偵測到{groupName}群組内策略清單已恢復。"
-                    Log_Add("異常", If(nothingList, EmptyMessage, NoEmptyMessage), True, False)
-                    ' While isDialogOpen is True, no further empty-group dialog is raised. Log
-                    ' entries are still written for every change.
-                    If nothingList AndAlso Not isDialogOpen Then
-                        isDialogOpen = True
-                        SetMessageDialog("群組異常", EmptyMessage)
+                Try
+                    Dim groupName As String = 檢查DRs(i)("群組")
+                    ' The group name is also a column of dt_Strategy, and a strategy belongs to the
+                    ' group when that column holds the group name. A count of zero therefore means the
+                    ' group has no strategies.
+                    Dim nothingList As Boolean = dt_Strategy.Select($"{groupName}='{groupName}'").Count() = 0
+                    Dim isNotificationNeeded As Boolean = UpdateSignalListIcon(groupName, nothingList)
+                    If isNotificationNeeded Then
+                        Dim EmptyMessage As String = $"系統偵測到{groupName}群組内無策略清單，請盡速前往確認！"
+                        Dim NoEmptyMessage As String = $"系統偵測到{groupName}群組内策略清單已恢復。"
+                        Log_Add("異常", If(nothingList, EmptyMessage, NoEmptyMessage), True, False)
+                        ' While isDialogOpen is True, no further empty-group dialog is raised. Log
+                        ' entries are still written for every change.
+                        If nothingList AndAlso Not isDialogOpen Then
+                            isDialogOpen = True
+                            SetMessageDialog("群組異常", EmptyMessage)
+                        End If
                     End If
-                End If
+                Catch ex As Exception
+                    Log_Add("異常", $"檢查群組策略清單時發生錯誤【{檢查DRs(i)("群組")}】: {ex.Message}", False, True)
+                End Try
             Next
         Catch ex As Exception
         End Try
@@ -369,7 +373,7 @@ Partial Public Class CTTrading
             .Item("狀態Img") = imgConverter.ConvertTo(If(.Item("代碼").ToString() <> "", My.Resources.TradingON_y, My.Resources.TradingOFF_y), Type.GetType("System.Byte[]"))
             .Item("清單Img") = imgConverter.ConvertTo(My.Resources.file_list_2_fill, Type.GetType("System.Byte[]"))
             .Item("設定Img") = imgConverter.ConvertTo(My.Resources.settings_4_fill_y, Type.GetType("System.Byte[]"))
-            .Item("序號") = Now().ToString("yyyyMMddHHss")
+            .Item("序號") = Now().ToString("yyyyMMddHHmmss")
             .Item("狀態Img") = imgConverter.ConvertTo(My.Resources.TradingON_y, GetType(Byte()))
             .Item("模擬Check") = False
         End With
@@ -425,6 +429,7 @@ Partial Public Class CTTrading
             End With
         Catch ex As Exception
             Log_Add("異常", $"填充策略資料行時發生錯誤: {ex.Message}", False, True)
+            Throw
         End Try
     End Sub
 

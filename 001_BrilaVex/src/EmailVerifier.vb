@@ -11,6 +11,7 @@ Friend Module EmailVerifier
     Private Const MAX_BATCH As Integer = 50       ' 每批最多 50 封  
     Private Const SEND_DELAY_MS As Integer = 2000 ' 每封間隔 2 秒（避開 Google 風控）
     Private _nextSendAllowedAtUtc As DateTime = DateTime.MinValue
+    Private ReadOnly cooldownHandlers As New Dictionary(Of Timer, EventHandler)
 
     Private verifiedEmails As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly verifiedFilePath As String = Path.Combine(
@@ -86,11 +87,11 @@ Friend Module EmailVerifier
             mail.Subject = sSubject
             mail.Body = sBody
             mail.IsBodyHtml = False
-            With New SmtpClient("smtp.gmail.com", 587)
-                .Credentials = New System.Net.NetworkCredential(Account, pw)
-                .EnableSsl = True
-                .Send(mail)
-            End With
+            Using client As New SmtpClient("smtp.gmail.com", 587)
+                client.Credentials = New System.Net.NetworkCredential(Account, pw)
+                client.EnableSsl = True
+                client.Send(mail)
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -159,8 +160,11 @@ Friend Module EmailVerifier
     Public Sub StartCooldownUI(timer As Timer, btnSend As Control, lblInfo As Label, Optional animator As Guna2Transition = Nothing)
 
         Dim remainingSeconds As Integer = 60
+        Dim oldTick As EventHandler = Nothing
+        If cooldownHandlers.TryGetValue(timer, oldTick) Then RemoveHandler timer.Tick, oldTick
+        Dim onTick As EventHandler = Nothing
 
-        AddHandler timer.Tick, Sub()
+        onTick = Sub()
                                    remainingSeconds -= 1
 
                                    If remainingSeconds > 0 Then
@@ -170,12 +174,16 @@ Friend Module EmailVerifier
                                        animator?.ShowSync(lblInfo)
                                    Else
                                        timer.Stop()
+                                       RemoveHandler timer.Tick, onTick
+                                       cooldownHandlers.Remove(timer)
                                        btnSend.Enabled = True
                                        btnSend.Text = "寄送驗證碼"
                                        lblInfo.Visible = False
                                        animator?.HideSync(lblInfo)
                                    End If
                                End Sub
+        cooldownHandlers(timer) = onTick
+        AddHandler timer.Tick, onTick
         remainingSeconds = 60
         lblInfo.Text = "⏳ 剩餘時間：60 秒"
         lblInfo.Visible = True

@@ -433,6 +433,7 @@ Public NotInheritable Class FenvodexBridgeReceiver
         If Threading.Interlocked.Exchange(_started, 1) <> 0 Then Throw New InvalidOperationException("接收器已啟動。")
         Volatile.Write(_canReportStatus, 1)
         While Volatile.Read(_stopped) = 0
+            Dim passed = False
             Try
                 Dim discovery = Await DiscoverAsync().ConfigureAwait(False)
                 ' DiscoverAsync gives Nothing for a refused session token.
@@ -448,6 +449,7 @@ Public NotInheritable Class FenvodexBridgeReceiver
                     channel.ConnectionTask = channel.RunAsync()
                 Next
                 CollectEndedSources()
+                passed = True
             Catch ex As OperationCanceledException
                 If _stop.IsCancellationRequested AndAlso Volatile.Read(_stopped) <> 0 Then Return
                 Throw
@@ -460,7 +462,11 @@ Public NotInheritable Class FenvodexBridgeReceiver
             End Try
             ' Single-source mode makes one pass only.
             If _singleSourceOnly OrElse Volatile.Read(_stopped) <> 0 Then Return
-            If Not Await DelayUnlessSourcesChangedAsync(Task.Delay(5000)).ConfigureAwait(False) Then Return
+            ' A full pass waits for a connection to end or a change or refresh to fall due, and a
+            ' connection that ended normally is rediscovered at once. Otherwise the five-second
+            ' backoff applies, cut short when a change or refresh falls due.
+            If passed AndAlso Await WaitForSourceEndAsync().ConfigureAwait(False) Then Continue While
+            Await DelayUnlessSourcesChangedAsync(Task.Delay(5000)).ConfigureAwait(False)
         End While
     End Function
 

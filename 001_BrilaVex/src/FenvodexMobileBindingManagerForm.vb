@@ -472,10 +472,29 @@ Public NotInheritable Class FenvodexMobileBindingManagerForm
         Return card
     End Function
 
+    Private Sub ClearMemberListControls()
+        Dim oldControls = MemberList.Controls.Cast(Of Control)().ToArray()
+        MemberList.Controls.Clear()
+        For Each oldControl In oldControls
+            ' Fonts set on the children are collected first, because disposing a control does not
+            ' free a font assigned to it.
+            Dim ownFonts As New List(Of Font)()
+            For Each child As Control In oldControl.Controls
+                If child.Font IsNot oldControl.Font AndAlso Not ownFonts.Contains(child.Font) Then
+                    ownFonts.Add(child.Font)
+                End If
+            Next
+            oldControl.Dispose()
+            For Each ownFont In ownFonts
+                ownFont.Dispose()
+            Next
+        Next
+    End Sub
+
     Private Sub RenderMembers()
         DisplayedMemberCount = CurrentMembers.Length
         MemberList.SuspendLayout()
-        MemberList.Controls.Clear()
+        ClearMemberListControls()
         If CurrentMembers.Length = 0 Then
             ShowEmptyState("目前沒有綁定的手機", "用手機掃描綁定碼即可加入。",
                            createBinding:=True)
@@ -799,7 +818,7 @@ Public NotInheritable Class FenvodexMobileBindingManagerForm
     Private Sub ShowEmptyState(title As String, description As String, createBinding As Boolean)
         DisplayedMemberCount = 0
         MemberList.SuspendLayout()
-        MemberList.Controls.Clear()
+        ClearMemberListControls()
         Dim emptyState As New Guna2Panel() With {
             .Name = "EmptyStatePanel",
             .BorderColor = Color.FromArgb(205, 211, 222),

@@ -128,7 +128,8 @@ Public NotInheritable Class FenvodexMobileLogOutbox
         Dim wasEvicted = False
         SyncLock _syncRoot
             Dim nowUtc = UtcNow()
-            If isBound AndAlso Not _disposed Then
+            If isBound AndAlso _disposed Then Return
+            If isBound Then
                 _bindingKnowledge = BindingKnowledge.Bound
                 _lastBoundConfirmedUtc = nowUtc
                 ' For example, a call with validitySeconds 75 allows sending for 75 s from

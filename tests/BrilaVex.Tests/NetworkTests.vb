@@ -45,6 +45,23 @@ Public Class NetworkTests
     End Sub
 
     <Fact>
+    Public Sub MobileLogOutbox_BindingConfirmedAfterShutdown_KeepsSavedLogs()
+        Dim folder = NewFolder()
+        Dim deviceId = "test-" & Guid.NewGuid().ToString("N")
+        Dim send As New FenvodexMobileLogBatchSender(Function(payload, token) Task.CompletedTask)
+        Dim outbox As New FenvodexMobileLogOutbox(deviceId, folder, 50, send, Function() False, Nothing)
+        outbox.UpdateBinding(True)
+        Assert.True(outbox.Enqueue("F000001", "委託", "台指期 買進 1 口", "2025/01/02", "09:00:01", DateTime.UtcNow.ToString("O")))
+        outbox.Dispose()
+        ' A pairing confirmation that was already on its way arrives after shutdown.
+        outbox.UpdateBinding(True)
+
+        Using reopened As New FenvodexMobileLogOutbox(deviceId, folder, 50, send, Function() False, Nothing)
+            Assert.Equal(1, reopened.PendingCount)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MobileLogCursor_StartsAfterExistingRows()
         Assert.Equal(4, FenvodexMobileLogCursorPolicy.CapturePublishedThroughIndex(5))
         Assert.Equal(-1, FenvodexMobileLogCursorPolicy.CapturePublishedThroughIndex(0))
@@ -110,6 +127,7 @@ Public Class NetworkTests
         Assert.Equal("已修正，請更新。", inbox.GetItem(reportId).Response)
         Assert.Throws(Of ArgumentException)(Sub() inbox.RegisterPending(reportId, "BAD-CODE", ""))
     End Sub
+
 #End Region
 
 #Region "遙測"

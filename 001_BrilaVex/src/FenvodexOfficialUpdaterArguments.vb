@@ -120,10 +120,14 @@ Public NotInheritable Class FenvodexOfficialUpdaterArguments
         If value.Contains(ChrW(0)) OrElse value.Contains(""""c) Then
             Throw New ArgumentException("安裝目錄含有不允許的字元。", NameOf(value))
         End If
-        ' The trimmed path must already exist; trailing separators are removed from the result.
+        ' The trimmed path must already exist; trailing separators are removed from the result
+        ' unless it is a root directory.
         Dim fullPath As String = Path.GetFullPath(value.Trim())
         If Not Directory.Exists(fullPath) Then
             Throw New DirectoryNotFoundException("找不到 FenvoDex 安裝目錄：" & fullPath)
+        End If
+        If String.Equals(fullPath, Path.GetPathRoot(fullPath), StringComparison.OrdinalIgnoreCase) Then
+            Return fullPath
         End If
         Return fullPath.TrimEnd(Path.DirectorySeparatorChar,
                                 Path.AltDirectorySeparatorChar)

@@ -51,9 +51,9 @@ Partial Public NotInheritable Class FenvodexReportReplyInbox
         ValidateIdentity(reportId, displayCode)
         WithLock(Function()
                      Dim document = LoadDocument()
-                     ' Stored ids are in Guid "D" form, so this lookup matches callers passing
-                     ' that form in any case.
-                     Dim item = document.Items.FirstOrDefault(Function(candidate) String.Equals(candidate.ReportId, reportId, StringComparison.OrdinalIgnoreCase))
+                     ' Stored ids are in Guid "D" form, so the id is normalized to that form first.
+                     Dim normalizedId = Guid.Parse(reportId).ToString("D")
+                     Dim item = document.Items.FirstOrDefault(Function(candidate) String.Equals(candidate.ReportId, normalizedId, StringComparison.OrdinalIgnoreCase))
                      If item Is Nothing Then
                          item = New FenvodexReportReplyItem With {
                              .ReportId = Guid.Parse(reportId).ToString("D"),
@@ -94,7 +94,8 @@ Partial Public NotInheritable Class FenvodexReportReplyInbox
 
         Return WithLock(Function()
                             Dim document = LoadDocument()
-                            Dim item = document.Items.FirstOrDefault(Function(candidate) String.Equals(candidate.ReportId, reportId, StringComparison.OrdinalIgnoreCase))
+                            Dim normalizedId = Guid.Parse(reportId).ToString("D")
+                            Dim item = document.Items.FirstOrDefault(Function(candidate) String.Equals(candidate.ReportId, normalizedId, StringComparison.OrdinalIgnoreCase))
                             If item Is Nothing Then
                                 item = New FenvodexReportReplyItem With {
                                     .ReportId = Guid.Parse(reportId).ToString("D"),

@@ -128,6 +128,18 @@ Public Class NetworkTests
         Assert.Throws(Of ArgumentException)(Sub() inbox.RegisterPending(reportId, "BAD-CODE", ""))
     End Sub
 
+    <Fact>
+    Public Sub ReportReplyInbox_ReplyWithNoHyphenId_UpdatesTheSameReport()
+        Dim inbox As New FenvodexReportReplyInbox(NewFolder(), Guid.NewGuid())
+        Dim reportId = Guid.NewGuid()
+        inbox.RegisterPending(reportId.ToString("D"), "CTP-250102-ABCDEF", "下單後沒有回報")
+        inbox.UpsertReply(reportId.ToString("D"), "CTP-250102-ABCDEF", Nothing, "answered", "處理中。", 1, DateTimeOffset.UtcNow.ToString("O"))
+        inbox.UpsertReply(reportId.ToString("N"), "CTP-250102-ABCDEF", Nothing, "answered", "已修正，請更新。", 2, DateTimeOffset.UtcNow.ToString("O"))
+
+        Dim item = Assert.Single(inbox.GetItems())
+        Assert.Equal(2, item.Revision)
+        Assert.Equal("已修正，請更新。", item.Response)
+    End Sub
 #End Region
 
 #Region "遙測"

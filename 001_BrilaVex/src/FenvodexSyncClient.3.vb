@@ -54,9 +54,19 @@ Partial Public Class FenvodexSyncClient
         While Not token.IsCancellationRequested
             Try
                 Await ConnectOnceAsync(token)
-                ' The attempt ends only once all three loops have finished; the Catch below sees
-                ' the resulting failure.
-                Await Task.WhenAll(ReceiveLoopAsync(token), HeartbeatLoopAsync(token), _mobileLogOutbox.RunConnectionAsync(token))
+                ' The first loop to end stops the other two, and the attempt ends once all three have
+                ' finished; the Catch below sees the resulting failure, including the first loop's
+                ' own cancellation for a replaced connection.
+                Using connectionCts = CancellationTokenSource.CreateLinkedTokenSource(token)
+                    Dim loops = New Task() {ReceiveLoopAsync(connectionCts.Token), HeartbeatLoopAsync(connectionCts.Token), _mobileLogOutbox.RunConnectionAsync(connectionCts.Token)}
+                    Dim firstEnded = Await Task.WhenAny(loops)
+                    connectionCts.Cancel()
+                    Try
+                        Await Task.WhenAll(loops)
+                    Catch ex As OperationCanceledException When Not token.IsCancellationRequested
+                    End Try
+                    Await firstEnded
+                End Using
             Catch ex As OperationCanceledException
                 Exit While
             Catch ex As Exception

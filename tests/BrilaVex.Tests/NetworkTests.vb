@@ -45,6 +45,36 @@ Public Class NetworkTests
     End Sub
 
     <Fact>
+    Public Sub Binding_ReplacedConnection_StopsAndLeavesTheNewOneConnected()
+        StandInServer.EnsureRunning()
+        Dim deviceId = "test-" & Guid.NewGuid().ToString("N")
+        Dim newOptions = Function() New FenvodexSyncOptions With {
+                  .WebSocketUrl = "wss://relay-two.example/ap/v1",
+                  .DeviceId = deviceId,
+                  .DeviceUuid = deviceId,
+                  .AccountId = "F000001",
+                  .MobileLogOutboxDirectory = NewFolder()}
+        Using cts As New CancellationTokenSource(TimeSpan.FromSeconds(60)),
+              older As New FenvodexSyncClient(newOptions()),
+              newer As New FenvodexSyncClient(newOptions())
+            Dim olderRun = older.StartAsync(cts.Token)
+            Dim deadline = DateTime.UtcNow.AddSeconds(20)
+            Do Until older.IsServerReady OrElse DateTime.UtcNow > deadline
+                Thread.Sleep(100)
+            Loop
+            Assert.True(older.IsServerReady, "sync host did not answer hello")
+
+            Dim newerRun = newer.StartAsync(cts.Token)
+            ' The replaced connection ends its run instead of taking the device back.
+            Assert.True(olderRun.Wait(TimeSpan.FromSeconds(15)), "replaced connection kept running")
+            Thread.Sleep(3000)
+            Assert.True(newer.IsServerReady, "newer connection lost the device")
+            Assert.False(newerRun.IsCompleted)
+            newer.StopAsync().Wait(TimeSpan.FromSeconds(5))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MobileLogOutbox_BindingConfirmedAfterShutdown_KeepsSavedLogs()
         Dim folder = NewFolder()
         Dim deviceId = "test-" & Guid.NewGuid().ToString("N")

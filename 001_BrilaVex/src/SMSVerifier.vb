@@ -98,6 +98,7 @@ Module SMSVerifier
             ' 如果尚未存在，才加入並寫入檔案
             If Not verifiedPhones.Contains(phone) Then
                 verifiedPhones.Add(phone)
+                MergeVerifiedFromFile()
                 File.WriteAllLines(verifiedFilePath, verifiedPhones)
             End If
         Catch ex As Exception
@@ -111,9 +112,17 @@ Module SMSVerifier
             If Not Directory.Exists(dirPath) Then
                 Directory.CreateDirectory(dirPath)
             End If
+            MergeVerifiedFromFile()
             File.WriteAllLines(verifiedFilePath, verifiedPhones)
         Catch ex As Exception
         End Try
+    End Sub
+
+    ' 寫入前先合併檔案中既有的號碼，讀取失敗時不寫入
+    Private Sub MergeVerifiedFromFile()
+        If File.Exists(verifiedFilePath) Then
+            verifiedPhones.UnionWith(File.ReadAllLines(verifiedFilePath))
+        End If
     End Sub
 
 
@@ -173,8 +182,11 @@ Module SMSVerifier
     Private Function EncryptServiceName(serviceName As String, pemPath As String) As String
         Try
             ' 讀取公鑰
-            Dim reader As New PemReader(New StreamReader(pemPath))
-            Dim publicKey As AsymmetricKeyParameter = CType(reader.ReadObject(), AsymmetricKeyParameter)
+            Dim publicKey As AsymmetricKeyParameter
+            Using sr As New StreamReader(pemPath)
+                Dim reader As New PemReader(sr)
+                publicKey = CType(reader.ReadObject(), AsymmetricKeyParameter)
+            End Using
 
             ' 使用 PKCS1 Padding 進行加密
             Dim cipher As New Pkcs1Encoding(New RsaEngine())

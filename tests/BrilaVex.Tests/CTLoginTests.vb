@@ -246,4 +246,28 @@ Public Class CTLoginTests
             End Try
         End Sub)
     End Sub
+
+    ' 已驗證手機清單檔在讀入時被佔用（讀不到）：之後驗證新號碼寫檔時，檔內原有的號碼仍保留
+    <Fact>
+    Public Sub VerifiedPhones_FileBusyAtLoad_OldNumbersKeptOnSave()
+        Dim listFile = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "CTSystem", "verified_phones.txt")
+        Dim before = If(File.Exists(listFile), File.ReadAllBytes(listFile), Nothing)
+        Dim rnd As New Random()
+        Dim oldPhone = "09" & rnd.Next(10000000, 99999999).ToString()
+        Dim newPhone = "09" & rnd.Next(10000000, 99999999).ToString()
+        Try
+            Directory.CreateDirectory(Path.GetDirectoryName(listFile))
+            File.WriteAllLines(listFile, {oldPhone})
+            Using busy As New FileStream(listFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                SMSVerifier.Init()
+            End Using
+            SMSVerifier.SaveVerifiedPhones2(newPhone)
+
+            Assert.Contains(oldPhone, File.ReadAllLines(listFile))
+            Assert.Contains(newPhone, File.ReadAllLines(listFile))
+        Finally
+            If before Is Nothing Then File.Delete(listFile) Else File.WriteAllBytes(listFile, before)
+            SMSVerifier.Init()
+        End Try
+    End Sub
 End Class

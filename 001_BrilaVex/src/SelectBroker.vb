@@ -2,9 +2,9 @@ Public Class SelectBroker
     Protected Overrides ReadOnly Property CreateParams() As CreateParams
         Get
             Dim params As CreateParams = MyBase.CreateParams
-            ' &H20000 is the Win32 CS_DROPSHADOW class style. Assigning it replaces any class
-            ' styles the base form set, rather than adding to them.
-            params.ClassStyle = &H20000
+            ' &H20000 is the Win32 CS_DROPSHADOW class style. It is added to any class
+            ' styles the base form set.
+            params.ClassStyle = params.ClassStyle Or &H20000
             Return params
         End Get
     End Property
@@ -54,9 +54,16 @@ Public Class SelectBroker
 
         ' 使用字典來映射按鈕的Name屬性到相應的brokerName值
         Dim buttonNames As New Dictionary(Of String, String) From {
-           {"Btn_YuanFu", "台新"}
+           {"Btn_YuanFu", "台新"},
+           {"Btn_tongyi", "統一"},
+           {"Btn_Captial", "群益"},
+           {"Btn_huana", "華南"},
+           {"Btn_Concord", "康和"},
+           {"Btn_Sor", "永豐"},
+           {"Btn_KGI", "凱基"},
+           {"Btn_FubonNeo", "富邦"}
        }
-        ' The fallback equals the only mapped value, so every tile passes "台新".
+        ' A tile that is not in the mapping passes "台新".
         Dim brokerName As String = If(buttonNames.ContainsKey(clickedButton.Name), buttonNames(clickedButton.Name), "台新")
 
 

@@ -284,7 +284,8 @@ Partial Public NotInheritable Class CommandLineOptions
         If String.IsNullOrWhiteSpace(value) Then Throw New ArgumentException("安裝目錄不可空白。")
         Dim resolved = IO.Path.GetFullPath(value.Trim())
         If Not IO.Directory.Exists(resolved) Then Throw New IO.DirectoryNotFoundException("找不到 FenvoDex 安裝目錄：" & resolved)
-        ' Trailing separators are removed so later Path.Combine calls see one consistent form.
+        ' Trailing separators are removed, except at a drive root, so later Path.Combine calls see one consistent form.
+        If String.Equals(resolved, IO.Path.GetPathRoot(resolved), StringComparison.OrdinalIgnoreCase) Then Return resolved
         Return resolved.TrimEnd(IO.Path.DirectorySeparatorChar, IO.Path.AltDirectorySeparatorChar)
     End Function
 

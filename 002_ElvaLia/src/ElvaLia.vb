@@ -291,7 +291,7 @@ Public NotInheritable Partial Class UpdateInstaller
 
     Friend Shared Function ResolveUnderRoot(root As String, relativePath As String) As String
         Dim fullRoot As String = Path.GetFullPath(root).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar)
-        Dim fullTarget As String = Path.GetFullPath(Path.Combine(fullRoot, relativePath))
+        Dim fullTarget As String = Path.GetFullPath(Path.Combine(fullRoot & Path.DirectorySeparatorChar, relativePath))
         ' Adding a separator to the prefix stops "C:\App2\x" from passing for root "C:\App". The
         ' root itself is also rejected.
         Dim rootPrefix As String = fullRoot & Path.DirectorySeparatorChar

@@ -297,7 +297,11 @@ Partial Public Class API_FubonNeo
             End Select
 
         Catch ex As Exception
-
+            Try
+                Me.BeginInvoke(Sub() Call CTTrading.Log_Add("異常", Me.BrokerName & "[自動重連] 事件處理失敗，" & ex.Message, False, True))
+            Catch
+                System.Diagnostics.Trace.TraceError(Me.BrokerName & "[自動重連] 事件處理失敗，" & ex.ToString())
+            End Try
         End Try
 
     End Sub
@@ -481,8 +485,8 @@ Partial Public Class API_FubonNeo
                 Return
             End If
 
-            ' Cancels are sent for the first account, whatever account is selected.
-            Dim fromAcc As Object = accounts.data(0)
+            ' Cancels are sent for the selected account, using the same index as the order paths.
+            Dim fromAcc As Object = accounts.data(CTTrading.Cmb_Broker_Acc.SelectedIndex)
             Dim response As FubonNeo.Sdk.VecFutOptOrderResponse = Sdk.FutOpt.GetOrderResults(fromAcc)
             Dim result As Boolean? = False
             Dim data As New List(Of FubonNeo.Sdk.FutOptOrderResult)()
@@ -500,7 +504,7 @@ Partial Public Class API_FubonNeo
             End If
 
         Catch ex As Exception
-
+            Me.BeginInvoke(Sub() Call CTTrading.Log_Add("異常", Me.BrokerName & "[下單] 取消預約委託失敗，" & ex.Message, False, True))
         End Try
     End Sub
 

@@ -93,6 +93,7 @@ Partial Public Class API_FubonNeo
             CTTrading.SetUpdateOrderbyNO("成功", StockNo, orderNo, filledAvgPrice, BSV)
 
         Catch ex As Exception
+            CTTrading.Log_Add("異常", BrokerName + "處理成交回報時發生錯誤：" + ex.Message, True, False)
         End Try
     End Sub
     Sub OnFutoptOrderChanged(code As String, data As FutOptOrderResult)
@@ -366,6 +367,7 @@ Partial Public Class API_FubonNeo
                 newAccounts = LoginWithStoredCredentials(newSdk)
             Catch ex As Exception
                 BeginInvoke(Sub() CTTrading.Log_Add("API", BrokerName + "[自動重連] 重新登入失敗：" + ex.Message, True))
+                LogoutSafely(newSdk, BrokerName + "[自動重連] 失敗的 SDK 清理失敗：")
                 Return
             End Try
 

@@ -139,6 +139,7 @@ Partial Public Class API_FubonNeo
                                     CTTrading.Log_Add("API", BrokerName & $"[自動重連] 第 {attempt} 次重新登入時發生例外：" & ex.Message, True, False)
                                 End Sub)
                     ' A thrown login counts as a failed attempt and moves on to the next one.
+                    If reloginSdk IsNot Nothing Then LogoutSafely(reloginSdk, BrokerName & "[自動重連] 失敗嘗試的 SDK 清理失敗：")
                     Continue For
                 End Try
 
@@ -295,6 +296,7 @@ Partial Public Class API_FubonNeo
     Private Async Function WaitForAccountingCallOrDeadlineAsync(sdkQueryTask As Task, queryWatch As Stopwatch, deadlineMilliseconds As Long) As Task
         While Not sdkQueryTask.IsCompleted AndAlso queryWatch.ElapsedMilliseconds < deadlineMilliseconds
             Dim remainingMs As Integer = CInt(deadlineMilliseconds - queryWatch.ElapsedMilliseconds)
+            If remainingMs <= 0 Then Exit While
             Dim completedTask As Task = Await Task.WhenAny(sdkQueryTask, Task.Delay(remainingMs)).ConfigureAwait(False)
             If completedTask Is sdkQueryTask Then Exit While
         End While

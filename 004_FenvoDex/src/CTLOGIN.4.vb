@@ -156,7 +156,7 @@ Partial Public Class CTLogin
         End Select
     End Sub
 
-    Private Sub Btn_SendCode_Phone_Click(sender As Object, e As EventArgs) Handles Btn_SendCode_Phone.Click
+    Private Async Sub Btn_SendCode_Phone_Click(sender As Object, e As EventArgs) Handles Btn_SendCode_Phone.Click
         If Me.Btn_SendCode_Phone.Checked Then Return
         SMSVerifier.Init()
         Me.Btn_SendCode_Phone.Enabled = False
@@ -207,7 +207,24 @@ Partial Public Class CTLogin
                 PhoneSMSCount += 1
             End If
 
-            sendTask = SMSVerifier.SendVerifyCodeAsync(Phone)
+            Dim sent As Boolean = False
+            Try
+                sendTask = SMSVerifier.SendVerifyCodeAsync(Phone)
+                sent = Await sendTask
+            Catch
+                sent = False
+            End Try
+
+            If Not sent Then
+                SetMessageDialog("提醒", "❌ 寄送失敗， 請稍後再試", "info")
+                Me.SetCloseVerifier_Phone()
+                ' The third send still offers the direct confirm, also when the send failed.
+                If PhoneSMSCount = 3 Then
+                    Me.Panel_Verifier_Phone.Show()
+                    Me.Btn_Confirm2_Phone.Show()
+                End If
+                Return
+            End If
 
             SetMessageDialog("提醒", "✅ 驗證碼已寄出，請查收手機簡訊", "info")
             Me.StartCooldownTimer_Phone()
@@ -516,16 +533,19 @@ Partial Public Class CTLogin
 
     Private Function GetWmi(className As String, prop As String) As String
         Try
-            Dim cls = New ManagementClass(className)
-            For Each mo As ManagementObject In cls.GetInstances()
-                Dim v = mo.Properties(prop)?.Value
-                If v IsNot Nothing Then
-                    Dim s = v.ToString().Trim()
-                    If s <> "" Then
-                        Return s
-                    End If
-                End If
-            Next
+            Using cls As New ManagementClass(className)
+                Using col As ManagementObjectCollection = cls.GetInstances()
+                    For Each mo As ManagementObject In col
+                        Dim v = mo.Properties(prop)?.Value
+                        If v IsNot Nothing Then
+                            Dim s = v.ToString().Trim()
+                            If s <> "" Then
+                                Return s
+                            End If
+                        End If
+                    Next
+                End Using
+            End Using
         Catch
         End Try
         Return ""

@@ -403,6 +403,8 @@ Partial Public Class CTLogin
                     Guna2MessageDialog1.Icon = Guna.UI2.WinForms.MessageDialogIcon.Warning
                 Case "error"
                     Guna2MessageDialog1.Icon = Guna.UI2.WinForms.MessageDialogIcon.Error
+                Case Else
+                    Guna2MessageDialog1.Icon = Guna.UI2.WinForms.MessageDialogIcon.Information
             End Select
 
             With Guna2MessageDialog1

@@ -36,6 +36,8 @@ Partial Public Class CTLogin
                     Guna2MessageDialog1.Icon = Guna.UI2.WinForms.MessageDialogIcon.Warning
                 Case "error"
                     Guna2MessageDialog1.Icon = Guna.UI2.WinForms.MessageDialogIcon.Error
+                Case Else
+                    Guna2MessageDialog1.Icon = Guna.UI2.WinForms.MessageDialogIcon.Information
             End Select
 
             With Guna2MessageDialog1
@@ -323,8 +325,10 @@ Partial Public Class CTLogin
 
                             ' The timer is stopped before DialogResult is set so no further Tick
                             ' can run updateCountdown against a closing form.
+                            Dim closeRequested As Boolean = False
                             Dim closeDialog As Action(Of DialogResult) = Sub(result As DialogResult)
                                                                              countdownTimer.Stop()
+                                                                             closeRequested = True
                                                                              owner.DialogResult = result
                                                                          End Sub
                             ' Shows the current value, then decrements. With countdownSeconds = 5
@@ -373,7 +377,7 @@ Partial Public Class CTLogin
                             ' required updates the Cancel button is labelled as closing the
                             ' program.
                             AddHandler owner.FormClosing, Sub(sender, e)
-                                                              If currentRequired AndAlso owner.DialogResult = DialogResult.None Then e.Cancel = True
+                                                              If currentRequired AndAlso Not closeRequested Then e.Cancel = True
                                                           End Sub
                             ' The countdown starts only once the window is visible, so no seconds
                             ' elapse while it is still being laid out.

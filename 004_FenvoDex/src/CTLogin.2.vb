@@ -43,6 +43,7 @@ Partial Public Class CTLogin
             Activate()
 
         Catch ex As Exception
+            CTTrading.Log_Add("異常", "初始化登入畫面，" + ex.Message, True, True)
         End Try
     End Sub
 

@@ -238,8 +238,9 @@ Partial Public Class CTLogin
     End Function
 
     Public Function GetCTHostConnectStatus() As Boolean
-        ' True for every state except Connecting, so a closed socket also gives True.
-        Return websocket.State <> WebSocket4Net.WebSocketState.Connecting
+        ' True only when a socket is set and its state is Open.
+        Dim socket As WebSocket4Net.WebSocket = websocket
+        Return socket IsNot Nothing AndAlso socket.State = WebSocket4Net.WebSocketState.Open
     End Function
 
     Sub KeepaLive()

@@ -101,12 +101,12 @@ Partial Public Class CTLogin
     End Function
 
     ''' <summary>
-    ''' Returns True when skip-API is checked or either field is empty.
+    ''' Returns True when either field is empty; False when skip-API is checked.
     ''' </summary>
     Public Function CheckAcountID2() As Boolean
         Dim value As Boolean
         If CheckBox_SkipAPI.Checked Then
-            value = True
+            value = False
         Else
             value = TB_Login_ID.Text = "" Or TB_Login_PW.Text = ""
             If CheckAcountID() Then LoginFail_notDialog(If(TB_Login_ID.Text = "", "帳號欄位不可空白", "密碼欄位不可空白"))
@@ -303,6 +303,7 @@ Partial Public Class CTLogin
                 SendHostLogin("下單機登入LitePro", TB_Apply_Mail.Text)
             End If
         Catch ex As Exception
+            LoginFail_notDialog(ex.Message)
         End Try
     End Sub
 

@@ -481,7 +481,7 @@ Partial Public Class CTLogin
     End Function
     Public Function CheckAcountID2() As Boolean
         '檢查帳號密碼是否為空白 true代表有空白
-        If CheckBox_SkipAPI.Checked Then Return True
+        If CheckBox_SkipAPI.Checked Then Return False
 
         CheckAcountID2 = TB_Login_ID.Text = "" Or TB_Login_PW.Text = ""
         If CheckAcountID() Then
@@ -703,6 +703,7 @@ Partial Public Class CTLogin
             End If
 
         Catch ex As Exception
+            LoginFail_notDialog(ex.Message)
         End Try
 
     End Sub

@@ -64,7 +64,8 @@ Partial Public Class CTLogin
 
             End Select
         Catch ex As Exception
-
+            CTTrading.Log_Add("異常", "用戶註冊，" & ex.Message, , True)
+            SetApplyMsgBox(False, "註冊資料送出失敗!")
         End Try
 
 
@@ -630,6 +631,7 @@ Partial Public Class CTLogin
         SetChangeBroker(Btn_Login.Text)
         SetPFCFOnly()
         SetLagOnly()
+        SetZALREREXOnly()
 
         Lab_SetupAPI.Text = $"安裝{Btn_Login.Text}API{If(Btn_Login.Text = "富邦", "(憑證選用預設密碼)", "")}"
 

@@ -64,6 +64,26 @@ Public Class FenvoDexJobsTests
             End Function)
     End Sub
 
+    ''' <summary>
+    ''' 換券商：登入頁選國票時顯示憑證設定鈕；再從券商選擇視窗（SelectBroker）點群益，憑證設定鈕隨之隱藏。
+    ''' </summary>
+    <Fact>
+    Public Sub ChangeBroker_FromZALREREXThroughSelectBroker_HidesTheCertificateButton()
+        Dim shown = Run(Function()
+                            Forms.CTLogin.TB_PingZhengPath.Text = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TestData", "Z100000001.pfx")
+                            Forms.CTLogin.TB_PingZhengPW.Text = "cert-1234"
+                            Forms.CTLogin.Pn_Login.Visible = False
+                            Forms.CTLogin.Show()
+                            Click(Forms.CTLogin.Btn_ZALREREX)
+                            Forms.CTLogin.TabControlExt1.SelectTab("登入")
+                            Dim forZALREREX = Forms.CTLogin.Btn_CarSetup.Visible
+                            Click(Forms.SelectBroker.Btn_Captial)
+                            Forms.CTLogin.TabControlExt1.SelectTab("登入")
+                            Return Forms.CTLogin.Btn_Login.Text & " " & forZALREREX & " " & Forms.CTLogin.Btn_CarSetup.Visible
+                        End Function)
+        Assert.Equal("群益 True False", shown)
+    End Sub
+
     <Fact>
     Public Sub Yuanta_UpdateAccount_ShowsTheBrokerHolding()
         Dim window = OpenBroker("元大", "Y200000001")

@@ -16,7 +16,7 @@ Public Class Form1
     Dim TextXML_UpdateStatus As String = "UpdateStatus"
     Dim PathKey As String = Application.StartupPath & "\CT策略交易平台EasyCrypto.exe"
 
-    Declare Function MoveFile Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Long
+    Declare Function MoveFile Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Integer
 
     <DllImport("C:\Program Files\TS Support\MultiCharts64\GlobalVariable.dll", EntryPoint:="GV_SetNamedDouble")>
     Public Shared Function GV_SetNamedDouble(ByVal sDoubleVarName As String, ByVal dVal As Double) As Integer

@@ -180,5 +180,5 @@ Partial Public Class CTLogin
     ''' system code page before the call, so characters outside that code page cannot reach the file
     ''' system through this declaration.
     ''' </summary>
-    Public Declare Ansi Function MoveFile Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Long
+    Public Declare Ansi Function MoveFile Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Integer
 End Class

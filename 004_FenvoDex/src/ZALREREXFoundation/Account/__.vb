@@ -323,11 +323,13 @@ Namespace ZALREREXFoundation.Account
             ' Without a branch, this is a linear scan that returns the first TWSE account with
             ' that number, whatever its branch.
             If String.IsNullOrWhiteSpace(sbkno) Then
-                For Each info As AccountInfo In ht.Values
-                    If info.Acno = account Then
-                        Return info
-                    End If
-                Next
+                SyncLock ht
+                    For Each info As AccountInfo In ht.Values
+                        If info.Acno = account Then
+                            Return info
+                        End If
+                    Next
+                End SyncLock
                 Return Nothing
             End If
 
@@ -389,16 +391,22 @@ Namespace ZALREREXFoundation.Account
         Public Sub ClearExecutionReports(isOverseas As Boolean)
             ' The domestic side covers both futures and TWSE accounts.
             If isOverseas Then
-                For Each ai As AccountInfo In _overseasAccounts.Values
-                    ai.ClearExecutionReports()
-                Next
+                SyncLock _overseasAccounts
+                    For Each ai As AccountInfo In _overseasAccounts.Values
+                        ai.ClearExecutionReports()
+                    Next
+                End SyncLock
             Else
-                For Each ai As AccountInfo In _domesticAccounts.Values
-                    ai.ClearExecutionReports()
-                Next
-                For Each ai As AccountInfo In _twseAccounts.Values
-                    ai.ClearExecutionReports()
-                Next
+                SyncLock _domesticAccounts
+                    For Each ai As AccountInfo In _domesticAccounts.Values
+                        ai.ClearExecutionReports()
+                    Next
+                End SyncLock
+                SyncLock _twseAccounts
+                    For Each ai As AccountInfo In _twseAccounts.Values
+                        ai.ClearExecutionReports()
+                    Next
+                End SyncLock
             End If
         End Sub
     End Class

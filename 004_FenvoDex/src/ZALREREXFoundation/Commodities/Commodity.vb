@@ -234,7 +234,7 @@ Public Class Commodity
             ' An open of 0 marks that no trade has been seen yet. The first trade then seeds open,
             ' high and low. For example, with open 0, setting Last to 100 makes open, high and low
             ' 100. A later Last of 98 lowers low to 98 and leaves high at 100.
-            If _open = 0 Then
+            If _open = 0 OrElse Double.IsNaN(_open) Then
                 _open = _last
                 _high = _last
                 _low = _last
@@ -395,6 +395,7 @@ Public Class Commodity
                     Append("Reference=" & If(Double.IsNaN(_ref), String.Empty, _ref.ToString(_doubleFormat)) & Delimiter).
                     Append("Ceiling=" & If(Double.IsNaN(_ceiling), String.Empty, _ceiling.ToString(_doubleFormat)) & Delimiter).
                     Append("Floor=" & If(Double.IsNaN(_floor), String.Empty, _floor.ToString(_doubleFormat)) & Delimiter).
+                    Append("High=" & If(Double.IsNaN(_high), String.Empty, _high.ToString(_doubleFormat)) & Delimiter).
                     Append("Low=" & If(Double.IsNaN(_low), String.Empty, _low.ToString(_doubleFormat)) & Delimiter).
                     Append("Last=" & If(Double.IsNaN(_last), String.Empty, _last.ToString(_doubleFormat)) & Delimiter).
                     Append("Size=" & _size & Delimiter).

@@ -34,16 +34,20 @@ Public Class CommodityManager
     End Function
 
     Public Function GetCommodity(productID As String) As Futures
-        If _dictFutures.ContainsKey(productID) Then
-            Return _dictFutures.Item(productID)
-        End If
+        SyncLock _dictFutures
+            If _dictFutures.ContainsKey(productID) Then
+                Return _dictFutures.Item(productID)
+            End If
+        End SyncLock
         Return Nothing
     End Function
 
     Public Function GetStock(productID As String) As Stock
-        If _dictStocks.ContainsKey(productID) Then
-            Return _dictStocks.Item(productID)
-        End If
+        SyncLock _dictStocks
+            If _dictStocks.ContainsKey(productID) Then
+                Return _dictStocks.Item(productID)
+            End If
+        End SyncLock
         Return Nothing
     End Function
 
@@ -219,7 +223,9 @@ Public Class CommodityManager
     End Function
 
     Public Function GetTWSEStocks() As Stock()
-        Return _dictStocks.Values.ToArray
+        SyncLock _dictStocks
+            Return _dictStocks.Values.ToArray
+        End SyncLock
     End Function
 
     Public Function AddContractInfo(contract As ContractInfo) As ContractInfo

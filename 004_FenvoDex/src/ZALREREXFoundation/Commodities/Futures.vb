@@ -356,8 +356,9 @@ Namespace ZALREREXFoundation.Commodities
         ''' </summary>
         Public Function ApplySpreadType(spType As SpreadType, leg1 As Futures, leg2 As Futures) As Boolean
             If spType = FenvoDex.ZALREREXFoundation.Commodities.SpreadType.iSingle Then
-                leg1 = Me
-                leg2 = Nothing
+                _leg1Commodity = Me
+                _leg2Commodity = Nothing
+                Me.SpreadType = spType
                 Return False
             Else
                 _leg1Commodity = leg1

@@ -68,7 +68,7 @@ Public Class Spread
         Me.Strategy = strategy
         _spreadType = spreadType
 
-        _type = leg1.Type
+        _type = If(leg1 IsNot Nothing, leg1.Type, If(leg2 IsNot Nothing, leg2.Type, _type))
         _exchange = exchange
         _shortID = shortID
         ' The product ID is exchange, a dot, then the short ID, e.g. "TAIFEX." & shortID.

@@ -846,7 +846,7 @@ Public Class OrderBase
     End Sub
 
     Public Sub SetKind(ByVal kind As String)
-        _kind = kind
+        Me.Kind = kind
     End Sub
 
     Public Sub SetExecutionType(ByVal execType As ExecutionType)

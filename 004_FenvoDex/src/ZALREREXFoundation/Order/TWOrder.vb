@@ -33,7 +33,7 @@ Namespace ZALREREXFoundation.Order
             _stock = stock
             _execType = execType
 
-            _kind = kind
+            Me.Kind = kind
 
             ' A blank key leaves whatever UniqueKey the base constructor set.
             If Not String.IsNullOrWhiteSpace(uniqueKey) Then
@@ -349,7 +349,11 @@ Namespace ZALREREXFoundation.Order
                     For Each rpt As Object In rptArray
                         ' Reports, deals and commands are handled one at a time on this thread, in
                         ' the order they were queued.
-                        HandleReport(rpt)
+                        Try
+                            HandleReport(rpt)
+                        Catch ex As Exception
+                            Diagnostics.Trace.TraceError(ex.ToString)
+                        End Try
                     Next
                 Catch ex As Exception
                 End Try
@@ -849,6 +853,14 @@ Namespace ZALREREXFoundation.Order
 
             SyncLock _hsOrderID
                 _hsOrderID.Clear()
+            End SyncLock
+
+            SyncLock _hsDealKey
+                _hsDealKey.Clear()
+            End SyncLock
+
+            SyncLock _dictDealInAdvance
+                _dictDealInAdvance.Clear()
             End SyncLock
         End Sub
 

@@ -70,7 +70,7 @@ Public Class OrderGridControl
 
     ''' <summary>
     ''' Corrupted-state exceptions such as access violations reach this Catch only because of this
-    ''' attribute, and every exception here is swallowed.
+    ''' attribute, and every exception here is rethrown to the caller.
     ''' </summary>
     <HandleProcessCorruptedStateExceptions>
     Public Sub ApplyOrders(ords As OrderBase())
@@ -97,7 +97,7 @@ Public Class OrderGridControl
             UpdateGrid()
             DgvOrder.ClearSelection()
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -430,6 +430,7 @@ Public Class OrderGridControl
         ' Picks the Value that places the order in row 0, since 270 then gives idx = rowIdx.
         ' Example: 10 orders with rowIdx 3 gives Value 7. Setting Value raises ValueChanged, which
         ' rebuilds the rows.
+        If rowIdx = -1 Then Return False
         Dim value = _lstOrders.Count - rowIdx
         VsbOrder.Value = If(value < 0, 0, value)
         If rowIdx <> -1 AndAlso DgvOrder.Rows.Count > 0 Then

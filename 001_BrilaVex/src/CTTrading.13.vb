@@ -358,8 +358,8 @@ Partial Public Class CTTrading
         End Try
     End Function
     Sub SetAcclist_Demo()
-        ' The upper bound is inclusive, so this adds one more row than the constant's value.
-        For i As Integer = 0 To MobileBindingRemovalTimeoutSeconds
+        ' The upper bound is inclusive, so this adds 11 rows.
+        For i As Integer = 0 To 10
             Dim dr As DataRow = dt_Acc_List.NewRow
             Dim mi As ImageConverter = New ImageConverter
             dr("商品") = "TXF" & i

@@ -190,7 +190,7 @@ Partial Public Class CTTrading
             .Cursor = Cursors.Hand
             With .ShadowDecoration
                 .Color = Color.FromArgb(0, 0, 0)
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)
@@ -214,7 +214,7 @@ Partial Public Class CTTrading
             .Cursor = Cursors.Hand
             With .ShadowDecoration
                 .Color = Color.FromArgb(0, 0, 0)
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)
@@ -409,7 +409,7 @@ Partial Public Class CTTrading
             .Cursor = Cursors.Hand
             With .ShadowDecoration
                 .Color = Color.FromArgb(0, 0, 0)
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)
@@ -431,7 +431,7 @@ Partial Public Class CTTrading
             .Cursor = Cursors.Hand
             With .ShadowDecoration
                 .Color = Color.FromArgb(0, 0, 0)
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)

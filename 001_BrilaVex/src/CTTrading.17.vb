@@ -355,7 +355,7 @@ Partial Public Class CTTrading
     Private Sub DataGridView_Account_API_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DataGridView_Account_API.CellFormatting
         Try
             '設定字型顏色
-            Dim 是手機 As Boolean = (DataGridView_Account_API.Rows(e.RowIndex).Cells(MobileBindingRemovalTimeoutSeconds).Value = "其他平台")
+            Dim 是手機 As Boolean = (DataGridView_Account_API.Rows(e.RowIndex).Cells(10).Value = "其他平台")
             If Not 是手機 Then Exit Sub
             Dim ColumnName = DataGridView_Account_API.Columns(e.ColumnIndex).DataPropertyName
 

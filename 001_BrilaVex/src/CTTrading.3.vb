@@ -76,8 +76,8 @@ Partial Public Class CTTrading
             Dim virtualMemoryBytes As Long
             Using currentProcess = System.Diagnostics.Process.GetCurrentProcess()
                 ' The flags request GDI objects (0) and USER objects (1) for this process.
-                gdiObjectCount = GetGuiResources(currentProcess.Handle, 0)
-                userObjectCount = GetGuiResources(currentProcess.Handle, 1)
+                gdiObjectCount = GetGuiResources(currentProcess.Handle, GuiResourceGdiObjects)
+                userObjectCount = GetGuiResources(currentProcess.Handle, GuiResourceUserObjects)
                 handleCount = currentProcess.HandleCount
                 threadCount = currentProcess.Threads.Count
                 privateMemoryBytes = currentProcess.PrivateMemorySize64
@@ -111,7 +111,7 @@ Partial Public Class CTTrading
             Dim failureMessage = If(gdiPlusFailure.Message, String.Empty).Replace(vbCr, " ").Replace(vbLf, " ")
             gdiPlusStatus = "失敗：" & gdiPlusFailure.GetType().Name & ": " & failureMessage
         End If
-        Return "資源快照（" & reason & "） GDI物件=" & gdiObjects.ToString(Globalization.CultureInfo.InvariantCulture) & " 使用者物件=" & userObjects.ToString(Globalization.CultureInfo.InvariantCulture) & " 控制代碼=" & handleCount.ToString(Globalization.CultureInfo.InvariantCulture) & " 執行緒=" & threadCount.ToString(Globalization.CultureInfo.InvariantCulture) & " 私有記憶體=" & (privateMemoryBytes \ MaximumBridgeUnchangedReceiptBytes).ToString(Globalization.CultureInfo.InvariantCulture) & "MB 虛擬記憶體=" & (virtualMemoryBytes \ MaximumBridgeUnchangedReceiptBytes).ToString(Globalization.CultureInfo.InvariantCulture) & "MB 平台=" & If(is64BitProcess, "x64", "x86") & " GDI+測試=" & gdiPlusStatus
+        Return "資源快照（" & reason & "） GDI物件=" & gdiObjects.ToString(Globalization.CultureInfo.InvariantCulture) & " 使用者物件=" & userObjects.ToString(Globalization.CultureInfo.InvariantCulture) & " 控制代碼=" & handleCount.ToString(Globalization.CultureInfo.InvariantCulture) & " 執行緒=" & threadCount.ToString(Globalization.CultureInfo.InvariantCulture) & " 私有記憶體=" & (privateMemoryBytes \ 1048576).ToString(Globalization.CultureInfo.InvariantCulture) & "MB 虛擬記憶體=" & (virtualMemoryBytes \ 1048576).ToString(Globalization.CultureInfo.InvariantCulture) & "MB 平台=" & If(is64BitProcess, "x64", "x86") & " GDI+測試=" & gdiPlusStatus
     End Function
 
     Private Sub CleanupOldErrLogFilesIfDue()
@@ -125,7 +125,7 @@ Partial Public Class CTTrading
             LastErrLogCleanupDate = currentDate
             ' Files dated before this are deleted: on day D a file dated D-90 is kept and one
             ' dated D-91 is removed.
-            Dim firstKeptDate = currentDate.AddDays(-90)
+            Dim firstKeptDate = currentDate.AddDays(-ErrLogRetentionDays)
             Dim errLogFolder = IO.Path.Combine(Application.StartupPath, "ErrLog")
             Dim deletedCount = DeleteErrLogFilesBefore(errLogFolder, firstKeptDate)
             If deletedCount > 0 Then
@@ -166,12 +166,12 @@ Partial Public Class CTTrading
 
     Private Shared Function TryGetErrLogFileDate(fileName As String, ByRef fileDate As DateTime) As Boolean
         fileDate = DateTime.MinValue
-        If fileName Is Nothing OrElse fileName.Length < MobileBindingRemovalTimeoutSeconds Then
+        If fileName Is Nothing OrElse fileName.Length < 10 Then
             Return False
         ElseIf Not String.Equals(IO.Path.GetExtension(fileName), ".txt", StringComparison.OrdinalIgnoreCase) Then
             Return False
         End If
-        Return DateTime.TryParseExact(fileName.Substring(0, MobileBindingRemovalTimeoutSeconds), "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, fileDate)
+        Return DateTime.TryParseExact(fileName.Substring(0, 10), "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, fileDate)
     End Function
 
     Private Shared Function BuildErrLogCleanupLine(deletedCount As Integer, firstKeptDate As DateTime) As String
@@ -240,7 +240,7 @@ Partial Public Class CTTrading
     End Sub
 
     Private Shared Function IsSafeBridgeBootstrapMessage(ByVal message As String) As Boolean
-        If String.IsNullOrWhiteSpace(message) OrElse message.Length > AccReportReadRetryDelayMilliseconds Then Return False
+        If String.IsNullOrWhiteSpace(message) OrElse message.Length > 200 Then Return False
         If String.Equals(message, "橋接器登入暫時無法啟動，其他下單機功能繼續運作。", StringComparison.Ordinal) Then Return True
         If Regex.IsMatch(message, "^橋接器登入暫時無法完成（診斷：[A-Z0-9_]{1,96}），正在自動重試。$", RegexOptions.CultureInvariant) Then Return True
 
@@ -408,7 +408,7 @@ Partial Public Class CTTrading
         ' and the display name from index 36. Length above 36 ensures the name is not empty; keys
         ' that do not match are shown unchanged.
         If strategyKey.Length > 36 AndAlso strategyKey.StartsWith("橋接_", StringComparison.Ordinal) _
-           AndAlso strategyKey(35) = "_"c AndAlso Guid.TryParseExact(strategyKey.Substring(3, MaximumBridgeExpiryNotices), "N", sourceId) Then
+           AndAlso strategyKey(35) = "_"c AndAlso Guid.TryParseExact(strategyKey.Substring(3, 32), "N", sourceId) Then
             Return strategyKey.Substring(36)
         End If
         Return strategyKey
@@ -417,7 +417,7 @@ Partial Public Class CTTrading
     Public Shared Function GetBridgeSourceKey(ByVal strategyKey As String) As String
         Dim sourceId As Guid
         If strategyKey IsNot Nothing AndAlso strategyKey.Length > 36 AndAlso strategyKey.StartsWith("橋接_", StringComparison.Ordinal) _
-           AndAlso strategyKey(35) = "_"c AndAlso Guid.TryParseExact(strategyKey.Substring(3, MaximumBridgeExpiryNotices), "N", sourceId) Then
+           AndAlso strategyKey(35) = "_"c AndAlso Guid.TryParseExact(strategyKey.Substring(3, 32), "N", sourceId) Then
             ' Re-formatting the parsed GUID gives one key per source even when the hex digits in
             ' the name differ in letter case.
             Return sourceId.ToString("N")
@@ -439,7 +439,7 @@ Partial Public Class CTTrading
         e.Value = displayName
         e.FormattingApplied = True
         cell.ToolTipText = "策略：" & displayName & Environment.NewLine _
-            & "橋接器來源識別：" & strategyKey.Substring(3, MaximumBridgeExpiryNotices) & Environment.NewLine _
+            & "橋接器來源識別：" & strategyKey.Substring(3, 32) & Environment.NewLine _
             & "完整識別：" & strategyKey
     End Sub
 
@@ -450,7 +450,7 @@ Partial Public Class CTTrading
             If column.DataPropertyName = "進場均價" OrElse column.DataPropertyName = "報價" Then
                 column.HeaderText = If(column.DataPropertyName = "進場均價", "進場均價", "最新報價")
                 column.Visible = True
-                column.MinimumWidth = Math.Max(column.MinimumWidth, ErrLogRetentionDays)
+                column.MinimumWidth = Math.Max(column.MinimumWidth, 90)
                 column.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
                 column.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             End If

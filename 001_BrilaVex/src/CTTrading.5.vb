@@ -85,7 +85,7 @@ Partial Public Class CTTrading
         Guna2DragControl2.DockIndicatorTransparencyValue = 0.6R
         Guna2DragControl2.TargetControl = Me.Lab_CheckTrading
         Guna2DragControl2.TransparentWhileDrag = False
-        Timer_CheckBrokerSymbCode.Interval = AccReportReadRetryDelayMilliseconds
+        Timer_CheckBrokerSymbCode.Interval = 200
         Timer_OrderNotSyncToNotice2.Interval = 1500
         Timer_UpdateAccQty.Interval = 5000
         NotifyIcon1.Icon = CType(resources.GetObject("NotifyIcon1.Icon"), System.Drawing.Icon)

@@ -444,7 +444,7 @@ Partial Public Class CTTrading
 
         ' A scan time below 10 is replaced and saved back. The value is in hundredths of a second:
         ' for example, 50 shows as "0.5秒" and sets the timer interval to 500 ms.
-        My.Settings.Setup_ScanTime = If(My.Settings.Setup_ScanTime < 10, MobileBindingRemovalTimeoutSeconds, My.Settings.Setup_ScanTime)
+        My.Settings.Setup_ScanTime = If(My.Settings.Setup_ScanTime < 10, 10, My.Settings.Setup_ScanTime)
         TrackBar_ScanTime.Value = My.Settings.Setup_ScanTime
         Lab_ReadSeconds.Text = My.Settings.Setup_ScanTime * 0.01 & "秒"
         Timer_Runing.Interval = My.Settings.Setup_ScanTime * 10

@@ -488,7 +488,7 @@ Partial Public Class CTTrading
                 OnceQty += 1
             End If
 
-            If OnceQty = 1 Or OnceQty = MobileBindingRemovalTimeoutSeconds Or OnceQty = 20 Then
+            If OnceQty = 1 Or OnceQty = 10 Or OnceQty = 20 Then
                 GetNewSignalCount += 1
 
                 GetSubList()
@@ -650,7 +650,7 @@ Partial Public Class CTTrading
         Task.Run(
             Async Function()
                 Try
-                    Await Task.Delay(TimeSpan.FromSeconds(MobileBindingRemovalTimeoutSeconds), token)
+                    Await Task.Delay(TimeSpan.FromSeconds(10), token)
                     If token.IsCancellationRequested Then Return
                 Catch ex As TaskCanceledException
                     Return

@@ -223,7 +223,7 @@ Partial Public Class CTTrading
         If _bridgeReceiver Is Nothing OrElse _bridgeReceiver.ActiveSourceCount < 2 Then Return
         Dim nowTicks = DateTime.UtcNow.Ticks
         ' The check runs at most every 5 seconds, which is 50,000,000 ticks.
-        If nowTicks - _bridgeSharedCodeCheckedAt < TimeSpan.FromSeconds(5).Ticks Then Return
+        If nowTicks - _bridgeSharedCodeCheckedAt < TimeSpan.FromSeconds(BridgeSharedCodeCheckSeconds).Ticks Then Return
         _bridgeSharedCodeCheckedAt = nowTicks
         CheckBridgeSharedProductCodes()
     End Sub

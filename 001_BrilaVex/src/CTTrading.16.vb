@@ -81,7 +81,7 @@ Partial Public Class CTTrading
             dt_OrderNo.WriteXml(Application.StartupPath & "/DB/UserOrderNO") '更新委託資料庫
             dt_Acc_List.WriteXml(Application.StartupPath & "/DB/" & TextXML_Acc_List) '紀錄帳戶庫存
             SchedulePublishOrdersSnapshot()
-            SchedulePublishPositionsSnapshot(DirectCast(Cmb_Broker_Acc, ComboBox).Text.Trim())
+            SchedulePublishPositionsSnapshot(Cmb_Broker_Acc.Text.Trim())
             BuildAccountSummaryPayload()
 
             ReportOrderFillBackground(
@@ -135,8 +135,7 @@ Partial Public Class CTTrading
             If dt_OrderNo.Select("委託書號='" & OrderNO & "'").Length = 0 Then '用後六碼比對委託書號
                 ' The fallback compares only the last six characters of the order number, within
                 ' the same symbol.
-                Dim nDR = dt_OrderNo.Select($"委託書號 LIKE '%{Strings.Right(OrderNO, 6)}%' AND 代碼='{Symb}'")
-                Return nDR
+                Return dt_OrderNo.Select($"委託書號 LIKE '%{Strings.Right(OrderNO, 6)}%' AND 代碼='{Symb}'")
             End If
         Catch ex As Exception
 
@@ -151,8 +150,7 @@ Partial Public Class CTTrading
             ' row.
             Dim DRF = dt_OrderNo.Select($"委託書號 = '{OrderNO}' AND NOT 委託書號 LIKE '[[]已結束]%'")
             If DRF.Length = 0 Then
-                Dim nDR = dt_OrderNo.Select($"委託書號 LIKE '%{OrderNO}%' AND 代碼 = '{Symb}' AND NOT 委託書號 LIKE '[[]已結束]%'")
-                Return nDR
+                Return dt_OrderNo.Select($"委託書號 LIKE '%{OrderNO}%' AND 代碼 = '{Symb}' AND NOT 委託書號 LIKE '[[]已結束]%'")
             End If
             Return DRF
         Catch ex As Exception

@@ -650,8 +650,8 @@ Partial Public Class CTTrading
     Private LossForeColor As Color = Color.FromArgb(CType(CType(54, Byte), Integer), CType(CType(165, Byte), Integer), CType(CType(127, Byte), Integer))
     ' WPF 型別欄位放在巢狀類別：CTTrading 載入時不必解析 WPF（無 WPF 的環境也能建立表單）
     Private NotInheritable Class ChatLineColors
-        Public Shared ChatLineColor As System.Windows.Media.Color = System.Windows.Media.Color.FromRgb(CType(CType(241, Byte), Byte), CType(CType(211, Byte), Byte), CType(CType(150, Byte), Byte))
-        Public Shared ChatLineFillColor As System.Windows.Media.Color = System.Windows.Media.Color.FromRgb(CType(CType(250, Byte), Byte), CType(CType(247, Byte), Byte), CType(CType(239, Byte), Byte))
+        Public Shared ChatLineColor As System.Windows.Media.Color = System.Windows.Media.Color.FromRgb(CType(241, Byte), CType(211, Byte), CType(150, Byte))
+        Public Shared ChatLineFillColor As System.Windows.Media.Color = System.Windows.Media.Color.FromRgb(CType(250, Byte), CType(247, Byte), CType(239, Byte))
     End Class
 
     ' 績效報表檔案狀態：未載入、啟動中或已就緒；只有 Ready 可保存主檔。

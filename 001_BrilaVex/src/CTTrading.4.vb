@@ -168,7 +168,7 @@ Partial Public Class CTTrading
         ' the method still returns True.
         Try
             AddStrategyUsed(position.StrategyName)
-            If CBool(UseStrategyReader) Then SetRegisterFile(position.StrategyName)
+            If UseStrategyReader Then SetRegisterFile(position.StrategyName)
         Catch ex As Exception
             WriteBridgeLog("策略已加入，讀取器登錄待確認：" & ex.Message)
         End Try

@@ -215,8 +215,7 @@ Partial Public Class CTTrading
     Private Sub Timer_OpenLastSwitch_Tick(sender As Object, e As EventArgs) Handles Timer_OpenLastSwitch.Tick
         Timer_OpenLastSwitch.Stop()
         Try
-            Dim TradingSwitch As String = GetUserConfig("交易開關")
-            Dim Switch As Boolean = CBool(TradingSwitch)
+            Dim Switch As Boolean = CBool(GetUserConfig("交易開關"))
 
             Dim SwitchStr As String = If(Switch, "開啟", "關閉")
             SetTradingSwitch(Switch, $"登入後，系統將在3秒後自動恢復上次關閉前的交易狀態【{SwitchStr}】（即交易是否為開啟或關閉）。")

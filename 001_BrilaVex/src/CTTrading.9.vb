@@ -222,9 +222,7 @@ Partial Public Class CTTrading
         Else
 
 
-            Dim eData As WebSocket4Net.DataReceivedEventArgs = CType(e, WebSocket4Net.DataReceivedEventArgs)
-
-            Dim receivedBytes As Byte() = eData.Data
+            Dim receivedBytes As Byte() = e.Data
 
 
             Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter

@@ -86,7 +86,7 @@ Partial Public Class CTTrading
         Dim summaryPayload As JObject = Nothing
 
         Await RunOnUiThreadAsync(Sub()
-                                     selectedAccountKey = CType(Cmb_Broker_Acc, ComboBox).Text.Trim()
+                                     selectedAccountKey = Cmb_Broker_Acc.Text.Trim()
                                      brokerName = CircleBtn_Broker.Text.Trim()
                                      ' Built before the empty-key check, e.g. broker "ABC" and key
                                      ' "1234" give "ABC-1234".

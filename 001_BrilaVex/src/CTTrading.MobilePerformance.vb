@@ -67,7 +67,7 @@ Partial Public Class CTTrading
     Private Async Function PublishCurrentPerformanceAsync() As Task
         If _sync Is Nothing OrElse Not _sync.IsConnected Then Exit Function
 
-        Dim brokerAccNO As String = CType(Cmb_Broker_Acc, ComboBox).Text.Trim()
+        Dim brokerAccNO As String = Cmb_Broker_Acc.Text.Trim()
 
         If brokerAccNO = "" Then Exit Function
 

@@ -122,7 +122,7 @@ Partial Public Class CTTrading
         Sub()
             ' A Return inside this lambda only leaves the lambda, so the blank account is checked
             ' again after the await.
-            accId = DirectCast(Cmb_Broker_Acc, ComboBox).Text.Trim()
+            accId = Cmb_Broker_Acc.Text.Trim()
             If String.IsNullOrWhiteSpace(accId) Then Return
             groups = BuildStrategyGroupItems(accId)
         End Sub)
@@ -152,7 +152,7 @@ Partial Public Class CTTrading
             Await Task.Delay(900, token)
 
             If _sync IsNot Nothing AndAlso _sync.IsConnected Then
-                Dim accId As String = DirectCast(Cmb_Broker_Acc, ComboBox).Text.Trim()
+                Dim accId As String = Cmb_Broker_Acc.Text.Trim()
                 If accId = "" Then Exit Sub
                 ' Passing the token lets a newer schedule also cancel a publish that is already in
                 ' progress.

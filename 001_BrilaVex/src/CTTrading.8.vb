@@ -64,12 +64,12 @@ Partial Public Class CTTrading
         Try
             Dim path As String = Application.StartupPath ' 取得當前應用程式執行的路徑
             Dim drive As New DriveInfo(System.IO.Path.GetPathRoot(path))
-            Dim freeGB As Long = drive.AvailableFreeSpace \ 1048576
+            Dim freeMB As Long = drive.AvailableFreeSpace \ 1048576
             Dim threshold As Long = 500
-            If freeGB < threshold Then ' 如果剩餘空間少於 500 MB，則發出警告
+            If freeMB < threshold Then ' 如果剩餘空間少於 500 MB，則發出警告
                 If CheckDiskStatus = True Then
                     CheckDiskStatus = False
-                    ShowDiskWarningUI(freeGB)
+                    ShowDiskWarningUI(freeMB)
                 End If
             Else
                 CheckDiskStatus = True

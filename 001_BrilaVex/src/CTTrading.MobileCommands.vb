@@ -91,7 +91,7 @@ Partial Public Class CTTrading
                                            Dim categoryId = SafeString(query("category"))
                                            Dim searchText = SafeString(query("search"))
                                            Dim cursor = SafeString(query("cursor"))
-                                           Dim pageSize = SafeInteger(query("pageSize"), MobileOwnerRegistrationSyncWaitSeconds)
+                                           Dim pageSize = SafeInteger(query("pageSize"), 30)
                                            Dim page = BuildMobileLogPageFromApLog(requestedDate, categoryId, searchText, cursor, pageSize)
                                            Await _sync.PublishMobileLogsPageAsync(requestedDate, page, args.CommandId)
                                            Return FenvodexCommandExecutionResult.Ok("AP 已完成指令。")

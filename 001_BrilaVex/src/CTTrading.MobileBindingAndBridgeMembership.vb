@@ -42,7 +42,7 @@ Partial Public Class CTTrading
 
         Dim requestId = FenvodexSyncClient.CreateBindingRemovalRequestId()
         ' The tracker gets a 10-second deadline. If it refuses this request, nothing is sent.
-        If Not _mobileBindingRemovalTracker.TryBegin(requestId, member.BindingId, member.Label, DateTimeOffset.UtcNow.AddSeconds(10)) Then
+        If Not _mobileBindingRemovalTracker.TryBegin(requestId, member.BindingId, member.Label, DateTimeOffset.UtcNow.AddSeconds(MobileBindingRemovalTimeoutSeconds)) Then
             SafeMobileBindingUi(Sub(form) form.ShowRemovalFailure("移除失敗，請稍後再試。"))
             Return
         End If

@@ -130,7 +130,7 @@ Partial Public Class CTTrading
 
     Private Async Function WaitForFenvodexMobileSyncAsync() As Task
         ' The sync client is polled every 100 ms for up to 30 seconds.
-        Dim deadline = DateTime.UtcNow.AddSeconds(30)
+        Dim deadline = DateTime.UtcNow.AddSeconds(MobileOwnerRegistrationSyncWaitSeconds)
         Dim syncReady As Boolean = False
 
         Do

@@ -351,7 +351,7 @@ Partial Public Class CTTrading
     End Function
 
     Private Sub Guna2ImageButton14_Click(sender As Object, e As EventArgs) Handles Guna2ImageButton14.Click
-        Dim strHTML = $"📌 訊號口數與真實持倉口數不一致的說明
+        Dim messageText = $"📌 訊號口數與真實持倉口數不一致的說明
 
 當策略訊號與實際持倉不一致時，系統會提供提示，以確保交易部位與策略同步。
 
@@ -364,11 +364,11 @@ Partial Public Class CTTrading
   ❌ **部位不一致**：狀態欄顯示 **紅色叉號**，提醒策略訊號與實際持倉不符，可能需要手動調整或確認交易紀錄。
 
 這樣的機制能幫助你即時發現部位異常，確保交易策略執行與倉位管理的準確性。"
-        SetMessageDialog("説明", strHTML)
+        SetMessageDialog("説明", messageText)
     End Sub
 
     Private Sub Guna2ImageButton28_Click(sender As Object, e As EventArgs) Handles Guna2ImageButton28.Click
-        Dim strHTML = "📌 **策略專區功能說明**
+        Dim messageText = "📌 **策略專區功能說明**
 
 1️ **訊號存放位置**
    ▪ 支援多種交易平台與程式語言訊號來源，包括：
@@ -399,12 +399,12 @@ Partial Public Class CTTrading
      🔹 其他來源訊號（如 **Multicharts、Python**）也需確保源頭不再輸出，否則策略仍可能收到訊號。
 
 "
-        SetMessageDialog("説明", strHTML)
+        SetMessageDialog("説明", messageText)
     End Sub
 
 
     Private Sub Guna2ImageButton29_Click(sender As Object, e As EventArgs) Handles Guna2ImageButton29.Click
-        Dim strHTML = "📌 **日誌功能說明**
+        Dim messageText = "📌 **日誌功能說明**
 
 1️ **詳細 Log 紀錄**
    ▪ 完整記錄所有交易執行過程，包括：
@@ -424,7 +424,7 @@ Partial Public Class CTTrading
    ▪ 若遇異常，可透過 上傳 Log 功能，將當日記錄提交給客服，協助分析與排除問題。
 
 "
-        SetMessageDialog("説明", strHTML)
+        SetMessageDialog("説明", messageText)
     End Sub
 
     '計算對應NinjaTrader中DecimalPlaces 要顯示小數點幾位數

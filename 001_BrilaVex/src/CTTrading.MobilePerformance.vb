@@ -33,7 +33,7 @@ Partial Public Class CTTrading
 
             Dim brokerAccNO As String = ""
             Dim accountPayload As List(Of JObject) = Nothing
-            Dim air As Boolean = False
+            Dim hasAccount As Boolean = False
 
             ' Reads the combo box and builds the items on the UI thread, because WinForms controls
             ' must only be touched there.
@@ -43,13 +43,13 @@ Partial Public Class CTTrading
 
                 If brokerAccNO <> "" Then
                     accountPayload = BuildPerformanceItems(brokerAccNO)
-                    air = True
+                    hasAccount = True
                 End If
             End Sub)
 
             If String.IsNullOrWhiteSpace(brokerAccNO) Then Exit Sub
 
-            If air Then
+            If hasAccount Then
                 ' A missing payload is still sent, as an empty list.
                 If accountPayload Is Nothing Then
                     accountPayload = New List(Of JObject)()

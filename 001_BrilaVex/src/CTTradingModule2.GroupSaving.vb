@@ -154,7 +154,7 @@ Partial Public Class CTTradingModule2
     ''' <summary> 更新群組資料行 </summary>
     Private Sub UpdateGroupRow(ByRef groupRow As DataRow, strategyRow As DataRow)
         SetActionGo(False)
-        Dim Ibc As New ImageConverter
+        Dim imgConverter As New ImageConverter
         groupRow("群組") = Lab_StrategyGroupName.Text.Trim()
         ' Compute yields DBNull when no strategy row matches this group.
         groupRow("Qty") = CTTrading.GetNullChange(CTTrading.GetStrategyDate.Compute("Sum(當前部位)", $"{Lab_StrategyGroupName.Text}='{Lab_StrategyGroupName.Text}'"))
@@ -211,11 +211,11 @@ Partial Public Class CTTradingModule2
         ' A blank or DBNull value becomes False, so the CBool below cannot fail on it.
         groupRow("模擬Check") = If(IsDBNull(groupRow("模擬Check")) OrElse String.IsNullOrEmpty(groupRow("模擬Check").ToString()), False, groupRow("模擬Check"))
         groupRow("狀態Check") = True
-        groupRow("模擬Img") = Ibc.ConvertTo(If(CBool(groupRow("模擬Check")), My.Resources.checkbox_circle_fill_y, My.Resources.checkbox_blank_circle_line_g), GetType(Byte()))
+        groupRow("模擬Img") = imgConverter.ConvertTo(If(CBool(groupRow("模擬Check")), My.Resources.checkbox_circle_fill_y, My.Resources.checkbox_blank_circle_line_g), GetType(Byte()))
         ' A group with no 交易代碼 gets the trading-off image.
-        groupRow("狀態Img") = Ibc.ConvertTo(If(String.IsNullOrEmpty(groupRow("代碼").ToString()), My.Resources.TradingOFF_y, My.Resources.TradingON_y), GetType(Byte()))
-        groupRow("清單Img") = Ibc.ConvertTo(My.Resources.file_list_2_fill, GetType(Byte()))
-        groupRow("設定Img") = Ibc.ConvertTo(My.Resources.settings_4_fill_y, GetType(Byte()))
+        groupRow("狀態Img") = imgConverter.ConvertTo(If(String.IsNullOrEmpty(groupRow("代碼").ToString()), My.Resources.TradingOFF_y, My.Resources.TradingON_y), GetType(Byte()))
+        groupRow("清單Img") = imgConverter.ConvertTo(My.Resources.file_list_2_fill, GetType(Byte()))
+        groupRow("設定Img") = imgConverter.ConvertTo(My.Resources.settings_4_fill_y, GetType(Byte()))
         groupRow.EndEdit()
         ' Commits the edit so the row no longer reads as Modified.
         groupRow.AcceptChanges()

@@ -32,9 +32,9 @@ Partial Public Class CTTradingModule2
                         .Chk_AutoChange.Checked = targetRow("市價轉倉Boolean")
                         .TB_ContractMonth.Text = targetRow("合約月份")
                         ' The edit dialog time is 最後交易日 plus 換倉時間, not 換倉日期.
-                        Dim d1 As Date = Date.Parse(targetRow("最後交易日"))
-                        Dim ts As TimeSpan = TimeSpan.Parse(targetRow("換倉時間"))
-                        .UcDateTimeSelectPan_Settlement.CurrentTime = d1.Add(ts) ' 設置為新的時間
+                        Dim lastTradeDate As Date = Date.Parse(targetRow("最後交易日"))
+                        Dim rolloverTime As TimeSpan = TimeSpan.Parse(targetRow("換倉時間"))
+                        .UcDateTimeSelectPan_Settlement.CurrentTime = lastTradeDate.Add(rolloverTime) ' 設置為新的時間
                     End With
                 Case 14 ' 刪除Img
                     ' 加入刪除確認
@@ -62,7 +62,7 @@ Partial Public Class CTTradingModule2
             ' 最後交易日 is the chosen date plus 提前天數 days. With 2 early days it lands two days after
             ' 換倉日期. The edit handler rebuilds its time from this field plus 換倉時間.
             Dim SettlementEndDate As String = settlementDate.AddDays(iEarlyDay).ToString("yyyy/MM/dd")
-            Dim chktime As String = settlementDate.ToString("yyyy/MM/dd")
+            Dim rolloverDate As String = settlementDate.ToString("yyyy/MM/dd")
 
             ' The product combo text is expected as "code - name"; only the part before the first
             ' '-' is kept.
@@ -72,7 +72,7 @@ Partial Public Class CTTradingModule2
             Dim Isnew As Boolean = (existingRow Is Nothing)
 
             Dim targetRow As DataRow = If(Isnew, dt_Settlement.NewRow(), existingRow)
-            Dim imgTPconvert As New System.Drawing.ImageConverter()
+            Dim imgConverter As New System.Drawing.ImageConverter()
 
             targetRow("劵商") = CTTrading.CircleBtn_Broker.Text
             ' The lookup above uses the groupName argument, but the stored group comes from the
@@ -81,7 +81,7 @@ Partial Public Class CTTradingModule2
             targetRow("群組名稱") = Lab_StrategyGroupName.Text
             targetRow("最後交易日") = SettlementEndDate
             targetRow("提前天數") = iEarlyDay
-            targetRow("換倉日期") = chktime
+            targetRow("換倉日期") = rolloverDate
             targetRow("換倉時間") = settlementDate.ToString("HH:mm")
             targetRow("合約月份") = contractMonth
             targetRow("商品代碼") = ProductNo
@@ -92,10 +92,10 @@ Partial Public Class CTTradingModule2
             targetRow("市價轉倉Boolean") = AutoChange
             ' The status flag and its image are reset to unchecked on every save, including edits.
             targetRow("狀態Boolean") = False
-            targetRow("市價轉倉Img") = imgTPconvert.ConvertTo(If(AutoChange, My.Resources.checkbox_circle_fill_y, My.Resources.checkbox_blank_circle_line_y), GetType(Byte()))
-            targetRow("狀態Img") = imgTPconvert.ConvertTo(My.Resources.checkbox_blank_circle_line_y, GetType(Byte()))
-            targetRow("編輯Img") = imgTPconvert.ConvertTo(My.Resources.file_edit_fill, GetType(Byte()))
-            targetRow("刪除Img") = imgTPconvert.ConvertTo(My.Resources.delete_bin_fill_y, GetType(Byte()))
+            targetRow("市價轉倉Img") = imgConverter.ConvertTo(If(AutoChange, My.Resources.checkbox_circle_fill_y, My.Resources.checkbox_blank_circle_line_y), GetType(Byte()))
+            targetRow("狀態Img") = imgConverter.ConvertTo(My.Resources.checkbox_blank_circle_line_y, GetType(Byte()))
+            targetRow("編輯Img") = imgConverter.ConvertTo(My.Resources.file_edit_fill, GetType(Byte()))
+            targetRow("刪除Img") = imgConverter.ConvertTo(My.Resources.delete_bin_fill_y, GetType(Byte()))
             targetRow("寫入狀態") = "自訂"
             ' DateCode is the current time to the millisecond (yyyyMMdd plus HHmmssfff, 17 digits)
             ' followed by the contract month, so a yyyyMM month gives 23 characters. It is
@@ -133,11 +133,11 @@ Partial Public Class CTTradingModule2
     ''' </summary>
     Public Sub SetAllUpdateSettlementDate(existingRow As DataRow(), sTime As String, AutoChange As Boolean)
         Try
-            Dim imgTPconvert As New System.Drawing.ImageConverter()
+            Dim imgConverter As New System.Drawing.ImageConverter()
             For Each row As DataRow In existingRow
                 row("換倉時間") = sTime
                 row("市價轉倉Boolean") = AutoChange
-                row("市價轉倉Img") = imgTPconvert.ConvertTo(If(AutoChange, My.Resources.checkbox_circle_fill_y, My.Resources.checkbox_blank_circle_line_y), GetType(Byte()))
+                row("市價轉倉Img") = imgConverter.ConvertTo(If(AutoChange, My.Resources.checkbox_circle_fill_y, My.Resources.checkbox_blank_circle_line_y), GetType(Byte()))
             Next
         Catch ex As Exception
             Return
@@ -281,7 +281,7 @@ Partial Public Class CTTradingModule2
 
     Public Function GetBrokerAPIName() As String
         ' Broker display name to the API name used in the per-broker product file name.
-        Dim dici As New Dictionary(Of String, String) From {
+        Dim apiNames As New Dictionary(Of String, String) From {
                                             {"群益", "Capital"},
                                             {"康和", "Concord"},
                                             {"凱基", "KGI"},
@@ -293,8 +293,8 @@ Partial Public Class CTTradingModule2
                                        }
         Dim name As String = My.Settings.Broker_Name
 
-        If dici.ContainsKey(name) Then
-            Return dici(name)
+        If apiNames.ContainsKey(name) Then
+            Return apiNames(name)
         Else
             Return ""
         End If
@@ -382,15 +382,15 @@ Partial Public Class CTTradingModule2
             CTTrading.GetOFSettlementListXML() '確認是否最新 若不是則下載
             Dim filePath As String = Application.StartupPath & "/DB/OFSettlementList"
             If Not My.Computer.FileSystem.FileExists(filePath) Then Exit Sub
-            Dim Lstable As New DataTable
+            Dim fileTable As New DataTable
             ' Clone copies only the schema, so the file is read into the same columns before
             ' merging.
-            Lstable = dt_OFSymbselttlenmtRowData.Clone
-            Lstable.ReadXml(filePath)
+            fileTable = dt_OFSymbselttlenmtRowData.Clone
+            fileTable.ReadXml(filePath)
             ' An empty file leaves the current list and its saved file untouched.
-            If Lstable.Rows.Count = 0 Then Exit Sub
+            If fileTable.Rows.Count = 0 Then Exit Sub
 
-            MergeSettlementData(dt_OFSymbselttlenmtRowData, Lstable)
+            MergeSettlementData(dt_OFSymbselttlenmtRowData, fileTable)
             CTTrading.Log_Add("系統", "換倉明細已成功更新。", False, False)
 
         Catch ex As Exception

@@ -15,11 +15,11 @@ Partial Public Class CTTradingModule2
         Try
 
 
-            Dim SSSType As String = CTTrading.CircleBtn_Broker.Text
+            Dim broker As String = CTTrading.CircleBtn_Broker.Text
             ' Strings.Right returns the whole string when it is shorter than the count, so a short
             ' year does not throw here.
-            Dim nn As String = Strings.Right(sYear, 1)
-            Dim nnn As String = Strings.Right(sYear, 2)
+            Dim year1 As String = Strings.Right(sYear, 1)
+            Dim year2 As String = Strings.Right(sYear, 2)
             Dim sSymbmonth2 As String = If(sSymbMonth < 10, "0" & sSymbMonth, sSymbMonth.ToString)
             ' Only the text before the first "-" is kept, so a combo entry like "TXF-..." becomes
             ' "TXF".
@@ -28,16 +28,16 @@ Partial Public Class CTTradingModule2
             Select Case sExchange
                 Case "TWF", "期交所", "TAIFEX", "TIMEX"
                     '不要使用加號，批次問題
-                    If SSSType <> "群益" Then
+                    If broker <> "群益" Then
                         ' Month code plus last year digit: TXF, March, "2025" gives "TXFC5".
-                        Return sSymbName & GetSymbMonthCode(sSymbMonth) & nn
+                        Return sSymbName & GetSymbMonthCode(sSymbMonth) & year1
                     Else
                         ' The mapped code plus a two-digit month: TXF, March gives "TX03".
                         Return GetCapitalSymb(sSymbName) & sSymbmonth2
                     End If
                 Case Else
                     ' Code, two-digit year, two-digit month: CL, July, "2025" gives "CL2507".
-                    Return sSymbName & nnn & sSymbmonth2
+                    Return sSymbName & year2 & sSymbmonth2
             End Select
         Catch ex As Exception
             CTTrading.Log_Add("異常", "取得交易代碼程序2，" & ex.Message, False, True)
@@ -46,27 +46,27 @@ Partial Public Class CTTradingModule2
     End Function
     Public Function GetSymbCode4(sExchange As String, sSymbName As String, sSymbMonth As Short, sYear As String) As String
         Try
-            Dim ssSType As String = CTTrading.CircleBtn_Broker.Text
+            Dim broker As String = CTTrading.CircleBtn_Broker.Text
             ' Substring throws when sYear has fewer than two characters; the Catch then returns
             ' String.Empty.
-            Dim nn As String = sYear.Substring(sYear.Length - 1)
-            Dim nnn As String = sYear.Substring(sYear.Length - 2)
+            Dim year1 As String = sYear.Substring(sYear.Length - 1)
+            Dim year2 As String = sYear.Substring(sYear.Length - 2)
             Dim sSymbMonth2 As String = sSymbMonth.ToString("D2")
             ' Unlike GetSymbCode2, the text after "-" is not stripped, so bare codes are expected.
             Select Case sExchange
                 Case "TWF", "期交所", "TAIFEX", "TIMEX"
-                    If ssSType = "群益" Then
+                    If broker = "群益" Then
                         Dim CapitalSymb As String = GetCapitalSymb(sSymbName)
                         If CapitalSymb = "TM" Then
                             ' TM alone carries the year: TMF, March, "2025" gives "TM2503".
-                            Return $"{CapitalSymb}{nnn}{sSymbMonth2}"
+                            Return $"{CapitalSymb}{year2}{sSymbMonth2}"
                         Else
                             Return $"{CapitalSymb}{sSymbMonth2}"
                         End If
                     End If
-                    Return $"{sSymbName}{GetSymbMonthCode(sSymbMonth)}{nn}"
+                    Return $"{sSymbName}{GetSymbMonthCode(sSymbMonth)}{year1}"
                 Case Else
-                    Return $"{sSymbName}{nnn}{sSymbMonth2}"
+                    Return $"{sSymbName}{year2}{sSymbMonth2}"
             End Select
         Catch ex As Exception
             CTTrading.Log_Add("異常", $"取得交易代碼時出錯:{ex.Message}", False, True)
@@ -136,10 +136,10 @@ Partial Public Class CTTradingModule2
     ''' <param name="iSymbmonth">合約月份</param>
     ''' <returns>月份英文代碼</returns>
     Public Function GetSymbMonthCode(iSymbmonth As Short) As String
-        Dim ChartCode As String = "ABCDEFGHIJKL"
+        Dim monthLetters As String = "ABCDEFGHIJKL"
         ' 1 gives "A" and 12 gives "L"; any other month gives an empty string, so the code has no
         ' month letter.
-        Return If(iSymbmonth >= 1 AndAlso iSymbmonth <= 12, ChartCode(iSymbmonth - 1), "")
+        Return If(iSymbmonth >= 1 AndAlso iSymbmonth <= 12, monthLetters(iSymbmonth - 1), "")
     End Function
 
     ''' <summary>

@@ -96,7 +96,7 @@ Partial Public Class CTTradingModule2
             Dim strategyGroup As String = Lab_StrategyGroupName.Text.Trim()
             Dim settlementSymbCode As String = dt_Settlement.Select($"群組名稱='{strategyGroup}'").FirstOrDefault()?("商品代碼")?.ToString()
             ' Takes the text before the first "-", e.g. "TXF-臺指期" gives "TXF".
-            Dim currentSymbCode As String = CType(ComboBox_Product, ComboBox).Text.Split("-")(0).Trim()
+            Dim currentSymbCode As String = ComboBox_Product.Text.Split("-")(0).Trim()
             ' The match is by prefix, so the settlement code may carry text after the product
             ' code. No settlement row gives False, and an empty product text matches any non-empty
             ' code.
@@ -163,8 +163,8 @@ Partial Public Class CTTradingModule2
         ' Btn_FProduct selects the domestic list (dt_FProduct) and is stored as TF; otherwise the
         ' overseas list is used and stored as OF.
         groupRow("市場") = If(Btn_FProduct.Checked, "TF", "OF")
-        groupRow("交易所") = CType(ComboBox_Exchange, ComboBox).Text.Split("-")(0).Trim()
-        groupRow("商品") = CType(ComboBox_Product, ComboBox).Text.Split("-")(0).Trim()
+        groupRow("交易所") = ComboBox_Exchange.Text.Split("-")(0).Trim()
+        groupRow("商品") = ComboBox_Product.Text.Split("-")(0).Trim()
         ' The current contract is the first matching row in table order. The filter is unsorted,
         ' unlike the next-contract lookups.
         groupRow("合約月份") = dt_Settlement.Select($"群組名稱='{Lab_StrategyGroupName.Text}'").FirstOrDefault()?("合約月份")
@@ -190,8 +190,8 @@ Partial Public Class CTTradingModule2
             If(Switch_PMarket.Checked, "P", "M"),
             "L"
         )
-        groupRow("校正部位Switch") = CType(Chk_Correction, CheckBox).Checked
-        groupRow("當沖減半Switch") = CType(Chk_DayTrad, CheckBox).Checked
+        groupRow("校正部位Switch") = Chk_Correction.Checked
+        groupRow("當沖減半Switch") = Chk_DayTrad.Checked
         groupRow("範圍市價Switch") = Switch_PMarket.Checked
         groupRow("市價平倉Switch") = Switch_MarketClosing.Checked
         groupRow("讓點Switch") = Switch_PriceIncrease.Checked
@@ -346,7 +346,7 @@ Partial Public Class CTTradingModule2
             Dim dt As DataTable = If(Btn_FProduct.Checked, dt_FProduct, dt_FFProduct)
 
             ' 取得選中交易所代碼
-            Dim exchangeCode As String = CType(ComboBox_Exchange, ComboBox).Text.ToString()?.Split("-")(0).Trim()
+            Dim exchangeCode As String = ComboBox_Exchange.Text?.Split("-")(0).Trim()
             ' An empty exchange selection deletes nothing.
             If String.IsNullOrEmpty(exchangeCode) Then Exit Sub
 
@@ -388,7 +388,7 @@ Partial Public Class CTTradingModule2
             Dim dt As DataTable = If(Btn_FProduct.Checked, dt_FProduct, dt_FFProduct)
 
             ' 取得選中商品代碼
-            Dim productCode As String = CType(ComboBox_Product, ComboBox).Text.ToString()?.Split("-")(0).Trim()
+            Dim productCode As String = ComboBox_Product.Text?.Split("-")(0).Trim()
             ' An empty product selection deletes nothing.
             If String.IsNullOrEmpty(productCode) Then Exit Sub
 

@@ -67,14 +67,14 @@ Partial Public Class CTTradingModule2
     End Sub
 
     Public Sub SetDelImg()
-        Dim sSelect As String = ComboBox_Exchange.Text.ToString()
+        Dim sSelect As String = ComboBox_Exchange.Text
         Dim SHow As Boolean = sSelect?.EndsWith("(手動新增)")
 
         Btn_Del_exchangeCode.Visible = SHow
     End Sub
 
     Public Sub SetDelImg2()
-        Dim sSelect As String = ComboBox_Product.Text.ToString()
+        Dim sSelect As String = ComboBox_Product.Text
         Dim SHow As Boolean = sSelect?.EndsWith("(手動新增)")
 
         Btn_Del_symbCode.Visible = SHow

@@ -454,12 +454,12 @@ Partial Public Class CTTradingModule2
     End Sub
 
 
-    Public Sub SetMessageDialog(capiion As String, text As String)
+    Public Sub SetMessageDialog(caption As String, text As String)
         Dim result As DialogResult
         With Guna2MessageDialog1
             .Icon = Guna.UI2.WinForms.MessageDialogIcon.None
             .Style = Guna.UI2.WinForms.MessageDialogStyle.Light
-            .Caption = capiion
+            .Caption = caption
             .Buttons = Guna.UI2.WinForms.MessageDialogButtons.OK
             .Text = text
         End With

@@ -9,7 +9,7 @@ Public Class CTFollowTrading
     Dim TextXML_FollowList As String = "UserFollowList"  '交易清單名稱
     Dim Str As String = "" '字串用
     Dim Dir As String = Application.StartupPath & "\"
-    Dim Noumber As String = 0
+    Dim EditingRowKey As String = 0
     Private MoveStatus As Boolean = False
     Private ListLoadFailed As Boolean = False
     Private Sub CTFollowTrading_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -126,7 +126,7 @@ Public Class CTFollowTrading
         If dt_FollowList.Select().Count > 0 Then Timer_CheckFollow.Start()     '跟單清單使用中，輸出帳戶庫存
     End Sub
 #Region "按下新增按鈕"
-    Private Sub Btn_Add_Click(sender As Object, e As EventArgs) Handles Btn_DownUp.Click
+    Private Sub Btn_DownUp_Click(sender As Object, e As EventArgs) Handles Btn_DownUp.Click
         Select Case Btn_DownUp.Checked
             Case True
                 Panel_Add.Height = 220
@@ -196,7 +196,7 @@ Public Class CTFollowTrading
     End Sub
 
 
-    Private Sub Btn_Add_Click_1(sender As Object, e As EventArgs) Handles Btn_Add.Click
+    Private Sub Btn_Add_Click(sender As Object, e As EventArgs) Handles Btn_Add.Click
         If CheckFunStatus() <> True Then
             Exit Sub
         End If
@@ -268,27 +268,27 @@ Public Class CTFollowTrading
     Sub SetAdd()
         Try
 
-            Dim dr_nptv As DataRow
-            Dim convter_nptv As New System.Drawing.ImageConverter  '圖片
-            dr_nptv = dt_FollowList.NewRow
-            dr_nptv("跟單名稱") = TB_FollowName.Text
-            dr_nptv("商品代碼") = TB_SymbName.Text
+            Dim newRow As DataRow
+            Dim imageConverter As New System.Drawing.ImageConverter  '圖片
+            newRow = dt_FollowList.NewRow
+            newRow("跟單名稱") = TB_FollowName.Text
+            newRow("商品代碼") = TB_SymbName.Text
             ' Writers join folder and file name with no separator, so the stored folder must end
             ' in "\".
-            dr_nptv("輸出位置") = TB_AutoBackPath.Text & "\"
-            dr_nptv("最大口數") = TB_MaxQty.Text
-            dr_nptv("刪除Img") = convter_nptv.ConvertTo(My.Resources.delete_bin_fill_y, System.Type.GetType("System.Byte[]"))
+            newRow("輸出位置") = TB_AutoBackPath.Text & "\"
+            newRow("最大口數") = TB_MaxQty.Text
+            newRow("刪除Img") = imageConverter.ConvertTo(My.Resources.delete_bin_fill_y, System.Type.GetType("System.Byte[]"))
             ' The key is the local time to the second as 14 digits, which fits Int64. A second row
             ' added within the same second gets the same key, so Rows.Add throws and the Catch
             ' below drops the row.
-            dr_nptv("序號") = Now.ToString("yyyyMMddHHmmss")
-            dt_FollowList.Rows.Add(dr_nptv)
+            newRow("序號") = Now.ToString("yyyyMMddHHmmss")
+            dt_FollowList.Rows.Add(newRow)
             SetAddINI()
             SetSuccessINI()
 
             ' The first file for a new row is written with quantity 0.
-            SetText(dr_nptv, dr_nptv("商品代碼"), 0)
-            CTTrading.SetUpdateAccFun("新增了一筆eToro訊號，【" & dr_nptv("商品代碼") & "】更新帳戶資訊")
+            SetText(newRow, newRow("商品代碼"), 0)
+            CTTrading.SetUpdateAccFun("新增了一筆eToro訊號，【" & newRow("商品代碼") & "】更新帳戶資訊")
             SeteToroModel()
         Catch ex As Exception
 
@@ -302,16 +302,16 @@ Public Class CTFollowTrading
     ''' </summary>
     Sub SetAdd(Exchang As String, symb As String, chinese As String, Remark As String)
         Try
-            Dim dr_nptv As DataRow
-            Dim convter_nptv As New System.Drawing.ImageConverter  '圖片
-            dr_nptv = dt_FollowList.NewRow
-            dr_nptv("跟單名稱") = Exchang
-            dr_nptv("商品代碼") = symb
-            dr_nptv("輸出位置") = TB_AutoBackPath.Text & "\"
-            dr_nptv("最大口數") = Remark
-            dr_nptv("刪除Img") = convter_nptv.ConvertTo(My.Resources.delete_bin_fill_y, System.Type.GetType("System.Byte[]"))
-            dr_nptv("序號") = Now.ToString("yyyyMMddHHmmss")
-            dt_FollowList.Rows.Add(dr_nptv)
+            Dim newRow As DataRow
+            Dim imageConverter As New System.Drawing.ImageConverter  '圖片
+            newRow = dt_FollowList.NewRow
+            newRow("跟單名稱") = Exchang
+            newRow("商品代碼") = symb
+            newRow("輸出位置") = TB_AutoBackPath.Text & "\"
+            newRow("最大口數") = Remark
+            newRow("刪除Img") = imageConverter.ConvertTo(My.Resources.delete_bin_fill_y, System.Type.GetType("System.Byte[]"))
+            newRow("序號") = Now.ToString("yyyyMMddHHmmss")
+            dt_FollowList.Rows.Add(newRow)
         Catch ex As Exception
 
         End Try
@@ -320,9 +320,9 @@ Public Class CTFollowTrading
     Sub SetEdit()
         Try
             Dim dr_index As DataRow
-            ' Noumber holds the hidden 序號 of the double-clicked row. If that row is gone, nothing
+            ' EditingRowKey holds the hidden 序號 of the double-clicked row. If that row is gone, nothing
             ' changes but the form still resets and the banner still shows.
-            dr_index = dt_FollowList.Rows.Find(Noumber)
+            dr_index = dt_FollowList.Rows.Find(EditingRowKey)
             If dr_index IsNot Nothing Then  '有找到
                 dr_index("跟單名稱") = TB_FollowName.Text
                 dr_index("商品代碼") = TB_SymbName.Text
@@ -372,27 +372,27 @@ Public Class CTFollowTrading
         Dim CurentQty As String = Qty
         Dim AlreadyClosed As String = 0
         Dim Leverage As String = 0
-        Dim CurentQemite As String = 0
-        Dim TargetLeach As String = 0
-        Dim Targetrecord As String = 0
-        Dim sqlString As String = 0
+        Dim Field9 As String = 0
+        Dim Field10 As String = 0
+        Dim Field11 As String = 0
+        Dim Field12 As String = 0
         Dim Contact As String = 0
-        Dim Bidfife As String = 0
+        Dim Field14 As String = 0
         Dim quoteUpdate As String = 0
-        Dim xSin As String = 0
-        Dim xCos As String = 0
-        Dim xTangent As String = 0
-        Dim hL As String = 0
-        Dim lo As String = 0
+        Dim Field16 As String = 0
+        Dim Field17 As String = 0
+        Dim Field18 As String = 0
+        Dim Field19 As String = 0
+        Dim Field20 As String = 0
         Dim Ver As String = 0
-        Dim val As String = 0
-        Dim pcw As String = 0
-        Dim iuh As String = 0
-        Dim kay As String = 0
-        Dim om As String = 0
-        Dim when1 As String = 0
-        Dim the As String = 0
-        Dim we As String = 0
+        Dim Field22 As String = 0
+        Dim Field23 As String = 0
+        Dim Field24 As String = 0
+        Dim Field25 As String = 0
+        Dim Field26 As String = 0
+        Dim Field27 As String = 0
+        Dim Field28 As String = 0
+        Dim Field29 As String = 0
 
         Dim txtWrite As String = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},{8},{9},{10},{11},{12},{13},{14},{15},{16},{17},{18},{19},{20},{21},{22},{23},{24},{25},{26},{27},{28},{29}",
                                                sname,
@@ -404,27 +404,27 @@ Public Class CTFollowTrading
                                                CurentQty,
                                                AlreadyClosed,
                                                Leverage,
-                                               CurentQemite,
-                                               TargetLeach,
-                                               Targetrecord,
-                                               sqlString,
+                                               Field9,
+                                               Field10,
+                                               Field11,
+                                               Field12,
                                                Contact,
-                                               Bidfife,
+                                               Field14,
                                                quoteUpdate,
-                                               xSin,
-                                               xCos,
-                                               xTangent,
-                                               hL,
-                                               lo,
+                                               Field16,
+                                               Field17,
+                                               Field18,
+                                               Field19,
+                                               Field20,
                                                Ver,
-                                               val,
-                                               pcw,
-                                               iuh,
-                                               kay,
-                                               om,
-                                               when1,
-                                               the,
-                                               we)
+                                               Field22,
+                                               Field23,
+                                               Field24,
+                                               Field25,
+                                               Field26,
+                                               Field27,
+                                               Field28,
+                                               Field29)
         My.Computer.FileSystem.WriteAllText(String.Format("{0}{1}.txt", mydt("輸出位置"), Exchange), txtWrite, False)
 
     End Sub
@@ -436,25 +436,25 @@ Public Class CTFollowTrading
         Try
             Dim Symb As String = mydt("商品代碼")
             Dim Exchange As String = mydt("跟單名稱")
-            Dim Cia0 As String = 0
-            Dim Cia1 As String = 0
-            Dim Cia2 As String = 0
+            Dim Field2 As String = 0
+            Dim Field3 As String = 0
+            Dim Field4 As String = 0
             Dim lang As String = 0
-            Dim When1 As String = 0
-            Dim Cia5 As String = 0
-            Dim Cia6 As String = 0
+            Dim Field8 As String = 0
+            Dim Field5 As String = 0
+            Dim Field10 As String = 0
             Dim txtWrite As String = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},{8},{9},{10}",
                                                    Symb,
                                                    Exchange,
-                                                   Cia0,
-                                                   Cia1,
-                                                   Cia2,
-                                                   Cia5,
-                                                   Cia2,
+                                                   Field2,
+                                                   Field3,
+                                                   Field4,
+                                                   Field5,
+                                                   Field4,
                                                    lang,
-                                                   When1,
-                                                   Cia5,
-                                                   Cia6)
+                                                   Field8,
+                                                   Field5,
+                                                   Field10)
             My.Computer.FileSystem.WriteAllText(String.Format("{0}{1}.txt", mydt("輸出位置"), Exchange), txtWrite, False)
         Catch ex As Exception
 
@@ -495,29 +495,29 @@ Public Class CTFollowTrading
         Dim Ts As String = TextData(11)
 
 
-        Dim cia0 As String = TextData(12)
-        Dim cia1 As String = TextData(13)
-        Dim cia2 As String = TextData(14)
-        Dim cia3 As String = TextData(15)
-        Dim cia4 As String = TextData(16)
-        Dim cia5 As String = TextData(17)
-        Dim cia6 As String = TextData(18)
-        Dim cia7 As String = TextData(19)
-        Dim cia8 As String = TextData(20)
-        Dim cia9 As String = TextData(21)
-        Dim cia10 As String = TextData(22)
-        Dim cia11 As String = TextData(23)
-        Dim cia12 As String = TextData(24)
-        Dim cia13 As String = TextData(25)
-        Dim cia14 As String = TextData(26)
-        Dim cia15 As String = TextData(27)
-        Dim cia16 As String = TextData(28)
-        Dim cia17 As String = TextData(29)
+        Dim Field12 As String = TextData(12)
+        Dim Field13 As String = TextData(13)
+        Dim Field14 As String = TextData(14)
+        Dim Field15 As String = TextData(15)
+        Dim Field16 As String = TextData(16)
+        Dim Field17 As String = TextData(17)
+        Dim Field18 As String = TextData(18)
+        Dim Field19 As String = TextData(19)
+        Dim Field20 As String = TextData(20)
+        Dim Field21 As String = TextData(21)
+        Dim Field22 As String = TextData(22)
+        Dim Field23 As String = TextData(23)
+        Dim Field24 As String = TextData(24)
+        Dim Field25 As String = TextData(25)
+        Dim Field26 As String = TextData(26)
+        Dim Field27 As String = TextData(27)
+        Dim Field28 As String = TextData(28)
+        Dim Field29 As String = TextData(29)
 
         Dim txtWrite = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},{8},{9},{10},{11},{12},{13},{14},{15},{16},{17},{18},{19},{20},{21},{22},{23},{24},{25},{26},{27},{28},{29}",
                                      Symb, tickBase, Tick, exchg, Entry, Maxqty, Exit1, Pnl, Qty, Action, R, Ts,
-                                     cia0, cia1, cia2, cia3, cia4, cia5, cia6, cia7, cia8, cia9,
-                                     cia10, cia11, cia12, cia13, cia14, cia15, cia16, cia17)
+                                     Field12, Field13, Field14, Field15, Field16, Field17, Field18, Field19, Field20, Field21,
+                                     Field22, Field23, Field24, Field25, Field26, Field27, Field28, Field29)
 
         My.Computer.FileSystem.WriteAllText(String.Format("{0}{1}.txt", mydt("輸出位置"), exchg), txtWrite, False)
 
@@ -555,7 +555,7 @@ Public Class CTFollowTrading
         Timer_Seccuss.Start()
     End Sub
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer_Seccuss.Tick
+    Private Sub Timer_Seccuss_Tick(sender As Object, e As EventArgs) Handles Timer_Seccuss.Tick
         ' One-shot: the banner hides 1500 ms after SetSuccessINI starts the timer.
         Timer_Seccuss.Stop()
         Btn_Success.Visible = False
@@ -738,7 +738,7 @@ Public Class CTFollowTrading
             TB_SymbName.Text = .Cells(2).Value
             TB_AutoBackPath.Text = .Cells(3).Value
             TB_MaxQty.Text = .Cells(4).Value
-            Noumber = .Cells(6).Value
+            EditingRowKey = .Cells(6).Value
 
 
             ' Follow name and folder make up the signal file path, so they stay locked while

@@ -1038,15 +1038,15 @@ Public Class API_YuanFu
         End If
     End Function
     Private Sub Timer_Disconnection_Tick(sender As Object, e As EventArgs) Handles Timer_Disconnection.Tick
-        Dim TryineConn As Boolean = True
+        Dim connected As Boolean = True
         Select Case CTTrading.GetBrokerConnectStatus()
             Case False
                 SetSumDisConnectCount()
                 CTTrading.SetReatart_Acc_Qty_forYuanfu(False)
-            ' TryineConn is True, so this arm runs once the broker status reads connected. It
+            ' connected is True, so this arm runs once the broker status reads connected. It
             ' stops the retry timer and puts its interval back to 30 s, undoing the 3-minute
             ' slowdown set after repeated failures.
-            Case TryineConn
+            Case connected
                 Timer_Disconnection.Stop()
                 Timer_Disconnection.Interval = 30000
         End Select

@@ -107,11 +107,11 @@ Partial Public Class CTTrading
     ''' no panel matches, it returns a plain Object rather than a control.
     ''' </summary>
     Public Function GetSortChart(DR As DataRow) As Object
-        Dim Temp_Chart As New Object
-        For Each actricl As Object In FlowLayoutPanel_Account_List.Controls
-            If actricl.name = ("AccPn_" & DR("代碼")) Then
-                Temp_Chart = actricl
-                For Each chart As Object In actricl.Controls
+        Dim matchedPanel As New Object
+        For Each accountPanel As Object In FlowLayoutPanel_Account_List.Controls
+            If accountPanel.name = ("AccPn_" & DR("代碼")) Then
+                matchedPanel = accountPanel
+                For Each chart As Object In accountPanel.Controls
                     If chart.name = "AccNo_" & DR("代碼") Then
                         Dim chk As Guna2HtmlLabel = chart
                         chk.Text = DR("序號")
@@ -121,7 +121,7 @@ Partial Public Class CTTrading
                 Exit For
             End If
         Next
-        Return Temp_Chart
+        Return matchedPanel
     End Function
     Public Sub SetAccSymbSortNo()
         Dim DRs = dt_Acc_List.Select()

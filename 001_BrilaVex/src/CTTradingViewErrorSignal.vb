@@ -111,11 +111,11 @@ Public Class CTTradingViewErrorSignal
         End Try
     End Sub
 
-    Private Sub CTGroupStrategyList_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
+    Private Sub CTTradingViewErrorSignal_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         BrilaVex.CTTrading.BringToFront()
     End Sub
 
-    Private Sub CTGroupStrategyList_Move(sender As Object, e As EventArgs) Handles Me.Move
+    Private Sub CTTradingViewErrorSignal_Move(sender As Object, e As EventArgs) Handles Me.Move
         ' Moves before Shown or before SetMoveStatus(True) are ignored, so placing this form does
         ' not drag the main window.
         If Not ShownStatus Then

@@ -213,8 +213,7 @@ Public Class API_YuanFu
     ''' </summary>
     Function GetorderType(ByVal symb As String, ByVal qty As Short) As PositionEffectEnum?
         Dim Remainqty As Decimal = CTTrading.GetAccQty(symb, "庫存")
-        Dim result As Boolean = Remainqty + qty = 0
-        If result Then
+        If Remainqty + qty = 0 Then
             Return PositionEffectEnum.peClose
         Else
             Return PositionEffectEnum.peOpen

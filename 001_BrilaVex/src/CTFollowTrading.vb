@@ -678,8 +678,7 @@ Public Class CTFollowTrading
         ' the account list.
         Timer_CheckFollow.Stop()
         Try
-            Dim checkDT = CTTrading.GetAccountList()
-            SeteToroFun4(checkDT)
+            SeteToroFun4(CTTrading.GetAccountList())
 
         Catch ex As Exception
 

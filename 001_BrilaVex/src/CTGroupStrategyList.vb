@@ -187,11 +187,11 @@ Public Class CTGroupStrategyList
             ' gets the filled icon rather than the indeterminate one.
             Case Is = DataGridView_StrategyList.Rows.Count
                 Btn_List_SelectAll.Image = My.Resources.checkbox_fill
-                Lab_List_SelectQty.Text = "選取" & CInt(int_Qty) & "個項目"
+                Lab_List_SelectQty.Text = "選取" & int_Qty & "個項目"
                 Lab_List_SelectQty.Visible = True
             Case Is > 0, Is < DataGridView_StrategyList.Rows.Count
                 Btn_List_SelectAll.Image = My.Resources.checkbox_indeterminate_fill
-                Lab_List_SelectQty.Text = "選取" & CInt(int_Qty) & "個項目"
+                Lab_List_SelectQty.Text = "選取" & int_Qty & "個項目"
                 Lab_List_SelectQty.Visible = True
         End Select
         DataGridView_StrategyList.ClearSelection()

@@ -107,17 +107,17 @@ Public Class API_ZALREREX
                     CTTrading.Log_Add("異常", Session.BrokerName & $"對帳單查詢失敗（{accountingCategory}，{resultCode}）：{data}", False, False)
                     Return
                 End If
-                Dim f As String() = data.Split(","c)
+                Dim fields As String() = data.Split(","c)
                 Select Case accountingCategory
                     Case "OpenInterest"
                         If requestSerial <> OIRequestSerial Then Return
                         If resultCode = "0001" Then
                             Session.ApplyPositions(OpenInterestRows.ToList(), OIQueryStarted, True, True)
-                        ElseIf f.Length >= 3 Then
-                            OpenInterestRows.Add(Tuple.Create(symbol, CInt(Val(f(1))) * If(f(0) = "S", -1, 1), Val(f(2))))
+                        ElseIf fields.Length >= 3 Then
+                            OpenInterestRows.Add(Tuple.Create(symbol, CInt(Val(fields(1))) * If(fields(0) = "S", -1, 1), Val(fields(2))))
                         End If
                     Case "Equity"
-                        If f.Length >= 3 Then Session.SetAccountMoney(Val(f(0)), Val(f(1)), Val(f(2)))
+                        If fields.Length >= 3 Then Session.SetAccountMoney(Val(fields(0)), Val(fields(1)), Val(fields(2)))
                 End Select
             End Sub)
     End Sub

@@ -1037,13 +1037,13 @@ Namespace ZALREREXFoundation.Commodities
                 Return 0
             End If
 
-            Dim dbNu As Decimal
-            Dim dbNe As Decimal
-            If Not Decimal.TryParse(parts(0), dbNu) OrElse Not Decimal.TryParse(parts(1), dbNe) OrElse dbNe = 0.0@ Then
+            Dim numeratorValue As Decimal
+            Dim denominatorValue As Decimal
+            If Not Decimal.TryParse(parts(0), numeratorValue) OrElse Not Decimal.TryParse(parts(1), denominatorValue) OrElse denominatorValue = 0.0@ Then
                 Return 0
             End If
 
-            Return dbNu / dbNe
+            Return numeratorValue / denominatorValue
         End Function
 
         ''' <summary>

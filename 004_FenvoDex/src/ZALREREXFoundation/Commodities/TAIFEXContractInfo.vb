@@ -72,8 +72,8 @@ Public Class TAIFEXContractInfo
         ' Drops the last two characters of the code, so a code shorter than two characters throws.
         ContractID = fields(2).Substring(0, fields(2).Length - 2)
         If Not String.IsNullOrWhiteSpace(fields(3)) Then
-            Dim spiltname = fields(3).Split(" "c)
-            ChineseName = spiltname(0)
+            Dim nameParts = fields(3).Split(" "c)
+            ChineseName = nameParts(0)
         End If
         ZALREREXCategory = fields(1)
         Dim size As Double

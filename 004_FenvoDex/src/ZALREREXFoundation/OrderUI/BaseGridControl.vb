@@ -23,10 +23,10 @@ Public Class BaseGridControl
     End Sub
 
     Private Sub BaseGridControl_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim dgvType = GetType(Control)
+        Dim controlType = GetType(Control)
         ' DoubleBuffered is not public on Control, so reflection is used to turn it on and reduce
         ' redraw flicker.
-        Dim dgv_AllowDoubleBuffering = dgvType.GetProperty("DoubleBuffered", (BindingFlags.Instance Or BindingFlags.NonPublic))
+        Dim dgv_AllowDoubleBuffering = controlType.GetProperty("DoubleBuffered", (BindingFlags.Instance Or BindingFlags.NonPublic))
         dgv_AllowDoubleBuffering.SetValue(DgvHistory, True, Nothing)
         DgvHistory.AutoGenerateColumns = True
         DgvHistory.VirtualMode = False

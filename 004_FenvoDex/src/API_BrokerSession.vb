@@ -193,7 +193,7 @@ Public Class BrokerApiSession
 
     Public Function GetBSvalue(BS As String, y As String) As Short
         Dim ans As Short = CShort(If(y = "", 0, Int(y)))
-        Return CShort(If(BS = "B", ans, -ans))
+        Return If(BS = "B", ans, -ans)
     End Function
 
     ''' <summary>

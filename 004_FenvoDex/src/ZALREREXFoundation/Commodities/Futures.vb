@@ -398,8 +398,7 @@ Namespace ZALREREXFoundation.Commodities
         ''' original.
         ''' </summary>
         Public Function SimpleClone() As Futures
-            Dim clone As Futures = TryCast(MemberwiseClone(), Futures)
-            Return clone
+            Return TryCast(MemberwiseClone(), Futures)
         End Function
 
         Public Function ToPriceString(price As Double) As String

@@ -11,14 +11,14 @@ Partial Public Class API_FubonNeo
     Inherits System.Windows.Forms.Form
 
     Private Async Function QueryMoneyAsync(sessionSnapshot As AccountingQuerySession) As Task(Of Boolean)
-        Dim sdkRequired As Boolean = False
+        Dim gateHeld As Boolean = False
         Dim callTimedOut As Boolean = False
         Dim callId As Long = 0L
         Dim totalWait = Stopwatch.StartNew()
         Dim gate = sessionSnapshot.Gate
         Try
             If isClosing OrElse IsDisposed OrElse Not IsHandleCreated Then Return False
-            Dim selectedAccount As String = CType(My.Forms.CTTrading.Cmb_Broker_Acc, Global.System.Windows.Forms.ComboBox).Text.Trim()
+            Dim selectedAccount As String = My.Forms.CTTrading.Cmb_Broker_Acc.Text.Trim()
             Dim sdk As FubonSDK = Nothing
             Dim snapshotAccounts As Object = Nothing
             SyncLock reloginLock
@@ -48,13 +48,13 @@ Partial Public Class API_FubonNeo
             End If
             ' Set only after the gate is entered, so Finally never releases a gate this call does
             ' not hold.
-            sdkRequired = True
+            gateHeld = True
 
             Await WaitForAccountingQuerySlotAsync(sessionSnapshot)
             ' Waiting for the slot can take time, so the session and selected account are checked
             ' again.
             If Not IsCurrentAccountingSession(sessionSnapshot, sdk, snapshotAccounts) _
-                OrElse Not String.Equals(selectedAccount, CType(My.Forms.CTTrading.Cmb_Broker_Acc, Global.System.Windows.Forms.ComboBox).Text.Trim(), StringComparison.Ordinal) Then
+                OrElse Not String.Equals(selectedAccount, My.Forms.CTTrading.Cmb_Broker_Acc.Text.Trim(), StringComparison.Ordinal) Then
                 Return False
             End If
             If GetRemainingAccountingMilliseconds(totalWait) <= 0 Then
@@ -88,7 +88,7 @@ Partial Public Class API_FubonNeo
             End If
             Dim moneys = Await queryTask
             Dim canApplyResult As Boolean = IsCurrentAccountingSession(sessionSnapshot, sdk, snapshotAccounts) _
-                AndAlso String.Equals(selectedAccount, CType(My.Forms.CTTrading.Cmb_Broker_Acc, Global.System.Windows.Forms.ComboBox).Text.Trim(), StringComparison.Ordinal)
+                AndAlso String.Equals(selectedAccount, My.Forms.CTTrading.Cmb_Broker_Acc.Text.Trim(), StringComparison.Ordinal)
             ' Results are applied only if the coordinator still accepts this callId.
             If Not sessionSnapshot.Coordinator.CanApplyResult(callId, canApplyResult) Then Return False
 
@@ -110,7 +110,7 @@ Partial Public Class API_FubonNeo
             ' time out. On timeout, both were passed to ObserveTimedOutAccountingCallAsync, and
             ' releasing them here too would let a second call start while the first is still
             ' running.
-            If sdkRequired AndAlso Not callTimedOut Then
+            If gateHeld AndAlso Not callTimedOut Then
                 If callId <> 0L Then sessionSnapshot.Coordinator.CompleteCall(callId)
                 gate.Release()
             End If

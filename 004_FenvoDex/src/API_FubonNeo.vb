@@ -34,9 +34,9 @@ Partial Public Class API_FubonNeo
     ''' floors, so "3.7" gives 3 and "-3.7" gives -4. Non-numeric text or values outside Short
     ''' throw.
     ''' </summary>
-    Public Function GetBSvalue(BS As String, y As String) As Short
-        Dim ans As Short = CShort(If(y = "", 0, Int(y)))
-        Return CShort(If(BS = "B", ans, -ans))
+    Public Function GetBSvalue(BS As String, quantity As String) As Short
+        Dim ans As Short = CShort(If(quantity = "", 0, Int(quantity)))
+        Return If(BS = "B", ans, -ans)
     End Function
     ''' <summary>
     ''' With a price of 100 and an offset of 2, a buy (DifOrderQty &gt; 0) gives "102" and anything

@@ -415,8 +415,7 @@ Partial Public Class API_FubonNeo
 
             ' The selected combo index is used directly as an index into accounts.data.
             ' GetAccountInfo fills the combo in the same order, and it must not be -1.
-            Dim nIndex As Integer = CTTrading.Cmb_Broker_Acc.SelectedIndex
-            Dim fromAcc As Object = accounts.data(nIndex)
+            Dim fromAcc As Object = accounts.data(CTTrading.Cmb_Broker_Acc.SelectedIndex)
             ' A positive quantity buys. Zero or negative sells. Only the absolute value is sent,
             ' for example -3 becomes sell 3 lots.
             Dim bs_side As String = If(DifOrderQty > 0, "B", "S")
@@ -424,16 +423,12 @@ Partial Public Class API_FubonNeo
 
             '當沖減半
 
-            ' 假設 GroupDt["當沖減半Switch"] 是一個 DataRow 欄位
-            Dim switchValue As Object = GroupDt("當沖減半Switch")
-
             ' A price of 0 is sent as Nothing rather than "0". The 當沖減半Switch value must convert
             ' to Boolean for GetDayTarding.
-            Dim preOrder As New FutOptOrder(GetbuySell(bs_side), GroupDt("代碼"), Nothing, Nothing, If(nprice = 0, Nothing, nprice.ToString), Math.Abs(DifOrderQty), GetMarketTypeByTime(), GetPriType(GroupDt, bColse), GettimeInForce(GroupDt("委託方式"), bColse), GetDayTarding(switchValue), "From FenvoDex")
+            Dim preOrder As New FutOptOrder(GetbuySell(bs_side), GroupDt("代碼"), Nothing, Nothing, If(nprice = 0, Nothing, nprice.ToString), Math.Abs(DifOrderQty), GetMarketTypeByTime(), GetPriType(GroupDt, bColse), GettimeInForce(GroupDt("委託方式"), bColse), GetDayTarding(GroupDt("當沖減半Switch")), "From FenvoDex")
             ' Activity is marked before PlaceOrder, so it is recorded even when the call throws.
             Call tradingActivityGuard.MarkActivity()
-            Dim orderResponse As FutOptOrderResponse = Sdk.FutOpt.PlaceOrder(fromAcc, preOrder)
-            Call SetChangeTxt(orderResponse.ToString())
+            Call SetChangeTxt(Sdk.FutOpt.PlaceOrder(fromAcc, preOrder).ToString())
 
         Catch ex As Exception
             Me.BeginInvoke(Sub() Call CTTrading.Log_Add("異常", Me.BrokerName & "[下單] 委託失敗，" & ex.Message, False, True))
@@ -448,8 +443,7 @@ Partial Public Class API_FubonNeo
             End If
             If Not CTTrading.GetPositionOwnerUsable(Me.BrokerName, ObjectDt, Sub() SetSendOrder(ObjectDt, DifOrderQty)) Then Return
 
-            Dim nIndex As Integer = CTTrading.Cmb_Broker_Acc.SelectedIndex
-            Dim fromAcc As Object = accounts.data(nIndex)
+            Dim fromAcc As Object = accounts.data(CTTrading.Cmb_Broker_Acc.SelectedIndex)
             Dim bs_side As String = If(DifOrderQty > 0, "B", "S")
             ' A closing order never carries a price. It uses range market, IOC and the Auto order
             ' type.
@@ -468,8 +462,7 @@ Partial Public Class API_FubonNeo
             )
             Call tradingActivityGuard.MarkActivity()
 
-            Dim orderResponse As FutOptOrderResponse = Sdk.FutOpt.PlaceOrder(fromAcc, preOrder)
-            Call SetChangeTxt(orderResponse.ToString())
+            Call SetChangeTxt(Sdk.FutOpt.PlaceOrder(fromAcc, preOrder).ToString())
 
         Catch ex As Exception
             Me.BeginInvoke(Sub() Call CTTrading.Log_Add("異常", Me.BrokerName & "[下單] 平倉委託失敗，" & ex.Message, False, True))
@@ -497,8 +490,7 @@ Partial Public Class API_FubonNeo
                     Dim jsonObject As JObject = JObject.Parse(ConvertToJSON(item.ToString()))
                     ' 判斷是否為委託中
                     If IsCancelable(jsonObject) AndAlso IsPreOrderMatch(jsonObject, OrderTable("代碼")) Then
-                        Dim ErrOrder As FutOptOrderResult = ConvertToCancelOrder(jsonObject)
-                        Dim ErrResponse As FubonNeo.Sdk.FutOptOrderResponse = Sdk.FutOpt.CancelOrder(fromAcc, ErrOrder)
+                        Sdk.FutOpt.CancelOrder(fromAcc, ConvertToCancelOrder(jsonObject))
                     End If
                 Next
             End If

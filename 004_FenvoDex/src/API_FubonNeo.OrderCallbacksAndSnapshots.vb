@@ -24,7 +24,6 @@ Partial Public Class API_FubonNeo
         Try
             If data Is Nothing Then Return
 
-            Dim jsonText As String = ConvertToJSON(data.ToString())
             Dim JSON As JObject = JObject.Parse(ConvertToJSON(data.ToString()))
 
             Dim account As String = JSON("account").ToString()

@@ -88,11 +88,11 @@ Partial Public Class API_FubonNeo
     Public Sub APILogin_Old()
         Try
             ' 使用登入分頁的輸入值
-            Dim S1 As String = CTLogin.TB_Login_ID.Text.ToUpper()
-            Dim S2 As String = CTLogin.TB_Login_PW.Text
+            Dim userId As String = CTLogin.TB_Login_ID.Text.ToUpper()
+            Dim password As String = CTLogin.TB_Login_PW.Text
 
             ' 建立連線 (同步登入)
-            accounts = Sdk.Login(S1, S2, $"C:\CAFubon\{S1}\{S1}.pfx", Nothing)
+            accounts = Sdk.Login(userId, password, $"C:\CAFubon\{userId}\{userId}.pfx", Nothing)
 
             Dim result As Boolean? = False
             Dim data As New List(Of FubonNeo.Sdk.Account)()
@@ -242,10 +242,10 @@ Partial Public Class API_FubonNeo
         Call CTTrading.Log_Add("系統", Me.BrokerName & sMsg, False, True)
     End Sub
 
-    Public Sub SetAccountCode(x As String)
-        AccountCode = x
+    Public Sub SetAccountCode(accountNo As String)
+        AccountCode = accountNo
         ' This updates My.Settings in memory only. It is not saved here.
-        My.Settings.Broker_Acc = x
+        My.Settings.Broker_Acc = accountNo
 
     End Sub
     Public Function GetAccountCode() As String

@@ -5,7 +5,7 @@ Imports Newtonsoft.Json.Linq
 Partial Public Class API_FubonNeo
     Inherits System.Windows.Forms.Form
 
-    Private Const AccountingQueryIntervalMilliseconds As Integer = 1000
+    Private Const MillisecondsPerSecond As Integer = 1000
 
     Private Sub HandleFutoptOrder(code As String, data As FutOptOrderResult)
 
@@ -33,12 +33,12 @@ Partial Public Class API_FubonNeo
             Dim PriceType As String = GetRePriceType(JSON("priceType").ToString())
             Dim price As String = JSON("price").ToString()
             Dim lot As String = JSON("lot").ToString()
-            Dim BSV As Short = GetBSvalue(buySell, lot)
+            Dim signedLot As Short = GetBSvalue(buySell, lot)
             Dim strStatus As String = JSON("status").ToString()
             Dim StockNo As String = Sdk.FutOpt.ConvertSymbol(JSON("symbol").ToString(), JSON("expiryDate").ToString())
             ' Always 0 for order notices. Fills go through OnFutoptFilled.
             Dim filledPrice As Integer = 0
-            Dim btMessage As String = JSON("errorMessage").ToString()
+            Dim errorText As String = JSON("errorMessage").ToString()
 
             ' Notices for other accounts are parsed and then dropped.
             If account <> AccountCode Then Return
@@ -49,9 +49,9 @@ Partial Public Class API_FubonNeo
             If strStatus = "成功" AndAlso PriceType = "限價" Then
                 strStatus = "限價"
             End If
-            CTTrading.SetUpdateOrderNO(strStatus, StockNo, PriceType, buySell, orderNo, price, BSV, 0, filledPrice, btMessage)
+            CTTrading.SetUpdateOrderNO(strStatus, StockNo, PriceType, buySell, orderNo, price, signedLot, 0, filledPrice, errorText)
             If strStatus = "失敗" Then
-                CTTrading.Log_Add("異常", BrokerName + "國內委託回報，" + btMessage, True, False)
+                CTTrading.Log_Add("異常", BrokerName + "國內委託回報，" + errorText, True, False)
             End If
 
         Catch ex As Exception
@@ -85,11 +85,11 @@ Partial Public Class API_FubonNeo
             Dim filledAvgPrice As String = JSON("filledAvgPrice").ToString()
             Dim lot As String = JSON("filledLot").ToString()
             Dim filledPrice As String = JSON("filledPrice").ToString()
-            Dim BSV As Short = GetBSvalue(buySell, lot)
+            Dim signedLot As Short = GetBSvalue(buySell, lot)
 
             If account <> AccountCode Then Return
 
-            CTTrading.SetUpdateOrderbyNO("成功", StockNo, orderNo, filledAvgPrice, BSV)
+            CTTrading.SetUpdateOrderbyNO("成功", StockNo, orderNo, filledAvgPrice, signedLot)
 
         Catch ex As Exception
             CTTrading.Log_Add("異常", BrokerName + "處理成交回報時發生錯誤：" + ex.Message, True, False)
@@ -121,7 +121,7 @@ Partial Public Class API_FubonNeo
             Dim lot As String = JSON("lot").ToString()
             Dim strStatus As String = JSON("status").ToString()
             Dim StockNo As String = Sdk.FutOpt.ConvertSymbol(JSON("symbol").ToString(), JSON("expiryDate").ToString())
-            Dim btMessage As String = JSON("errorMessage").ToString()
+            Dim errorText As String = JSON("errorMessage").ToString()
 
             If account <> AccountCode Then Return
 
@@ -131,7 +131,7 @@ Partial Public Class API_FubonNeo
             End If
 
             If strStatus = "90" Then
-                CTTrading.Log_Add("異常", BrokerName + "國內委託回報，" + btMessage + "】", True, False)
+                CTTrading.Log_Add("異常", BrokerName + "國內委託回報，" + errorText + "】", True, False)
             End If
 
         Catch ex As Exception
@@ -188,8 +188,8 @@ Partial Public Class API_FubonNeo
         End If
 
         Dim result As New List(Of PositionSnapshot)()
-        For Each KM In dataPositionValue
-            Dim JSON As JObject = JObject.Parse(ConvertToJSON(KM.ToString()))
+        For Each positionRow In dataPositionValue
+            Dim JSON As JObject = JObject.Parse(ConvertToJSON(positionRow.ToString()))
 
             ' Rows for other accounts are skipped. The account code is a snapshot, so a change of
             ' account during the query does not mix results.
@@ -281,8 +281,8 @@ Partial Public Class API_FubonNeo
         ' The interval is re-read on every tick, so a settings change takes effect on the next
         ' tick. Example: 5 seconds gives 5000 ms. Timer.Interval rejects zero, so the setting must
         ' be at least 1.
-        If Timer_ReturnProfit.Interval <> My.Settings.Broker_APISeconds * AccountingQueryIntervalMilliseconds Then
-            Timer_ReturnProfit.Interval = My.Settings.Broker_APISeconds * AccountingQueryIntervalMilliseconds
+        If Timer_ReturnProfit.Interval <> My.Settings.Broker_APISeconds * MillisecondsPerSecond Then
+            Timer_ReturnProfit.Interval = My.Settings.Broker_APISeconds * MillisecondsPerSecond
         End If
 
         If GetHoliday() Then
@@ -294,7 +294,7 @@ Partial Public Class API_FubonNeo
         End If
     End Sub
     Public Function GetHoliday() As Boolean
-        Dim strResult As Boolean = False
+        Dim isHoliday As Boolean = False
         Dim iYear As Integer
         Dim iMonth As Integer
         Dim iDay As Integer
@@ -309,10 +309,10 @@ Partial Public Class API_FubonNeo
         ' Monday before 07:00, and any day between 05:00 and 08:00. The "HH:mm" strings compare
         ' correctly only because they are zero-padded 24-hour text. Example: Saturday 05:00 gives
         ' False and 05:01 gives True.
-        strResult = If(weekCurrent = 7 And Format(Now, "HH:mm") > "05:00" Or
+        isHoliday = If(weekCurrent = 7 And Format(Now, "HH:mm") > "05:00" Or
                         weekCurrent = 1 Or weekCurrent = 2 And Format(Now, "HH:mm") < "07:00" Or
                         Format(Now, "HH:mm") > "05:00" And Format(Now, "HH:mm") < "08:00", True, False)
-        Return strResult
+        Return isHoliday
     End Function
 
     Private Sub ReLogin(reason As String)

@@ -199,8 +199,6 @@ Partial Public Class CTLogin
         End If
 
         If SMSVerifier.CanSend() Then
-            Dim sendTask As Task(Of Boolean)
-
             If PhoneSMSCount >= 3 Then
                 PhoneSMSCount = 1
             Else
@@ -209,8 +207,7 @@ Partial Public Class CTLogin
 
             Dim sent As Boolean = False
             Try
-                sendTask = SMSVerifier.SendVerifyCodeAsync(Phone)
-                sent = Await sendTask
+                sent = Await SMSVerifier.SendVerifyCodeAsync(Phone)
             Catch
                 sent = False
             End Try

@@ -297,7 +297,7 @@ Partial Public Class CTLogin
     End Sub
 
     '取得從mail發送的信箱驗證碼
-    Private Sub Btn_SendCode2_Click(sender As Object, e As EventArgs) Handles Btn_SendCode_mail.Click
+    Private Sub Btn_SendCode_mail_Click(sender As Object, e As EventArgs) Handles Btn_SendCode_mail.Click
         If Btn_SendCode_mail.Checked = True Then   'MailVerified
             Return ' 已經驗證過 不再顯示視窗
         End If
@@ -370,7 +370,7 @@ Partial Public Class CTLogin
         Btn_SendCode_mail.Enabled = False
     End Sub
 
-    Private Sub Timer_Cooldown_Tick(sender As Object, e As EventArgs) Handles Timer_Cooldown_Mail.Tick
+    Private Sub Timer_Cooldown_Mail_Tick(sender As Object, e As EventArgs) Handles Timer_Cooldown_Mail.Tick
         cooldownTime_Mail -= 1
         If cooldownTime_Mail <= 0 Then
             Timer_Cooldown_Mail.Stop()
@@ -381,7 +381,7 @@ Partial Public Class CTLogin
     End Sub
 
     '提交信箱及驗證碼
-    Private Sub Btn_Confirm_Click(sender As Object, e As EventArgs) Handles Btn_Confirm_Mail.Click
+    Private Sub Btn_Confirm_Mail_Click(sender As Object, e As EventArgs) Handles Btn_Confirm_Mail.Click
         Dim InputCode As String = Txt_Code_Mail.Text.Trim()
         Dim Mail = TB_Apply_Mail.Text.Trim()
         If String.IsNullOrEmpty(Mail) Then
@@ -559,7 +559,7 @@ Partial Public Class CTLogin
         ' At most one resend. The same frame with the same requestId goes out again, so a reply to
         ' either send is accepted. Worst case is 2 × 10000 ms = 20 s before failure. If the socket
         ' is not ready at timeout, it fails at once without retrying.
-        If HostEmailVerificationRetryCount < 1 AndAlso CanSendHostEmailVerificationFrame() Then
+        If HostEmailVerificationRetryCount < HostEmailVerificationRetryLimit AndAlso CanSendHostEmailVerificationFrame() Then
             HostEmailVerificationRetryCount += 1
             SendPendingHostEmailVerificationFrame()
             Exit Sub

@@ -511,7 +511,7 @@ Partial Public Class CTLogin
     End Sub
 
 
-    Private Sub Btn_Yuanta_Click(sender As Object, e As EventArgs) Handles Btn_SinoPac.Click, Btn_KGI.Click, Btn_Capital.Click, Btn_Huannan.Click, Btn_Concord.Click, Btn_Yuanta.Click, Btn_PFCF.Click, Btn_FubonNeo.Click, Btn_ZALREREX.Click
+    Private Sub BrokerButton_Click(sender As Object, e As EventArgs) Handles Btn_SinoPac.Click, Btn_KGI.Click, Btn_Capital.Click, Btn_Huannan.Click, Btn_Concord.Click, Btn_Yuanta.Click, Btn_PFCF.Click, Btn_FubonNeo.Click, Btn_ZALREREX.Click
         Dim Btn As Guna.UI2.WinForms.Guna2ImageButton = DirectCast(sender, Guna.UI2.WinForms.Guna2ImageButton)
         ' The broker cannot change while Pn_Login is visible.
         If Pn_Login.Visible Then Exit Sub
@@ -579,7 +579,7 @@ Partial Public Class CTLogin
         My.Settings.Broker_Name = Btn_Login.Text
     End Sub
 
-    Private Sub Btn_Yuanfu_Click_1(sender As Object, e As EventArgs) Handles Btn_Yuanfu.Click
+    Private Sub Btn_Yuanfu_Click(sender As Object, e As EventArgs) Handles Btn_Yuanfu.Click
         Dim Btn As Guna.UI2.WinForms.Guna2ImageButton = DirectCast(sender, Guna.UI2.WinForms.Guna2ImageButton)
 
         Select Case Btn.Name

@@ -179,33 +179,33 @@ Partial Public Class CTLogin
             SetDel_File("Logs")
         End If
     End Sub
-    Public Sub SetDel_Txt(ByVal BrokerName As String)
+    Public Sub SetDel_Txt(ByVal logFolder As String)
         ' A missing folder or a file that cannot be deleted raises no error, and the remaining
         ' files are still tried.
         On Error Resume Next
-        Dim DeleteFolder As String = GetPath(BrokerName)
+        Dim DeleteFolder As String = GetPath(logFolder)
         Dim di As New IO.DirectoryInfo(DeleteFolder)
-        Dim aryFi As IO.FileInfo() = di.GetFiles(GetExtensionName(BrokerName), SearchOption.TopDirectoryOnly)
+        Dim aryFi As IO.FileInfo() = di.GetFiles(GetExtensionName(logFolder), SearchOption.TopDirectoryOnly)
         For Each fi As FileInfo In aryFi
-            If GetCheckWord(BrokerName, fi.Name) = False Then
+            If GetCheckWord(logFolder, fi.Name) = False Then
                 Continue For
             End If
             ' GetPath always ends in "\", so plain concatenation forms the full path.
             Kill(DeleteFolder & fi.Name)
         Next
     End Sub
-    Public Sub SetDel_File(ByVal BrokerName As String)
+    Public Sub SetDel_File(ByVal logFolder As String)
         On Error Resume Next
-        Dim DeleteFolder As String = GetPath(BrokerName)
+        Dim DeleteFolder As String = GetPath(logFolder)
         Dim di As New IO.DirectoryInfo(DeleteFolder)
-        Dim aryFi As IO.DirectoryInfo() = di.GetDirectories(GetExtensionName(BrokerName), SearchOption.TopDirectoryOnly)
+        Dim aryFi As IO.DirectoryInfo() = di.GetDirectories(GetExtensionName(logFolder), SearchOption.TopDirectoryOnly)
         For Each fi As DirectoryInfo In aryFi
             ' Every subfolder is removed with all its contents, and no name check is applied.
             My.Computer.FileSystem.DeleteDirectory(DeleteFolder & fi.Name, FileIO.DeleteDirectoryOption.DeleteAllContents)
         Next
     End Sub
-    Public Function GetWord(ByVal BrokerName As String, Name As String) As String
-        Select Case BrokerName
+    Public Function GetWord(ByVal logFolder As String, Name As String) As String
+        Select Case logFolder
             Case ""
                 ' Mid is 1-based. The 8 characters start right after "YuantaApiLog" plus one
                 ' separator, so "YuantaApiLog_abcdefgh.log" gives "abcdefgh".
@@ -216,19 +216,19 @@ Partial Public Class CTLogin
                 Return Microsoft.VisualBasic.Left(Name, 8)
         End Select
     End Function
-    Public Function GetPath(ByVal BrokerName As String) As String
-        Select Case BrokerName
+    Public Function GetPath(ByVal logFolder As String) As String
+        Select Case logFolder
             Case "", "ConcordLog"
                 Return Application.StartupPath & "\"
             ' These keys resolve to a subfolder of the program folder named by the key itself.
             Case "CapitalLog", "Logs"
-                Return Application.StartupPath & "\" & BrokerName & "\"
+                Return Application.StartupPath & "\" & logFolder & "\"
             Case Else
-                Return Application.StartupPath & "\" & BrokerName & "\"
+                Return Application.StartupPath & "\" & logFolder & "\"
         End Select
     End Function
-    Public Function GetExtensionName(ByVal BrokerName As String) As String
-        Select Case BrokerName
+    Public Function GetExtensionName(ByVal logFolder As String) As String
+        Select Case logFolder
             Case "", "ConcordLog"
                 Return "*.log"
             Case "CapitalLog", "Logs"
@@ -237,8 +237,8 @@ Partial Public Class CTLogin
                 Return "*.txt"
         End Select
     End Function
-    Public Function GetCheckWord(ByVal BrokerName As String, ByVal sWord As String) As Boolean
-        Select Case BrokerName
+    Public Function GetCheckWord(ByVal logFolder As String, ByVal sWord As String) As Boolean
+        Select Case logFolder
             Case ""
                 Return Microsoft.VisualBasic.Left(sWord, 12) = "YuantaApiLog"
             Case "CapitalLog"

@@ -546,7 +546,7 @@ Partial Public Class CTLogin
     End Sub
 
     '開啟後會重覆執行
-    Private Sub Timer_LoadAPI_API_Tick(sender As Object, e As EventArgs) Handles Timer_LoadAPI.Tick
+    Private Sub Timer_LoadAPI_Tick(sender As Object, e As EventArgs) Handles Timer_LoadAPI.Tick
         Dim elapsedSeconds As Double = (DateTime.Now - startTime).TotalSeconds
 
         ' The bar climbs 1 per tick up to ProgressLimit. The timeout and the completion checks run

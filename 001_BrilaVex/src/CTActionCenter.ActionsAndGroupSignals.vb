@@ -114,7 +114,7 @@ Partial Public Class CTActionCenter
         Show()
     End Sub
 
-    Private Sub Bnt_Add_Group_OK_Click(sender As Object, e As EventArgs) Handles Btn_OrderCodition_OK.Click, Btn_Log_ProblemUpload_OK.Click, Btn_OnlineUpdate_OK.Click, Btn_Del_GroupList_OK.Click, Btn_DelStrategy_OK.Click, Btn_Del_Report_OK.Click, Btn_ReBackup_OK.Click, Btn_Del_Signal_OK.Click, Btn_TradSwitch_OK.Click, Btn_OrderSync_OK.Click, Btn_OrderClose_OK.Click, Btn_add_symb_OK.Click, Btn_add_setlement_OK.Click, Btn_TV_Sync_OK.Click
+    Private Sub Btn_Confirm_Click(sender As Object, e As EventArgs) Handles Btn_OrderCodition_OK.Click, Btn_Log_ProblemUpload_OK.Click, Btn_OnlineUpdate_OK.Click, Btn_Del_GroupList_OK.Click, Btn_DelStrategy_OK.Click, Btn_Del_Report_OK.Click, Btn_ReBackup_OK.Click, Btn_Del_Signal_OK.Click, Btn_TradSwitch_OK.Click, Btn_OrderSync_OK.Click, Btn_OrderClose_OK.Click, Btn_add_symb_OK.Click, Btn_add_setlement_OK.Click, Btn_TV_Sync_OK.Click
         Dim bnt As Guna.UI2.WinForms.Guna2Button = DirectCast(sender, Guna.UI2.WinForms.Guna2Button)
         Dim CloseFromStatus As Boolean = True
 
@@ -181,7 +181,7 @@ Partial Public Class CTActionCenter
         CTTrading.SetExit()
     End Sub
 
-    Private Sub Bnt_Add_Group_Cancel_Click(sender As Object, e As EventArgs) Handles Btn_OrderCodition_Cancel.Click, Btn_Log_ProblemUpload_Cancel.Click, Btn_OnlineUpdate_Cancel.Click, Btn_Exit_Cancel.Click, Btn_ReBackup_Cancel.Click, Btn_Del_GroupList_Cancel.Click, Btn_Del_Report_Cancel.Click, 批量刪除策略.Click, Btn_Del_Signal_Cancel.Click, Btn_TradSwitch_Cancel.Click, Btn_OrderSync_Cancel.Click, Btn_OrderClose_Cancel.Click, Btn_add_symb_Cancel.Click, Btn_add_setlement_Cancel.Click, Btn_TV_Sync_Cancel.Click, Btn_NoSignal_OK.Click, Btn_NoAccQty_OK.Click, Btn_QRcode_Exit.Click, Btn_QRcode_OK.Click
+    Private Sub Btn_Cancel_Click(sender As Object, e As EventArgs) Handles Btn_OrderCodition_Cancel.Click, Btn_Log_ProblemUpload_Cancel.Click, Btn_OnlineUpdate_Cancel.Click, Btn_Exit_Cancel.Click, Btn_ReBackup_Cancel.Click, Btn_Del_GroupList_Cancel.Click, Btn_Del_Report_Cancel.Click, 批量刪除策略.Click, Btn_Del_Signal_Cancel.Click, Btn_TradSwitch_Cancel.Click, Btn_OrderSync_Cancel.Click, Btn_OrderClose_Cancel.Click, Btn_add_symb_Cancel.Click, Btn_add_setlement_Cancel.Click, Btn_TV_Sync_Cancel.Click, Btn_NoSignal_OK.Click, Btn_NoAccQty_OK.Click, Btn_QRcode_Exit.Click, Btn_QRcode_OK.Click
         Dim bnt As Guna.UI2.WinForms.Guna2Button = DirectCast(sender, Guna.UI2.WinForms.Guna2Button)
         Dim CloseFromStatus As Boolean = True
 

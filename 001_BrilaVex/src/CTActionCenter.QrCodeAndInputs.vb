@@ -288,11 +288,11 @@ Partial Public Class CTActionCenter
 #End Region
 
 #Region "Dialog"
-    Public Sub SetMessageDialog(capiion As String, text As String)
+    Public Sub SetMessageDialog(caption As String, text As String)
         With Guna2MessageDialog1
             .Icon = Guna.UI2.WinForms.MessageDialogIcon.None
             .Style = Guna.UI2.WinForms.MessageDialogStyle.Light
-            .Caption = capiion
+            .Caption = caption
             .Buttons = Guna.UI2.WinForms.MessageDialogButtons.OK
             .Text = text
         End With

@@ -137,9 +137,9 @@ Partial Public Class CTNotify
                 For Each btn In pn.controls
                     Dim mybtnName As String = btn.Name
                     If mybtnName = "NotifyDel_" & myBtn.Name.Split("_")(1) Then
-                        Dim aa As Guna2Button = btn
-                        aa.FillColor = If(myBtn.Checked, Color.FromArgb(202, 164, 82), Color.FromArgb(212, 215, 224))
-                        aa.Image = If(myBtn.Checked, My.Resources.delete_bin_line_24_w, My.Resources.delete_bin_line_24_Black)
+                        Dim delBtn As Guna2Button = btn
+                        delBtn.FillColor = If(myBtn.Checked, Color.FromArgb(202, 164, 82), Color.FromArgb(212, 215, 224))
+                        delBtn.Image = If(myBtn.Checked, My.Resources.delete_bin_line_24_w, My.Resources.delete_bin_line_24_Black)
                         Exit For
                     End If
                 Next
@@ -244,10 +244,10 @@ Partial Public Class CTNotify
                 For Each btn In pn.Controls
                     Select Case btn.name
                         Case "NotifyLineBtn_" & Nokey
-                            Dim aa As Guna2CircleButton = btn
+                            Dim lineBtn As Guna2CircleButton = btn
                             ' Only "Line" or "TG" can come from here, based on the Line button's
                             ' Checked state.
-                            APP = If(aa.Checked, "Line", "TG")
+                            APP = If(lineBtn.Checked, "Line", "TG")
                             NickName = btn.text
                         Case "NotifyNickName_" & Nokey
                             btn.ReadOnly = ReadStatus
@@ -298,10 +298,10 @@ Partial Public Class CTNotify
             ' Mid takes the two characters inside the brackets, so "【成交】" gives "成交", which must
             ' match a flag column in dt_Notify; "【API】" and "【APP】" are dropped above because they
             ' would give "AP", which is not a column, and Select would throw.
-            Dim myStr As String = Mid(Type, 2, 2).Trim
+            Dim flagColumn As String = Mid(Type, 2, 2).Trim
             ' Flags are written through UpdateTable as strings, so a checked Boolean is stored as
             ' "True" and the filter compares against that text.
-            Dim myRows As DataRow() = dt_Notify.Select("ONOFF='True' and " & myStr & "='True'")
+            Dim myRows As DataRow() = dt_Notify.Select("ONOFF='True' and " & flagColumn & "='True'")
             ' The layout is built once and shared by every matching account; "%" is stripped
             ' first.
             Dim myText As String = GetNoticeLoyout(Type, Msg.Replace("%", ""))
@@ -350,7 +350,7 @@ Partial Public Class CTNotify
         Dim mystr As String = Strings.Left(str, Len(str) - 1)
         Return mystr
     End Function
-    Public Function GetSplitMsg2(str As String) As String
+    Public Function GetBracketLabel(str As String) As String
         Dim myarray() As String = str.Split("【")
         ' This takes the text after the first "【" and drops its last character, so "【成交】" gives
         ' "成交". It throws when the string has no "【".

@@ -16,7 +16,7 @@ Partial Public Class CTNotify
 
     Private Shared ReadOnly TelegramSendLock As New Object()
 
-    Public Sub SendLineNotifications2()
+    Public Sub SendLineNotifications()
         Dim NotifyRows As DataRow() = dt_List.Select("APP='Line' and 已傳送='False'")
         Dim All_OK As Boolean = True
         Try
@@ -106,7 +106,7 @@ Partial Public Class CTNotify
         dt_List.Clear()
     End Sub
 
-    Private Sub BackgroundWorker1_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BgWork_LineNotify.ProgressChanged
+    Private Sub BgWork_LineNotify_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BgWork_LineNotify.ProgressChanged
         If e.ProgressPercentage = 1 Then
             CTTrading.Log_Add("異常", "Line簡訊推播失敗", False, True)
         End If

@@ -20,7 +20,7 @@ Partial Public Class CTNotify
             Dim newQty As Decimal = CTTrading.GetAccQty(SymbAcc, "訊號")
 
             ' The status reads 正常 only when the signal quantity equals the held quantity exactly.
-            GetDealMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & sGName & "" & vbCrLf &
+            GetDealMsgStr = "推播項目 : " & GetBracketLabel(itemName) & sGName & "" & vbCrLf &
                 GetSplitMsg(sar(4)) & vbCrLf &
                 "------------------------" & vbCrLf &
                 GetSplitMsg(sar(1)) & vbCrLf &
@@ -76,7 +76,7 @@ Partial Public Class CTNotify
             If sar.Count < 6 Then Exit Try
             Dim sRow() As String = GetSplitMsg(sar(3)).Split("、")
             Dim SymbAcc As String = GetSplitMsg(sar(1)).Split(":")(1).Trim
-            GetSendOrderMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+            GetSendOrderMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                 "委託狀態 : " & GetSplitMsg(sar(2)) & vbCrLf &
                 "------------------------" & vbCrLf &
                 GetSplitMsg(sar(4)) & vbCrLf &
@@ -100,9 +100,9 @@ Partial Public Class CTNotify
             ' throws here and the Catch falls back to GetNormalMsgStr.
             Dim sAdjust As String = If(sar(3).Split("】")(0) = "校正部位", "------------------------" & vbCrLf & "校正部位 : " & sar(3).Split("】")(1), "")
             If sar(1).Split(":")(0).Trim = "交易商品" And sar.Count >= 4 Then
-                Dim switch As String = If(sar.Count < 4, "", If(sar(3 + If(sAdjust = "", 0, 1)).Split(":")(0).Trim = "下單比例", GetSplitMsg(sar(3 + If(sAdjust = "", 0, 1))), ""))
+                Dim orderRatioLine As String = If(sar.Count < 4, "", If(sar(3 + If(sAdjust = "", 0, 1)).Split(":")(0).Trim = "下單比例", GetSplitMsg(sar(3 + If(sAdjust = "", 0, 1))), ""))
 
-                Dim sIndex As String = If(sar.Count < 6, "", If(sar(4 + If(sAdjust = "", 0, 1)).Split(":")(0).Trim = "比例調控", GetSplitMsg(sar(4 + If(sAdjust = "", 0, 1))), ""))
+                Dim ratioControlLine As String = If(sar.Count < 6, "", If(sar(4 + If(sAdjust = "", 0, 1)).Split(":")(0).Trim = "比例調控", GetSplitMsg(sar(4 + If(sAdjust = "", 0, 1))), ""))
                 Dim sRemove As String = If(sar(2) = "取消掛單】", "委託狀態 : 取消掛單", "")
                 Dim sRow() As String = GetSplitMsg(sar(2)).Split("、")
                 Dim SymbAcc As String = GetSplitMsg(sar(1)).Split(":")(1).Trim
@@ -115,11 +115,11 @@ Partial Public Class CTNotify
                 ' Order decides the layout: 比例調控 wins over 下單比例, which wins over a cancelled
                 ' order. sRow must have at least four items because sRow(3) is printed before
                 ' sRow(2).
-                If sIndex <> "" Then
+                If ratioControlLine <> "" Then
                     Dim sStatusRow() As String = GetSplitMsg(sar(5 + If(sAdjust = "", 0, 1))).Split("、")
                     ' Trim drops the stray CRLF when either sAdjust or sSysStatus is empty.
                     sAdjust = (sAdjust & vbCrLf & sSysStatus).Trim
-                    GetSignalMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                    GetSignalMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                     "------------------------" & vbCrLf &
                     sStatusRow(0) & SimNum & vbCrLf &
                     GetSplitMsg(sar(1)) & vbCrLf &
@@ -127,14 +127,14 @@ Partial Public Class CTNotify
                     sRow(1) & vbCrLf &
                     sRow(3) & vbCrLf & ' 這是更新倒數第行位置
                     sRow(2) & vbCrLf &
-                    switch & vbCrLf &
-                    sIndex & vbCrLf &
+                    orderRatioLine & vbCrLf &
+                    ratioControlLine & vbCrLf &
                     If(SimNum = "", "訊號總量 : " & sigQty & " → " & GetSignalTotal(sigQty, sRow(2)), sSignal) & vbCrLf &
                     sAdjust
-                ElseIf switch <> "" Then
+                ElseIf orderRatioLine <> "" Then
                     Dim sStatusRow() As String = GetSplitMsg(sar(4 + If(sAdjust = "", 0, 1))).Split("、")
                     sAdjust = (sAdjust & vbCrLf & sSysStatus).Trim
-                    GetSignalMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                    GetSignalMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                     "------------------------" & vbCrLf &
                     sStatusRow(0) & SimNum & vbCrLf &
                     GetSplitMsg(sar(1)) & vbCrLf &
@@ -142,12 +142,12 @@ Partial Public Class CTNotify
                     sRow(1) & vbCrLf &
                     sRow(3) & vbCrLf & ' 這是更新倒數第行位置
                     sRow(2) & vbCrLf &
-                    switch & vbCrLf &
+                    orderRatioLine & vbCrLf &
                     If(SimNum = "", "訊號總量 : " & sigQty & " → " & GetSignalTotal(sigQty, sRow(2)), sSignal) & vbCrLf &
                     sAdjust
                 ElseIf sRemove <> "" Then
                     Dim sReasonRow() As String = GetSplitMsg(sar(3)).Split("、")
-                    GetSignalMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                    GetSignalMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                     sRemove & vbCrLf &
                     "------------------------" & vbCrLf &
                     GetSplitMsg(sar(1)) & vbCrLf &
@@ -158,7 +158,7 @@ Partial Public Class CTNotify
                 Else
                     Dim sStatusRow() As String = GetSplitMsg(sar(3 + If(sAdjust = "", 0, 1))).Split("、")
                     sAdjust = (sAdjust & vbCrLf & sSysStatus).Trim
-                    GetSignalMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                    GetSignalMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                     "------------------------" & vbCrLf &
                     sStatusRow(0) & SimNum & vbCrLf &
                     GetSplitMsg(sar(1)) & vbCrLf &
@@ -223,7 +223,7 @@ Partial Public Class CTNotify
             ' message starts with.
             If sRight = "預掛單" Or sRight = "市價單" Then
                 Dim sRow() As String = GetSplitMsg(sar(3)).Split("、")
-                GetSystemMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                GetSystemMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                 "執行項目 : " & GetSplitMsg(sar(2)) & vbCrLf &
                 sar1(sar1.Count - 1) & vbCrLf &
                 "------------------------" & vbCrLf &
@@ -236,7 +236,7 @@ Partial Public Class CTNotify
                 Dim sName As String = Strings.Left(str.Split("，")(0), 4)
                 Dim sSymbAcc As String = str.Split("，")(0).Split("(")(1).Replace(")", "")
                 Dim sMsg As String = If(sLeft4 = "智慧停利", "預估停利", "預估停損")
-                GetSystemMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                GetSystemMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                 "執行項目 : " & sName & vbCrLf &
                 "執行內容 : " & str.Split("【")(str.Split("【").Count - 1).Replace("】", "") & vbCrLf &
                 "------------------------" & vbCrLf &
@@ -245,7 +245,7 @@ Partial Public Class CTNotify
                 sMsg & " : " & sRow(1).Split(":")(1).Trim
             ElseIf sRight6 = "【部位正確】" Or sRight6 = "【部位異常】" Then
                 Dim sRow() As String = GetSplitMsg(sar(1)).Split("、")
-                GetSystemMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                GetSystemMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                 "------------------------" & vbCrLf &
                 sRow(0) & vbCrLf &
                 sRow(1) & vbCrLf &
@@ -254,14 +254,14 @@ Partial Public Class CTNotify
             ElseIf sLeft6 = "更新智慧停利" Or sLeft6 = "更新智能停損" Then
                 Dim sSymbAcc As String = str.Split("，")(0).Split("(")(1).Replace(")", "")
                 str = str.Replace("【", "").Replace("】", " ")
-                GetSystemMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                GetSystemMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                 "執行項目 : " & sLeft6 & vbCrLf &
                 "------------------------" & vbCrLf &
                 "交易商品 : " & sSymbAcc & vbCrLf &
                 str.Split("，")(1)
             ElseIf sLeft4 = "已達目標" Then
                 Dim sSymbAcc As String = str.Split("，")(0).Split("(")(1).Replace(")", "")
-                GetSystemMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                GetSystemMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                     "執行項目 : " & "已達目標金額" & vbCrLf &
                     str.Split("，")(2) & vbCrLf &
                     "------------------------" & vbCrLf &
@@ -269,7 +269,7 @@ Partial Public Class CTNotify
                     str.Split("，")(1).Replace("【", "").Replace("】", " ")
             Else
                 str = str.Replace("【", "").Replace("】", " ")
-                GetSystemMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                GetSystemMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                 "------------------------" & vbCrLf &
                 "系統訊息 : " & str
             End If
@@ -288,7 +288,7 @@ Partial Public Class CTNotify
 
             If sRight6 = "【部位異常】" Then
                 Dim sRow() As String = GetSplitMsg(sar(1)).Split("、")
-                GetErrorMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                GetErrorMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                     "------------------------" & vbCrLf &
                     "商品 : " & sRow(0).Split(":")(1).Trim() & vbCrLf &
                     sRow(1) & vbCrLf &
@@ -296,7 +296,7 @@ Partial Public Class CTNotify
                     "訊息 : 部位異常"
             Else
                 str = str.Replace("【", "").Replace("】", " ")
-                GetErrorMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf &
+                GetErrorMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf &
                     "------------------------" & vbCrLf &
                     "異常訊息 : " & str
             End If
@@ -312,7 +312,7 @@ Partial Public Class CTNotify
             ' are printed last to first and empty ones are skipped.
             Dim sar() As String = Str.Replace("【", "").Replace("】", "、").Split("、")
             If sar.Count >= 2 Then
-                GetNormalMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf & "------------------------"
+                GetNormalMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf & "------------------------"
                 For i = sar.Count - 1 To 0 Step -1
                     If sar(i) = "" Then
                     Else
@@ -321,7 +321,7 @@ Partial Public Class CTNotify
                 Next
             Else
                 Str = Str.Replace("【", "").Replace("】", " ")
-                GetNormalMsgStr = "推播項目 : " & GetSplitMsg2(itemName) & vbCrLf & "------------------------" & vbCrLf & "訊號內容 : " & Str
+                GetNormalMsgStr = "推播項目 : " & GetBracketLabel(itemName) & vbCrLf & "------------------------" & vbCrLf & "訊號內容 : " & Str
             End If
         Catch ex As System.Exception
 
@@ -502,7 +502,7 @@ Partial Public Class CTNotify
         Next
         Return ""
     End Function
-    Public Sub SendLineNotifications1()
+    Public Sub MarkPendingLineNotificationsSent()
         Try
 
             ' Each pending Line row is flagged as sent and accepted, so its row state returns to

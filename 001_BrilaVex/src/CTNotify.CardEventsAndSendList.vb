@@ -98,15 +98,13 @@ Partial Public Class CTNotify
 
         ' Pushing can only be switched on once the Token is filled, plus the Chat ID when its box
         ' is visible. It also returns False when no panel matches the key.
-        Dim TID As Boolean = GetCheckTokenID(myNokey) '測試輸入的TokenID是否有效
-        Select Case TID
+        Select Case GetCheckTokenID(myNokey) '測試輸入的TokenID是否有效
             Case True
                 UpdateTable(myNokey, "ONOFF", myBtn.Checked)
                 '傳送目前訊息列表給執行緒
-                Dim str As String = SetReadOnly(myNokey, myBtn.Checked)
                 ' SetReadOnly returns "APP|NickName|TokenID|ChatID|ReadStatus", so Info(1) is the
                 ' nickname; the "|||" fallback still yields index 1.
-                Dim Info As String() = str.Split("|")
+                Dim Info As String() = SetReadOnly(myNokey, myBtn.Checked).Split("|")
                 SetSendNotifyList_test(Info)
                 myBtn.Text = If(myBtn.Checked, "🔔 簡訊推播【執行中】", "🔕 簡訊推播【已關閉】")
                 CTTrading.Log_Add("系統", If(Info(1) = "", "", Info(1) & "，") & myBtn.Text & "推播功能", False, True)
@@ -347,14 +345,12 @@ Partial Public Class CTNotify
     Public Function GetSplitMsg(str As String) As String
         ' This drops the last character. An empty string gives a length of -1, which makes
         ' Strings.Left throw.
-        Dim mystr As String = Strings.Left(str, Len(str) - 1)
-        Return mystr
+        Return Strings.Left(str, Len(str) - 1)
     End Function
     Public Function GetBracketLabel(str As String) As String
         Dim myarray() As String = str.Split("【")
         ' This takes the text after the first "【" and drops its last character, so "【成交】" gives
         ' "成交". It throws when the string has no "【".
-        Dim mystr As String = Strings.Left(myarray(1), Len(myarray(1)) - 1)
-        Return mystr
+        Return Strings.Left(myarray(1), Len(myarray(1)) - 1)
     End Function
 End Class

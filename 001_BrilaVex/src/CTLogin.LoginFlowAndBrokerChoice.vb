@@ -600,7 +600,7 @@ Partial Public Class CTLogin
         End If
     End Sub
 
-    Private Sub Btn_Yuanta_Click(sender As Object, e As EventArgs) Handles Btn_YuanFu.Click
+    Private Sub Btn_YuanFu_Click(sender As Object, e As EventArgs) Handles Btn_YuanFu.Click
         Dim BTN_Yuanfu As Guna2ImageButton = sender
         ' Broker changes are refused while the progress panel is shown.
         If Pn_Login.Visible Then Return

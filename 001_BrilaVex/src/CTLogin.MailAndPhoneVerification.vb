@@ -6,7 +6,7 @@ Partial Public Class CTLogin
 
     '-----Mail Verifier
 
-    Private Sub Btn_SendCode2_Click(sender As Object, e As EventArgs) Handles Btn_SendCode_Mail.Click
+    Private Sub Btn_SendCode_Mail_Click(sender As Object, e As EventArgs) Handles Btn_SendCode_Mail.Click
         ' Checked marks the current address as verified, so clicking the button then does nothing.
         If Btn_SendCode_Mail.Checked Then
             Return
@@ -86,7 +86,7 @@ Partial Public Class CTLogin
     ''' <summary>
     ''' Starts from 60, so the verifier closes after 60 ticks of 1 s each.
     ''' </summary>
-    Private Sub Timer_Cooldown_Tick(sender As Object, e As EventArgs) Handles Timer_Cooldown_Mail.Tick
+    Private Sub Timer_Cooldown_Mail_Tick(sender As Object, e As EventArgs) Handles Timer_Cooldown_Mail.Tick
         ' 每次Timer間隔Tick，減少冷卻時間
         cooldownTime_Mail -= 1
 
@@ -102,7 +102,7 @@ Partial Public Class CTLogin
             Btn_SendCode_Mail.Text = $"請稍等 {cooldownTime_Mail}s"
         End If
     End Sub
-    Private Sub Btn_Confirm_Click(sender As Object, e As EventArgs) Handles Btn_Confirm_Mail.Click
+    Private Sub Btn_Confirm_Mail_Click(sender As Object, e As EventArgs) Handles Btn_Confirm_Mail.Click
         Dim code As String = Txt_Code_Mail.Text.Trim()
         Dim email As String = TB_Apply_Mail.Text.Trim()
 

@@ -273,7 +273,7 @@ Partial Public Class CTLogin
         ' Only one resend is made, because RetryCount is reset to 0 for each operation. This
         ' allows at most two sends, so failure is reported about 20 seconds (2 × 10000 ms) after
         ' the first send.
-        If HostEmailVerificationRetryCount < 1 AndAlso CanSendHostEmailVerificationFrame() Then
+        If HostEmailVerificationRetryCount < HostEmailVerificationRetryLimit AndAlso CanSendHostEmailVerificationFrame() Then
             HostEmailVerificationRetryCount += 1
             SendPendingHostEmailVerificationFrame()
             Return

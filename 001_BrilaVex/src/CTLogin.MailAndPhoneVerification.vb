@@ -559,7 +559,6 @@ Partial Public Class CTLogin
         ' 檢查是否能發送
         If SMSVerifier.CanSend() Then
             ' 發送驗證碼
-            Dim outputtext As Task(Of Boolean)
             ' The count cycles 1, 2, 3, 1, and so on, so the confirm button is shown on every
             ' third send.
             If PhoneSMSCount >= 3 Then
@@ -569,8 +568,7 @@ Partial Public Class CTLogin
             End If
             Dim sent As Boolean = False
             Try
-                outputtext = SMSVerifier.SendVerifyCodeAsync(phone)
-                sent = Await outputtext
+                sent = Await SMSVerifier.SendVerifyCodeAsync(phone)
             Catch
                 sent = False
             End Try

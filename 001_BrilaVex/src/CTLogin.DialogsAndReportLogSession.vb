@@ -96,7 +96,7 @@ Partial Public Class CTLogin
 
                             ' When the update is required, the close button is hidden.
                             Dim closeButton As New Guna2Button() With {
-                                .Anchor = CType(AnchorStyles.Top Or AnchorStyles.Right, AnchorStyles),
+                                .Anchor = AnchorStyles.Top Or AnchorStyles.Right,
                                 .BorderRadius = 8,
                                 .FillColor = Color.Transparent,
                                 .Font = New Font("Segoe UI", 13.0!, FontStyle.Regular),

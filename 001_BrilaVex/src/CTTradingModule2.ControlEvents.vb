@@ -96,8 +96,7 @@ Partial Public Class CTTradingModule2
         Try
             ' A sender that is not a Guna2Button makes the cast throw, which is logged and
             ' ignored.
-            Dim button As Guna.UI2.WinForms.Guna2Button = CType(sender, Guna.UI2.WinForms.Guna2Button)
-            SwitchTab(button)
+            SwitchTab(CType(sender, Guna.UI2.WinForms.Guna2Button))
         Catch ex As Exception
             CTTrading.Log_Add("異常", "切換設定按鈕事件錯誤:" & ex.Message, False, True)
         End Try
@@ -226,7 +225,6 @@ Partial Public Class CTTradingModule2
     End Sub
 
     Private Sub Btn_FProduct_Settlement_Click(sender As Object, e As EventArgs) Handles Btn_FProduct_Settlement.Click
-        Dim button As Guna.UI2.WinForms.Guna2GradientButton = CType(sender, Guna.UI2.WinForms.Guna2GradientButton)
         ' BeginInvoke runs these after the click has finished, so whatever the click did to
         ' Checked is undone. The settlement pair keeps mirroring Btn_FProduct and Btn_FFProduct
         ' and cannot be chosen here.
@@ -239,7 +237,6 @@ Partial Public Class CTTradingModule2
     End Sub
 
     Private Sub Btn_FFProduct_Settlement_Click(sender As Object, e As EventArgs) Handles Btn_FFProduct_Settlement.Click
-        Dim button As Guna.UI2.WinForms.Guna2GradientButton = CType(sender, Guna.UI2.WinForms.Guna2GradientButton)
         Me.BeginInvoke(Sub()
                            Btn_FProduct_Settlement.Checked = Btn_FProduct.Checked
                        End Sub)
@@ -455,7 +452,6 @@ Partial Public Class CTTradingModule2
 
 
     Public Sub SetMessageDialog(caption As String, text As String)
-        Dim result As DialogResult
         With Guna2MessageDialog1
             .Icon = Guna.UI2.WinForms.MessageDialogIcon.None
             .Style = Guna.UI2.WinForms.MessageDialogStyle.Light
@@ -464,7 +460,7 @@ Partial Public Class CTTradingModule2
             .Text = text
         End With
         ' Show blocks until the dialog is closed. isDialogOpen is cleared only after that.
-        result = Guna2MessageDialog1.Show()
+        Guna2MessageDialog1.Show()
 
         isDialogOpen = False
     End Sub

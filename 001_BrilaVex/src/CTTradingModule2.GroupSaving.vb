@@ -44,7 +44,6 @@ Partial Public Class CTTradingModule2
     Public Sub SetSymbList_PFCFBatch(productList As DataTable) '新增商品
         Try
             MergeProductData(dt_FFProduct, productList)
-            Dim r2 As DataRow() = dt_FFProduct.Select()
 
             dt_FFProduct.WriteXml(Application.StartupPath & $"/DB/FFProduct_{GetBrokerAPIName()}")
         Catch ex As Exception

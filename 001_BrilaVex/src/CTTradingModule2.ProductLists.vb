@@ -38,8 +38,7 @@ Partial Public Class CTTradingModule2
                     End With
                 Case 14 ' 刪除Img
                     ' 加入刪除確認
-                    Dim result As DialogResult = MessageBox.Show("確定要刪除此換倉明細？", "刪除確認", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
-                    If result = DialogResult.Yes Then
+                    If MessageBox.Show("確定要刪除此換倉明細？", "刪除確認", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
                         ' AcceptChanges removes the deleted row outright. This handler does not
                         ' rewrite the file; the removal reaches disk on the next WriteXml of
                         ' dt_Settlement.
@@ -104,8 +103,7 @@ Partial Public Class CTTradingModule2
 
             If Isnew Then dt_Settlement.Rows.Add(targetRow)
 
-            Dim strSendLog As String = If(Isnew, "成功新增換倉資料", "成功編輯換倉資料")
-            CTTrading.Log_Add("系統", $"{strSendLog} : {ProductNo} - {contractMonth}", False, True)
+            CTTrading.Log_Add("系統", $"{If(Isnew, "成功新增換倉資料", "成功編輯換倉資料")} : {ProductNo} - {contractMonth}", False, True)
 
             ' With alluse, every row of the group takes this time and market-roll flag. The date
             ' sync then runs for all of them, not just the saved row.
@@ -213,9 +211,7 @@ Partial Public Class CTTradingModule2
     End Sub
     Public Sub GetSymbByOF()
         Try
-            Dim Str_OFProduct As String
-            Str_OFProduct = My.Settings.Broker_Name
-            Select Case Str_OFProduct
+            Select Case My.Settings.Broker_Name
                 Case "台新"
             End Select
         Catch ex As Exception
@@ -267,8 +263,6 @@ Partial Public Class CTTradingModule2
         If IO.File.Exists(soureXMLPath) Then
             dt_FFProduct.ReadXml(soureXMLPath)
         End If
-        ' 獲取所有需要的資料
-        Dim dataRows As DataRow() = dt_FFProduct.Select()
         ' 建立唯一的交易所列表
         lastIsDomestic = True
         InitializeExchangeComboBox(False)
@@ -308,7 +302,6 @@ Partial Public Class CTTradingModule2
             CTTrading.Log_Add("訊息", "海外期貨商品列表已成功更新。", False, False)
             SetMessageDialog("訊息", "期貨商品列表已成功更新。")
 
-            Dim dataRows As DataRow() = dt_FFProduct.Select()
             dt_FFProduct.WriteXml(Application.StartupPath & $"/DB/FFProduct_{GetBrokerAPIName()}")
         Catch ex As Exception
             CTTrading.Log_Add("異常", $"儲存商品檔案時發生錯誤: {ex.Message}", False, True)
@@ -369,7 +362,6 @@ Partial Public Class CTTradingModule2
 
             ' 更新 dt_FFProduct 並保存
             dt_FFProduct = mainTable.Copy()
-            Dim dataRows As DataRow() = dt_FFProduct.Select()
             dt_FFProduct.WriteXml(Application.StartupPath & $"/DB/FFProduct_{GetBrokerAPIName()}")
         Catch ex As Exception
             CTTrading.Log_Add("異常", $"合併商品檔案時發生錯誤: {ex.Message}", False, True)
@@ -523,8 +515,7 @@ Partial Public Class CTTradingModule2
             Dim monthString As String = symbolCode.Substring(symbolCode.Length - 2, 2) ' 最後2位
 
             ' 組合為西元年份字串
-            Dim yearNumber As String = "20" & yearString '目前使用的期貨代碼轉換到西元年 -> 20XX年
-            Return yearNumber & monthString
+            Return "20" & yearString & monthString '目前使用的期貨代碼轉換到西元年 -> 20XX年
 
         Catch ex As Exception
             CTTrading.Log_Add("異常", $"交易代碼轉換失敗: {ex.Message}", False, True)
@@ -540,8 +531,7 @@ Partial Public Class CTTradingModule2
             ' Only the first six characters are used, as yyMMdd; the last two are ignored. An
             ' impossible date makes ParseExact throw, and "" is returned.
             Dim formattedDateStr As String = "20" & dateStr.Substring(0, 2) & "/" & dateStr.Substring(2, 2) & "/" & dateStr.Substring(4, 2)
-            Dim dateObj As DateTime = DateTime.ParseExact(formattedDateStr, "yyyy/MM/dd", Nothing)
-            Return dateObj.ToString("yyyy/MM/dd")
+            Return DateTime.ParseExact(formattedDateStr, "yyyy/MM/dd", Nothing).ToString("yyyy/MM/dd")
 
         Catch ex As Exception
             Return ""

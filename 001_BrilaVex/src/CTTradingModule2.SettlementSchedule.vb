@@ -97,7 +97,6 @@ Partial Public Class CTTradingModule2
 
         ' 設置群組設定
         SetGroupCondition(groupName)
-        Dim aa As DataRow() = dt_Settlement.Select
 
         ' 綁定資料來源
         BindingSource_Settlement.DataSource = dt_Settlement
@@ -470,9 +469,7 @@ Partial Public Class CTTradingModule2
     Public Function GetEndTime() As String
         Dim isTF = (ComboBox_Exchange.SelectedValue = "TAIFEX")
         ' TAIFEX rows switch at 13:25, and all other exchanges at 21:00.
-        Dim endTime = If(isTF, $"{FormatNumber("13", "00")}:{FormatNumber("25", "00")}", $"{FormatNumber("21", "00")}:{FormatNumber("00", "00")}")
-
-        Return endTime
+        Return If(isTF, $"{FormatNumber("13", "00")}:{FormatNumber("25", "00")}", $"{FormatNumber("21", "00")}:{FormatNumber("00", "00")}")
     End Function
 
     Private Function FormatNumber(ByVal value As String, ByVal format As String) As String

@@ -174,7 +174,6 @@ Namespace ZALREREXFoundation.Commodities
             ' A missing IFDATE or EDATE attribute defaults to "00000000".
             FirstNoticeDate = If(node.Attributes("IFDATE") IsNot Nothing, node.Attributes("IFDATE").Value, "00000000")
             _endDate = If(node.Attributes("EDATE") IsNot Nothing, node.Attributes("EDATE").Value, "00000000")
-            Dim beginDate As String = If(node.Attributes("BDATE") IsNot Nothing, node.Attributes("BDATE").Value, "00000000")
             _settleMonth = If(node.Attributes("SMONTH") IsNot Nothing, node.Attributes("SMONTH").Value, String.Empty)
             _contractID = If(node.Attributes("STOCK") IsNot Nothing, node.Attributes("STOCK").Value, String.Empty)
             Dim marketType As String = If(node.Attributes("MTYPE") IsNot Nothing, node.Attributes("MTYPE").Value, String.Empty)
@@ -214,7 +213,7 @@ Namespace ZALREREXFoundation.Commodities
         ''' </summary>
         Public Sub New(fields As String())
             Dim kind As String = fields(0)
-            Dim commodityID, field1, field7 As String
+            Dim commodityID As String
             If kind = "2" Then
                 _type = CommodityType.Futures
             ElseIf kind = "3" Then
@@ -261,11 +260,9 @@ Namespace ZALREREXFoundation.Commodities
                 _productID = _exchange & "." & commodityID
                 _shortID = commodityID
             End If
-            field1 = fields(1)
             _name = fields(3)
             _shortName = fields(4)
             _underlyingCommodity = fields(6)
-            field7 = fields(7)
             _endDate = fields(8)
             If Not String.IsNullOrWhiteSpace(_endDate) AndAlso _endDate.Length = 8 Then
                 ' The futures settle month is the first six characters of the end date. An end

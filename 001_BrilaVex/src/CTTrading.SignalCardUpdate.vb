@@ -172,7 +172,7 @@ Partial Public Class CTTrading
             ' The group name is read from column 1, and the action is chosen by fixed column
             ' indices 12, 14, 15 and 16, so reordering the grid columns changes which cell does
             ' what.
-            Dim groupName As String = CType(DataGridView_Group_Signal, DataGridView).Rows(e.RowIndex).Cells(1).Value.ToString()
+            Dim groupName As String = DataGridView_Group_Signal.Rows(e.RowIndex).Cells(1).Value.ToString()
             Select Case e.ColumnIndex
                 Case 12 ' 模擬交易切換
                     HandleSimulationToggle(groupName)

@@ -29,20 +29,20 @@ Partial Public Class CTTrading
 
                 Dim OrderData As New List(Of Tuple(Of String, Object)) From
                   {
-                  Tuple.Create("交易狀態", CObj(foundRow("狀態"))),
+                  Tuple.Create("交易狀態", foundRow("狀態")),
                   Tuple.Create("委託書號", CObj(orderIdStr)),
-                  Tuple.Create("交易市場", CObj(foundRow("市場"))),
-                  Tuple.Create("交易易所", CObj(foundRow("交易所"))),
-                  Tuple.Create("交易商品", CObj(foundRow("商品"))),
-                  Tuple.Create("交易代碼", CObj(foundRow("代碼"))),
-                  Tuple.Create("合約月份", CObj(foundRow("合約月份"))),
-                  Tuple.Create("委託方式", CObj(foundRow("委託方式"))),
-                  Tuple.Create("買賣類別", CObj(foundRow("買賣別"))),
-                  Tuple.Create("委託價格", CObj(foundRow("委託價格"))),
-                  Tuple.Create("委託數量", CObj(foundRow("委託數量"))),
-                  Tuple.Create("成交價格", CObj(foundRow("成交價格"))),
-                  Tuple.Create("成交數量", CObj(foundRow("成交數量"))),
-                  Tuple.Create("交易訊息", CObj(foundRow("交易訊息")))
+                  Tuple.Create("交易市場", foundRow("市場")),
+                  Tuple.Create("交易易所", foundRow("交易所")),
+                  Tuple.Create("交易商品", foundRow("商品")),
+                  Tuple.Create("交易代碼", foundRow("代碼")),
+                  Tuple.Create("合約月份", foundRow("合約月份")),
+                  Tuple.Create("委託方式", foundRow("委託方式")),
+                  Tuple.Create("買賣類別", foundRow("買賣別")),
+                  Tuple.Create("委託價格", foundRow("委託價格")),
+                  Tuple.Create("委託數量", foundRow("委託數量")),
+                  Tuple.Create("成交價格", foundRow("成交價格")),
+                  Tuple.Create("成交數量", foundRow("成交數量")),
+                  Tuple.Create("交易訊息", foundRow("交易訊息"))
                   }
                 Dim AlignedMessage As String = BuildAlignedDetail("", OrderData)
 

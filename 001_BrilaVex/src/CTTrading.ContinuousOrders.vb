@@ -8,7 +8,7 @@ Partial Public Class CTTrading
 #Region "校正部位計算"
 
     Public Function SetZeroCorrectionNew(GroupDt As DataRow, DifQty As Int16, vOld As Int16, vNew As Int16, vprice As Double) As Boolean
-        Dim brc As Boolean = False
+        Dim corrected As Boolean = False
         Try
 
             ' A null or empty switch counts as enabled, and True is written back into the row.
@@ -100,11 +100,11 @@ Partial Public Class CTTrading
             End If
             ' This returns True only when the method reaches this line. Every early exit and every
             ' exception returns False.
-            brc = True
+            corrected = True
         Catch ex As Exception
             Log_Add("異常", "校正部位，" & ex.Message, False)
         End Try
-        Return brc
+        Return corrected
     End Function
 
 #End Region

@@ -248,16 +248,16 @@ Partial Public Class CTTrading
     ''' Counts with Int16, so more than 32767 selected rows overflows.
     ''' </summary>
     Public Function GetSelecDelGroupListCount() As Int16
-        Dim sc As Int16 = 0
+        Dim selectedCount As Int16 = 0
         With DataGridView_Group_Signal
             For i = 0 To .Rows.Count - 1
                 If .Rows(i).Selected Then
-                    sc += 1
+                    selectedCount += 1
                 End If
             Next
         End With
 
-        Return sc
+        Return selectedCount
     End Function
     Public Sub SetSelectDelGroup()
         Timer_Runing.Stop()

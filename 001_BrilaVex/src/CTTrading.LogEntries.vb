@@ -597,15 +597,15 @@ Partial Public Class CTTrading
                 ' Weekday counts from Sunday as 1, so 7 is Saturday: quiet from Saturday after
                 ' 05:00 and all of Sunday. The "HH:mm" strings are 24-hour and zero-padded, so
                 ' comparing them as text keeps clock order.
-                Dim FSun As Boolean = sToday = 7 And Format(Now, "HH:mm") > "05:00"
-                Dim FMoon As Boolean = sToday = 1
+                Dim isSaturdayAfterFive As Boolean = sToday = 7 And Format(Now, "HH:mm") > "05:00"
+                Dim isSunday As Boolean = sToday = 1
 
                 Dim HTus As Boolean = False
                 ' Applies every day, not only on one weekday. Both bounds are exclusive, so 05:00
                 ' itself and 06:00 are outside the window.
-                Dim Fri As Boolean = Format(Now, "HH:mm") > "05:00" And Format(Now, "HH:mm") < "06:00"
+                Dim isFiveToSix As Boolean = Format(Now, "HH:mm") > "05:00" And Format(Now, "HH:mm") < "06:00"
 
-                result = FSun Or FMoon Or HTus Or Fri
+                result = isSaturdayAfterFive Or isSunday Or HTus Or isFiveToSix
             End If
         Catch ex As Exception
 

@@ -20,12 +20,12 @@ Partial Public Class CTTrading
         ' A DBNull or empty cell reads as False, because its ToString is empty. Any other value is
         ' converted to Boolean here, outside the Try, so a value that cannot convert raises to the
         ' caller instead of being logged.
-        Dim bbbb As Boolean = If(dt("狀態Check").ToString = "", False, dt("狀態Check"))
+        Dim storedStatus As Boolean = If(dt("狀態Check").ToString = "", False, dt("狀態Check"))
         Try
             If newStatus = True AndAlso My.Settings.ShortCut_TradTimeNotice = True Then
                 ' With newStatus already True, the first test only passes when the stored state is
                 ' False, so a row already marked open is not warned about on this call.
-                If bbbb <> newStatus And Btn_Start2.Checked = False And My.Settings.ShortCut_AutoTrading = True Then
+                If storedStatus <> newStatus And Btn_Start2.Checked = False And My.Settings.ShortCut_AutoTrading = True Then
                     Log_Add("異常", "【 商品 : " & dt("代碼") & " 已開盤尚未開啟交易】" & "【交易時段提醒】", True, False)
                 End If
             End If

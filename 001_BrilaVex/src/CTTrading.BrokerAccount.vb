@@ -518,9 +518,7 @@ Partial Public Class CTTrading
     Public Function CheckAndReLogin() As String
         Try
             Dim now As DateTime = DateTime.Now
-            Dim jiaoshi As String = If(IsUsDaylightSavingTime(now), "夏令時間（DST）", "冬令時間（Standard）")
-
-            Return jiaoshi
+            Return If(IsUsDaylightSavingTime(now), "夏令時間（DST）", "冬令時間（Standard）")
         Catch ex As Exception
             Return ""
         End Try

@@ -154,8 +154,7 @@ Partial Public Class CTTrading
         Try
             ' Path is joined by plain concatenation, so it must already end with a directory
             ' separator.
-            Dim ff As FileInfo = My.Computer.FileSystem.GetFileInfo(DR("Path") & DR("策略") & ".txt")
-            Dim time_updated As Date = ff.LastWriteTime
+            Dim time_updated As Date = My.Computer.FileSystem.GetFileInfo(DR("Path") & DR("策略") & ".txt").LastWriteTime
             Dim time_now As Date = Date.Now
             Dim time_waited As TimeSpan = time_now - time_updated
             Dim waitedMinutes As Integer = CInt(Math.Floor(time_waited.TotalMinutes))

@@ -370,8 +370,7 @@ Partial Public Class CTTrading
             For Each strategyRow In dtrows
                 ' Contains is a substring test, so a strategy whose name is part of another
                 ' strategy's name also counts groups that use the longer name.
-                Dim SG As Integer = dt_Group_Signal.AsEnumerable.Count(Function(x) Not IsDBNull(x("策略")) AndAlso x("策略").ToString.Contains(strategyRow("策略")))
-                If SG = 1 Then
+                If dt_Group_Signal.AsEnumerable.Count(Function(x) Not IsDBNull(x("策略")) AndAlso x("策略").ToString.Contains(strategyRow("策略"))) = 1 Then
                     DelStrategyUsed(strategyRow("策略"))
                     DelStrategyList(strategyRow("策略"), row("群組"))
                 End If
@@ -387,8 +386,7 @@ Partial Public Class CTTrading
         Dim StratrgyName As String = StName
         Try
             ' Any group that still lists the strategy keeps it, and nothing is deleted.
-            Dim A As Boolean = dt_Group_Signal.AsEnumerable.Any(Function(x) Not IsDBNull(x("策略")) AndAlso x("策略").ToString.Contains(StratrgyName))
-            If A = True Then Exit Sub
+            If dt_Group_Signal.AsEnumerable.Any(Function(x) Not IsDBNull(x("策略")) AndAlso x("策略").ToString.Contains(StratrgyName)) = True Then Exit Sub
             DelStrategyUsed(StratrgyName)
             DelStrategyList(StratrgyName, GroupName)
             Dim rows As DataRow() = dt_Strategy.Select($"{GroupName}='{GroupName}'")

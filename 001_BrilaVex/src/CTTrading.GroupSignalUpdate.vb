@@ -395,7 +395,6 @@ Partial Public Class CTTrading
             ' Rounds half away from zero, so 3 lots × 1 × 0.5 = 1.5 gives 2, and −1.5 gives −2.
             Dim finalQty As Decimal = CInt(Math.Round(ratioQty, 0, MidpointRounding.AwayFromZero))
 
-            Dim finalQtya As Decimal = finalQty
             Dim reasons As String = ""
 
             ' 只有在有設定比例或上限時才限制
@@ -408,39 +407,39 @@ Partial Public Class CTTrading
                 ' rounding below is to even, so a Max of 2.5 ends as 2.
                 If Decimal.TryParse(groupRow("Max").ToString(), maxAllowed) Then
 
-                    If finalQtya > maxAllowed Then
-                        finalQtya = maxAllowed
+                    If finalQty > maxAllowed Then
+                        finalQty = maxAllowed
                         reasons = $"（已達上限：{maxAllowed}）"
-                    ElseIf finalQtya < -maxAllowed Then
-                        finalQtya = -maxAllowed
+                    ElseIf finalQty < -maxAllowed Then
+                        finalQty = -maxAllowed
                         reasons = $"（已達下限：-{maxAllowed}）"
                     End If
 
                 End If
 
                 '四捨五入
-                finalQtya = Math.Round(finalQtya)
+                finalQty = Math.Round(finalQty)
 
                 If alarm Then
                     If ratio <> 1 Then
                         Dim msg As String = $"{groupName}({groupRow("代碼").ToString}) ➜ " &
                         $"最新部位:{signalQty}、倍數:{multiplier}、比例:{ratio} ➜ " &
-                        $"比例口數:{ratioQty:N2}（四捨五入→{finalQtya}） ➜ " &
-                        $"最終口數:{finalQtya} {reasons}"
+                        $"比例口數:{ratioQty:N2}（四捨五入→{finalQty}） ➜ " &
+                        $"最終口數:{finalQty} {reasons}"
 
                         Log_Add("策略", msg, False, False)
                     Else
 
                         Dim msg As String = $"{groupName}({groupRow("代碼").ToString}) ➜ " &
                                         $"最新部位:{signalQty}、倍數:{multiplier} ➜ " &
-                                        $"最終口數:{finalQtya} {reasons}"
+                                        $"最終口數:{finalQty} {reasons}"
 
                         Log_Add("策略", msg, False, False)
                     End If
                 End If
             End If
 
-            signalQty = finalQtya
+            signalQty = finalQty
 
             If UpdateFieldIfChanged(groupRow, "訊號", signalQty) Then
 
@@ -513,7 +512,6 @@ Partial Public Class CTTrading
         If Not row(fieldName) = newValue Then
             ' 更新欄位值，如果不是訊號欄位
             If fieldName <> "訊號" Then row(fieldName) = newValue
-            Dim rckkk = row(fieldName)
             Return True ' 表示欄位值有更新
         End If
         Return False ' 欄位值未變更

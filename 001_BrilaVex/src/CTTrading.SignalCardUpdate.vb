@@ -54,8 +54,7 @@ Partial Public Class CTTrading
         Dim dr() As Data.DataRow = dt_Group_Signal.Select("模組='" & ModuleName & "'")
         ' dr is an array taken before the loop, so deleting group rows inside the loop does not
         ' shift or skip the rows being visited.
-        Dim CC As Integer = dr.Count - 1
-        For i As Integer = 0 To CC
+        For i As Integer = 0 To dr.Count - 1
             Log_Add("訊號", "刪除一個群組訊號，【群組 : " & dr(i)("群組") & "】", False, True)
             ' The value returned by Del_Signal_Data is passed on as the symbol code, so its
             ' account is removed only when no remaining group still uses that code.

@@ -621,7 +621,7 @@ Public Class UpdaterPreviewForm
             If linesFilled > 0 Then lineHeight = Math.Max(lineHeight, measured.Height / linesFilled)
         Finally
             If format IsNot Nothing Then
-                DirectCast(format, IDisposable).Dispose()
+                format.Dispose()
             End If
         End Try
 

@@ -121,7 +121,7 @@ Partial Class CTNotify
         Me.Guna2VScrollBar_Notify.HoverState.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(116, Byte), Integer), CType(CType(121, Byte), Integer), CType(CType(129, Byte), Integer))
         Me.Guna2VScrollBar_Notify.InUpdate = False
         Me.Guna2VScrollBar_Notify.LargeChange = 10
-        Me.Guna2VScrollBar_Notify.Location = New System.Drawing.Point(1034, MAX_BATCH)
+        Me.Guna2VScrollBar_Notify.Location = New System.Drawing.Point(1034, 50)
         Me.Guna2VScrollBar_Notify.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.Guna2VScrollBar_Notify.Name = "Guna2VScrollBar_Notify"
         Me.Guna2VScrollBar_Notify.ScrollbarSize = 18
@@ -129,7 +129,7 @@ Partial Class CTNotify
         Me.Guna2VScrollBar_Notify.TabIndex = 838
         Me.Guna2VScrollBar_Notify.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2VScrollBar_Notify.ThumbStyle = Guna.UI2.WinForms.Enums.ThumbStyle.Slim
-        Me.Guna2VScrollBar_Notify.Value = MAX_BATCH
+        Me.Guna2VScrollBar_Notify.Value = 50
         '
         'FlowLayoutPanel_Notify
         '

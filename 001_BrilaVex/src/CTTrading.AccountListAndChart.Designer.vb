@@ -259,7 +259,7 @@ Partial Class CTTrading
         ' Guna2ImageButton14
         ' 
         Me.Guna2ImageButton14.BackColor = Color.Transparent
-        Me.Guna2ImageButton14.CheckedState.ImageSize = New Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton14.CheckedState.ImageSize = New Size(64, 64)
         Me.Guna2ImageButton14.Cursor = Cursors.Hand
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton14, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton14.HoverState.ImageFlip = Guna.UI2.WinForms.Enums.FlipOrientation.Horizontal
@@ -294,11 +294,11 @@ Partial Class CTTrading
         Me.Btn_更新時間_Dn.HoverState.Image = CType(resources.GetObject("resource.Image13"), Image)
         Me.Btn_更新時間_Dn.Image = CType(resources.GetObject("Btn_更新時間_Dn.Image"), Image)
         Me.Btn_更新時間_Dn.ImageOffset = New Point(0, 12)
-        Me.Btn_更新時間_Dn.Location = New Point(497, MobileBindingEntryHorizontalPadding)
+        Me.Btn_更新時間_Dn.Location = New Point(497, 24)
         Me.Btn_更新時間_Dn.Name = "Btn_更新時間_Dn"
         Me.Btn_更新時間_Dn.PressedColor = Color.FromArgb(CByte(35), CByte(48), CByte(68))
         Me.Btn_更新時間_Dn.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_更新時間_Dn.Size = New Size(MobileBindingEntryHorizontalPadding, MobileBindingRemovalTimeoutSeconds)
+        Me.Btn_更新時間_Dn.Size = New Size(24, 10)
         Me.Btn_更新時間_Dn.TabIndex = 11380
         Me.Btn_更新時間_Dn.Text = "Guna2GradientCircleButton2"
         Me.Btn_更新時間_Dn.UseTransparentBackground = True
@@ -323,7 +323,7 @@ Partial Class CTTrading
         Me.Btn_更新時間_Up.Name = "Btn_更新時間_Up"
         Me.Btn_更新時間_Up.PressedColor = Color.FromArgb(CByte(35), CByte(48), CByte(68))
         Me.Btn_更新時間_Up.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_更新時間_Up.Size = New Size(MobileBindingEntryHorizontalPadding, MobileBindingRemovalTimeoutSeconds)
+        Me.Btn_更新時間_Up.Size = New Size(24, 10)
         Me.Btn_更新時間_Up.TabIndex = 11379
         Me.Btn_更新時間_Up.Text = "Guna2GradientCircleButton1"
         Me.Btn_更新時間_Up.UseTransparentBackground = True
@@ -344,11 +344,11 @@ Partial Class CTTrading
         Me.Btn_庫存_Dn.HoverState.Image = CType(resources.GetObject("resource.Image15"), Image)
         Me.Btn_庫存_Dn.Image = CType(resources.GetObject("Btn_庫存_Dn.Image"), Image)
         Me.Btn_庫存_Dn.ImageOffset = New Point(0, 12)
-        Me.Btn_庫存_Dn.Location = New Point(392, MobileBindingEntryHorizontalPadding)
+        Me.Btn_庫存_Dn.Location = New Point(392, 24)
         Me.Btn_庫存_Dn.Name = "Btn_庫存_Dn"
         Me.Btn_庫存_Dn.PressedColor = Color.FromArgb(CByte(35), CByte(48), CByte(68))
         Me.Btn_庫存_Dn.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_庫存_Dn.Size = New Size(MobileBindingEntryHorizontalPadding, MobileBindingRemovalTimeoutSeconds)
+        Me.Btn_庫存_Dn.Size = New Size(24, 10)
         Me.Btn_庫存_Dn.TabIndex = 11378
         Me.Btn_庫存_Dn.Text = "Guna2GradientCircleButton2"
         ' 
@@ -372,7 +372,7 @@ Partial Class CTTrading
         Me.Btn_庫存_Up.Name = "Btn_庫存_Up"
         Me.Btn_庫存_Up.PressedColor = Color.FromArgb(CByte(35), CByte(48), CByte(68))
         Me.Btn_庫存_Up.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_庫存_Up.Size = New Size(MobileBindingEntryHorizontalPadding, MobileBindingRemovalTimeoutSeconds)
+        Me.Btn_庫存_Up.Size = New Size(24, 10)
         Me.Btn_庫存_Up.TabIndex = 11377
         Me.Btn_庫存_Up.Text = "Guna2GradientCircleButton1"
         ' 
@@ -392,11 +392,11 @@ Partial Class CTTrading
         Me.Btn_訊號_Dn.HoverState.Image = CType(resources.GetObject("resource.Image17"), Image)
         Me.Btn_訊號_Dn.Image = CType(resources.GetObject("Btn_訊號_Dn.Image"), Image)
         Me.Btn_訊號_Dn.ImageOffset = New Point(0, 12)
-        Me.Btn_訊號_Dn.Location = New Point(298, MobileBindingEntryHorizontalPadding)
+        Me.Btn_訊號_Dn.Location = New Point(298, 24)
         Me.Btn_訊號_Dn.Name = "Btn_訊號_Dn"
         Me.Btn_訊號_Dn.PressedColor = Color.FromArgb(CByte(35), CByte(48), CByte(68))
         Me.Btn_訊號_Dn.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_訊號_Dn.Size = New Size(MobileBindingEntryHorizontalPadding, MobileBindingRemovalTimeoutSeconds)
+        Me.Btn_訊號_Dn.Size = New Size(24, 10)
         Me.Btn_訊號_Dn.TabIndex = 11376
         Me.Btn_訊號_Dn.Text = "Guna2GradientCircleButton2"
         ' 
@@ -420,7 +420,7 @@ Partial Class CTTrading
         Me.Btn_訊號_Up.Name = "Btn_訊號_Up"
         Me.Btn_訊號_Up.PressedColor = Color.FromArgb(CByte(35), CByte(48), CByte(68))
         Me.Btn_訊號_Up.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_訊號_Up.Size = New Size(MobileBindingEntryHorizontalPadding, MobileBindingRemovalTimeoutSeconds)
+        Me.Btn_訊號_Up.Size = New Size(24, 10)
         Me.Btn_訊號_Up.TabIndex = 11375
         Me.Btn_訊號_Up.Text = "Guna2GradientCircleButton1"
         ' 
@@ -440,11 +440,11 @@ Partial Class CTTrading
         Me.Btn_均價_Dn.HoverState.Image = CType(resources.GetObject("resource.Image19"), Image)
         Me.Btn_均價_Dn.Image = CType(resources.GetObject("Btn_均價_Dn.Image"), Image)
         Me.Btn_均價_Dn.ImageOffset = New Point(0, 12)
-        Me.Btn_均價_Dn.Location = New Point(203, MobileBindingEntryHorizontalPadding)
+        Me.Btn_均價_Dn.Location = New Point(203, 24)
         Me.Btn_均價_Dn.Name = "Btn_均價_Dn"
         Me.Btn_均價_Dn.PressedColor = Color.FromArgb(CByte(35), CByte(48), CByte(68))
         Me.Btn_均價_Dn.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_均價_Dn.Size = New Size(MobileBindingEntryHorizontalPadding, MobileBindingRemovalTimeoutSeconds)
+        Me.Btn_均價_Dn.Size = New Size(24, 10)
         Me.Btn_均價_Dn.TabIndex = 11374
         Me.Btn_均價_Dn.Text = "Guna2GradientCircleButton2"
         ' 
@@ -468,7 +468,7 @@ Partial Class CTTrading
         Me.Btn_均價_Up.Name = "Btn_均價_Up"
         Me.Btn_均價_Up.PressedColor = Color.FromArgb(CByte(35), CByte(48), CByte(68))
         Me.Btn_均價_Up.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_均價_Up.Size = New Size(MobileBindingEntryHorizontalPadding, MobileBindingRemovalTimeoutSeconds)
+        Me.Btn_均價_Up.Size = New Size(24, 10)
         Me.Btn_均價_Up.TabIndex = 11373
         Me.Btn_均價_Up.Text = "Guna2GradientCircleButton1"
         ' 
@@ -488,11 +488,11 @@ Partial Class CTTrading
         Me.Btn_代碼_Dn.HoverState.Image = CType(resources.GetObject("resource.Image21"), Image)
         Me.Btn_代碼_Dn.Image = CType(resources.GetObject("Btn_代碼_Dn.Image"), Image)
         Me.Btn_代碼_Dn.ImageOffset = New Point(0, 12)
-        Me.Btn_代碼_Dn.Location = New Point(109, MobileBindingEntryHorizontalPadding)
+        Me.Btn_代碼_Dn.Location = New Point(109, 24)
         Me.Btn_代碼_Dn.Name = "Btn_代碼_Dn"
         Me.Btn_代碼_Dn.PressedColor = Color.FromArgb(CByte(35), CByte(48), CByte(68))
         Me.Btn_代碼_Dn.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_代碼_Dn.Size = New Size(MobileBindingEntryHorizontalPadding, MobileBindingRemovalTimeoutSeconds)
+        Me.Btn_代碼_Dn.Size = New Size(24, 10)
         Me.Btn_代碼_Dn.TabIndex = 11372
         Me.Btn_代碼_Dn.Text = "Guna2GradientCircleButton2"
         ' 
@@ -516,7 +516,7 @@ Partial Class CTTrading
         Me.Btn_代碼_Up.Name = "Btn_代碼_Up"
         Me.Btn_代碼_Up.PressedColor = Color.FromArgb(CByte(35), CByte(48), CByte(68))
         Me.Btn_代碼_Up.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_代碼_Up.Size = New Size(MobileBindingEntryHorizontalPadding, MobileBindingRemovalTimeoutSeconds)
+        Me.Btn_代碼_Up.Size = New Size(24, 10)
         Me.Btn_代碼_Up.TabIndex = 11371
         Me.Btn_代碼_Up.Text = "Guna2GradientCircleButton1"
         ' 
@@ -672,7 +672,7 @@ Partial Class CTTrading
         Me.Guna2VScrollBar_Account_List.HighlightOnWheel = True
         Me.Guna2VScrollBar_Account_List.HoverState.ThumbColor = Color.FromArgb(CByte(212), CByte(215), CByte(224))
         Me.Guna2VScrollBar_Account_List.InUpdate = False
-        Me.Guna2VScrollBar_Account_List.LargeChange = MobileBindingRemovalTimeoutSeconds
+        Me.Guna2VScrollBar_Account_List.LargeChange = 10
         Me.Guna2VScrollBar_Account_List.Location = New Point(740, 13)
         Me.Guna2VScrollBar_Account_List.Margin = New Padding(3, 5, 3, 5)
         Me.Guna2VScrollBar_Account_List.Name = "Guna2VScrollBar_Account_List"

@@ -56,7 +56,7 @@ Partial Class CTTrading
         Me.Guna2VScrollBar_Account_API.HighlightOnWheel = True
         Me.Guna2VScrollBar_Account_API.HoverState.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2VScrollBar_Account_API.InUpdate = False
-        Me.Guna2VScrollBar_Account_API.LargeChange = MobileBindingRemovalTimeoutSeconds
+        Me.Guna2VScrollBar_Account_API.LargeChange = 10
         Me.Guna2VScrollBar_Account_API.Location = New System.Drawing.Point(739, 13)
         Me.Guna2VScrollBar_Account_API.Margin = New System.Windows.Forms.Padding(3, 5, 3, 5)
         Me.Guna2VScrollBar_Account_API.Name = "Guna2VScrollBar_Account_API"
@@ -118,7 +118,7 @@ Partial Class CTTrading
         Me.DataGridView_Account_API.RowTemplate.DefaultCellStyle.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         Me.DataGridView_Account_API.RowTemplate.DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.DataGridView_Account_API.RowTemplate.DefaultCellStyle.Font = New System.Drawing.Font("微軟正黑體", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
-        Me.DataGridView_Account_API.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.FromArgb(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.DataGridView_Account_API.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.FromArgb(64, 64, 64)
         Me.DataGridView_Account_API.RowTemplate.DefaultCellStyle.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(230, Byte), Integer), CType(CType(237, Byte), Integer), CType(CType(253, Byte), Integer))
         Me.DataGridView_Account_API.RowTemplate.DefaultCellStyle.SelectionForeColor = System.Drawing.Color.Black
         Me.DataGridView_Account_API.RowTemplate.Height = 26
@@ -348,7 +348,7 @@ Partial Class CTTrading
         Me.Guna2VScrollBar_Account_OP.HighlightOnWheel = True
         Me.Guna2VScrollBar_Account_OP.HoverState.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2VScrollBar_Account_OP.InUpdate = False
-        Me.Guna2VScrollBar_Account_OP.LargeChange = MobileBindingRemovalTimeoutSeconds
+        Me.Guna2VScrollBar_Account_OP.LargeChange = 10
         Me.Guna2VScrollBar_Account_OP.Location = New System.Drawing.Point(740, 13)
         Me.Guna2VScrollBar_Account_OP.Margin = New System.Windows.Forms.Padding(3, 5, 3, 5)
         Me.Guna2VScrollBar_Account_OP.Name = "Guna2VScrollBar_Account_OP"
@@ -366,7 +366,7 @@ Partial Class CTTrading
         Me.Guna2HScrollBar_Account_OP.FillColor = System.Drawing.Color.Transparent
         Me.Guna2HScrollBar_Account_OP.HoverState.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2HScrollBar_Account_OP.InUpdate = False
-        Me.Guna2HScrollBar_Account_OP.LargeChange = MobileBindingRemovalTimeoutSeconds
+        Me.Guna2HScrollBar_Account_OP.LargeChange = 10
         Me.Guna2HScrollBar_Account_OP.Location = New System.Drawing.Point(460, 223)
         Me.Guna2HScrollBar_Account_OP.Name = "Guna2HScrollBar_Account_OP"
         Me.Guna2HScrollBar_Account_OP.ScrollbarSize = 28
@@ -427,7 +427,7 @@ Partial Class CTTrading
         Me.DataGridView_Account_OP.RowTemplate.DefaultCellStyle.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         Me.DataGridView_Account_OP.RowTemplate.DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.DataGridView_Account_OP.RowTemplate.DefaultCellStyle.Font = New System.Drawing.Font("微軟正黑體", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
-        Me.DataGridView_Account_OP.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.FromArgb(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.DataGridView_Account_OP.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.FromArgb(64, 64, 64)
         Me.DataGridView_Account_OP.RowTemplate.DefaultCellStyle.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(230, Byte), Integer), CType(CType(237, Byte), Integer), CType(CType(253, Byte), Integer))
         Me.DataGridView_Account_OP.RowTemplate.DefaultCellStyle.SelectionForeColor = System.Drawing.Color.Black
         Me.DataGridView_Account_OP.RowTemplate.Height = 26
@@ -539,10 +539,10 @@ Partial Class CTTrading
         Me.DataGridViewTextBoxColumn24.DefaultCellStyle = DataGridViewCellStyle23
         Me.DataGridViewTextBoxColumn24.FillWeight = 90.0!
         Me.DataGridViewTextBoxColumn24.HeaderText = "更新時間"
-        Me.DataGridViewTextBoxColumn24.MinimumWidth = ErrLogRetentionDays
+        Me.DataGridViewTextBoxColumn24.MinimumWidth = 90
         Me.DataGridViewTextBoxColumn24.Name = "DataGridViewTextBoxColumn24"
         Me.DataGridViewTextBoxColumn24.ReadOnly = True
-        Me.DataGridViewTextBoxColumn24.Width = ErrLogRetentionDays
+        Me.DataGridViewTextBoxColumn24.Width = 90
         '
         '狀態
         '
@@ -744,7 +744,7 @@ Partial Class CTTrading
         'Guna2ImageButton27
         '
         Me.Guna2ImageButton27.BackColor = System.Drawing.Color.Transparent
-        Me.Guna2ImageButton27.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton27.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Me.Guna2ImageButton27.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton27, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton27.HoverState.ImageFlip = Guna.UI2.WinForms.Enums.FlipOrientation.Horizontal
@@ -768,7 +768,7 @@ Partial Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.Guna2Separator2, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2Separator2.Location = New System.Drawing.Point(13, 61)
         Me.Guna2Separator2.Name = "Guna2Separator2"
-        Me.Guna2Separator2.Size = New System.Drawing.Size(1010, MobileBindingRemovalTimeoutSeconds)
+        Me.Guna2Separator2.Size = New System.Drawing.Size(1010, 10)
         Me.Guna2Separator2.TabIndex = 11276
         '
         'Guna2HtmlLabel8

@@ -745,7 +745,7 @@ Partial Class CTTrading
         Me.Guna2ControlBox2.Location = New System.Drawing.Point(806, 13)
         Me.Guna2ControlBox2.Name = "Guna2ControlBox2"
         Me.Guna2ControlBox2.PressedColor = System.Drawing.Color.Transparent
-        Me.Guna2ControlBox2.Size = New System.Drawing.Size(MobileBindingEntryLeft, 29)
+        Me.Guna2ControlBox2.Size = New System.Drawing.Size(42, 29)
         Me.Guna2ControlBox2.TabIndex = 11360
         Me.Guna2HtmlToolTip1.SetToolTip(Me.Guna2ControlBox2, "最小化")
         Me.Guna2ControlBox2.UseTransparentBackground = True
@@ -760,7 +760,7 @@ Partial Class CTTrading
         Me.WinProgress.Name = "WinProgress"
         Me.WinProgress.NumberOfCircles = 5
         Me.WinProgress.ProgressColor = System.Drawing.Color.FromArgb(CType(CType(202, Byte), Integer), CType(CType(164, Byte), Integer), CType(CType(82, Byte), Integer))
-        Me.WinProgress.Size = New System.Drawing.Size(MaximumBridgeExpiryNotices, MaximumBridgeExpiryNotices)
+        Me.WinProgress.Size = New System.Drawing.Size(32, 32)
         Me.WinProgress.TabIndex = 11359
         Me.WinProgress.UseTransparentBackground = True
         Me.WinProgress.Visible = False
@@ -782,13 +782,13 @@ Partial Class CTTrading
         Me.Btn_ShowDueday.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Vertical
         Me.Btn_ShowDueday.ImageOffset = New System.Drawing.Point(-2, 0)
         Me.Btn_ShowDueday.Location = New System.Drawing.Point(335, 14)
-        Me.Btn_ShowDueday.MaximumSize = New System.Drawing.Size(327, MobileOwnerRegistrationSyncWaitSeconds)
-        Me.Btn_ShowDueday.MinimumSize = New System.Drawing.Size(327, MobileOwnerRegistrationSyncWaitSeconds)
+        Me.Btn_ShowDueday.MaximumSize = New System.Drawing.Size(327, 30)
+        Me.Btn_ShowDueday.MinimumSize = New System.Drawing.Size(327, 30)
         Me.Btn_ShowDueday.Name = "Btn_ShowDueday"
         Me.Btn_ShowDueday.ShadowDecoration.BorderRadius = 14
         Me.Btn_ShowDueday.ShadowDecoration.Enabled = True
         Me.Btn_ShowDueday.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_ShowDueday.Size = New System.Drawing.Size(327, MobileOwnerRegistrationSyncWaitSeconds)
+        Me.Btn_ShowDueday.Size = New System.Drawing.Size(327, 30)
         Me.Btn_ShowDueday.TabIndex = 11358
         Me.Btn_ShowDueday.Text = "使用權限即將到期，剩餘天數 : 7"
         Me.Btn_ShowDueday.TextOffset = New System.Drawing.Point(1, 0)

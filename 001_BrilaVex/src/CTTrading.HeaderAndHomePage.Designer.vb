@@ -40,7 +40,7 @@ Partial Class CTTrading
         Me.Guna2VSeparator1.FillColor = System.Drawing.Color.FromArgb(CType(CType(179, Byte), Integer), CType(CType(181, Byte), Integer), CType(CType(196, Byte), Integer))
         Me.Guna2VSeparator1.Location = New System.Drawing.Point(117, 20)
         Me.Guna2VSeparator1.Name = "Guna2VSeparator1"
-        Me.Guna2VSeparator1.Size = New System.Drawing.Size(MobileBindingRemovalTimeoutSeconds, 22)
+        Me.Guna2VSeparator1.Size = New System.Drawing.Size(10, 22)
         Me.Guna2VSeparator1.TabIndex = 754
         '
         'TB_SerachStrategy
@@ -64,8 +64,8 @@ Partial Class CTTrading
         Me.TB_SerachStrategy.IconLeftCursor = System.Windows.Forms.Cursors.Hand
         Me.TB_SerachStrategy.IconRightCursor = System.Windows.Forms.Cursors.Hand
         Me.TB_SerachStrategy.Location = New System.Drawing.Point(7, 14)
-        Me.TB_SerachStrategy.MaximumSize = New System.Drawing.Size(311, MaximumBridgeExpiryNotices)
-        Me.TB_SerachStrategy.MinimumSize = New System.Drawing.Size(311, MaximumBridgeExpiryNotices)
+        Me.TB_SerachStrategy.MaximumSize = New System.Drawing.Size(311, 32)
+        Me.TB_SerachStrategy.MinimumSize = New System.Drawing.Size(311, 32)
         Me.TB_SerachStrategy.Name = "TB_SerachStrategy"
         Me.TB_SerachStrategy.PasswordChar = Global.Microsoft.VisualBasic.ChrW(0)
         Me.TB_SerachStrategy.PlaceholderForeColor = System.Drawing.Color.FromArgb(CType(CType(116, Byte), Integer), CType(CType(121, Byte), Integer), CType(CType(129, Byte), Integer))
@@ -73,7 +73,7 @@ Partial Class CTTrading
         Me.TB_SerachStrategy.SelectedText = ""
         Me.TB_SerachStrategy.ShadowDecoration.Depth = 25
         Me.TB_SerachStrategy.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(2, 2, 4, 4)
-        Me.TB_SerachStrategy.Size = New System.Drawing.Size(311, MaximumBridgeExpiryNotices)
+        Me.TB_SerachStrategy.Size = New System.Drawing.Size(311, 32)
         Me.TB_SerachStrategy.TabIndex = 752
         Me.TB_SerachStrategy.TextOffset = New System.Drawing.Point(99, 0)
         '
@@ -92,7 +92,7 @@ Partial Class CTTrading
         Me.Btn_ShortCut.Location = New System.Drawing.Point(986, 7)
         Me.Btn_ShortCut.Name = "Btn_ShortCut"
         Me.Btn_ShortCut.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_ShortCut.Size = New System.Drawing.Size(MobileBindingEntryLeft, MobileBindingEntryLeft)
+        Me.Btn_ShortCut.Size = New System.Drawing.Size(42, 42)
         Me.Btn_ShortCut.TabIndex = 25
         Me.Guna2HtmlToolTip1.SetToolTip(Me.Btn_ShortCut, "more...")
         Me.Btn_ShortCut.UseTransparentBackground = True
@@ -111,7 +111,7 @@ Partial Class CTTrading
         Me.Btn_Msg.Location = New System.Drawing.Point(848, 7)
         Me.Btn_Msg.Name = "Btn_Msg"
         Me.Btn_Msg.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_Msg.Size = New System.Drawing.Size(MobileBindingEntryLeft, MobileBindingEntryLeft)
+        Me.Btn_Msg.Size = New System.Drawing.Size(42, 42)
         Me.Btn_Msg.TabIndex = 5
         Me.Guna2HtmlToolTip1.SetToolTip(Me.Btn_Msg, "成交通知")
         Me.Btn_Msg.UseTransparentBackground = True
@@ -130,7 +130,7 @@ Partial Class CTTrading
         Me.Btn_Notice.Location = New System.Drawing.Point(894, 7)
         Me.Btn_Notice.Name = "Btn_Notice"
         Me.Btn_Notice.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_Notice.Size = New System.Drawing.Size(MobileBindingEntryLeft, MobileBindingEntryLeft)
+        Me.Btn_Notice.Size = New System.Drawing.Size(42, 42)
         Me.Btn_Notice.TabIndex = 4
         Me.Guna2HtmlToolTip1.SetToolTip(Me.Btn_Notice, "異常通知")
         Me.Btn_Notice.UseTransparentBackground = True
@@ -150,14 +150,14 @@ Partial Class CTTrading
         Me.Btn_Close.Location = New System.Drawing.Point(940, 7)
         Me.Btn_Close.Name = "Btn_Close"
         Me.Btn_Close.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_Close.Size = New System.Drawing.Size(MobileBindingEntryLeft, MobileBindingEntryLeft)
+        Me.Btn_Close.Size = New System.Drawing.Size(42, 42)
         Me.Btn_Close.TabIndex = 3
         Me.Guna2HtmlToolTip1.SetToolTip(Me.Btn_Close, "左鍵 : 登出 | 右鍵 : 最小化")
         Me.Btn_Close.UseTransparentBackground = True
         '
         'Elipse1
         '
-        Me.Elipse1.BorderRadius = MobileOwnerRegistrationSyncWaitSeconds
+        Me.Elipse1.BorderRadius = 30
         Me.Elipse1.TargetControl = Me
         '
         'pnHome
@@ -306,8 +306,8 @@ Partial Class CTTrading
         Me.Btn_eToro.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.ForwardDiagonal
         Me.Btn_eToro.ImageOffset = New System.Drawing.Point(-2, 0)
         Me.Btn_eToro.Location = New System.Drawing.Point(830, 3)
-        Me.Btn_eToro.MaximumSize = New System.Drawing.Size(118, MaximumBridgeExpiryNotices)
-        Me.Btn_eToro.MinimumSize = New System.Drawing.Size(118, MaximumBridgeExpiryNotices)
+        Me.Btn_eToro.MaximumSize = New System.Drawing.Size(118, 32)
+        Me.Btn_eToro.MinimumSize = New System.Drawing.Size(118, 32)
         Me.Btn_eToro.Name = "Btn_eToro"
         Me.Btn_eToro.ShadowDecoration.BorderRadius = 12
         Me.Btn_eToro.ShadowDecoration.Color = System.Drawing.Color.FromArgb(CType(CType(226, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(123, Byte), Integer))
@@ -316,7 +316,7 @@ Partial Class CTTrading
         Me.Btn_eToro.ShadowDecoration.Depth = 12
         Me.Btn_eToro.ShadowDecoration.Enabled = True
         Me.Btn_eToro.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(5, 0, 5, 5)
-        Me.Btn_eToro.Size = New System.Drawing.Size(118, MaximumBridgeExpiryNotices)
+        Me.Btn_eToro.Size = New System.Drawing.Size(118, 32)
         Me.Btn_eToro.TabIndex = 11474
         Me.Btn_eToro.Text = "eModule"
         Me.Btn_eToro.TextOffset = New System.Drawing.Point(-2, 0)
@@ -343,15 +343,15 @@ Partial Class CTTrading
         Me.Btn_Issimulation.HoverState.FillColor2 = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(48, Byte), Integer), CType(CType(68, Byte), Integer))
         Me.Btn_Issimulation.ImageOffset = New System.Drawing.Point(-2, 0)
         Me.Btn_Issimulation.Location = New System.Drawing.Point(706, 3)
-        Me.Btn_Issimulation.MaximumSize = New System.Drawing.Size(118, MaximumBridgeExpiryNotices)
-        Me.Btn_Issimulation.MinimumSize = New System.Drawing.Size(118, MaximumBridgeExpiryNotices)
+        Me.Btn_Issimulation.MaximumSize = New System.Drawing.Size(118, 32)
+        Me.Btn_Issimulation.MinimumSize = New System.Drawing.Size(118, 32)
         Me.Btn_Issimulation.Name = "Btn_Issimulation"
         Me.Btn_Issimulation.ShadowDecoration.BorderRadius = 12
         Me.Btn_Issimulation.ShadowDecoration.Color = System.Drawing.Color.FromArgb(CType(CType(222, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(253, Byte), Integer))
         Me.Btn_Issimulation.ShadowDecoration.Depth = 12
         Me.Btn_Issimulation.ShadowDecoration.Enabled = True
         Me.Btn_Issimulation.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 5, 5, 5)
-        Me.Btn_Issimulation.Size = New System.Drawing.Size(118, MaximumBridgeExpiryNotices)
+        Me.Btn_Issimulation.Size = New System.Drawing.Size(118, 32)
         Me.Btn_Issimulation.TabIndex = 11475
         Me.Btn_Issimulation.Text = "訊號含模擬單"
         Me.Btn_Issimulation.TextOffset = New System.Drawing.Point(-2, 0)
@@ -379,15 +379,15 @@ Partial Class CTTrading
         Me.Btn_SkipAPI.HoverState.FillColor2 = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(48, Byte), Integer), CType(CType(68, Byte), Integer))
         Me.Btn_SkipAPI.ImageOffset = New System.Drawing.Point(-2, 0)
         Me.Btn_SkipAPI.Location = New System.Drawing.Point(582, 3)
-        Me.Btn_SkipAPI.MaximumSize = New System.Drawing.Size(118, MaximumBridgeExpiryNotices)
-        Me.Btn_SkipAPI.MinimumSize = New System.Drawing.Size(118, MaximumBridgeExpiryNotices)
+        Me.Btn_SkipAPI.MaximumSize = New System.Drawing.Size(118, 32)
+        Me.Btn_SkipAPI.MinimumSize = New System.Drawing.Size(118, 32)
         Me.Btn_SkipAPI.Name = "Btn_SkipAPI"
         Me.Btn_SkipAPI.ShadowDecoration.BorderRadius = 12
         Me.Btn_SkipAPI.ShadowDecoration.Color = System.Drawing.Color.FromArgb(CType(CType(222, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(253, Byte), Integer))
         Me.Btn_SkipAPI.ShadowDecoration.Depth = 12
         Me.Btn_SkipAPI.ShadowDecoration.Enabled = True
         Me.Btn_SkipAPI.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 5, 5, 5)
-        Me.Btn_SkipAPI.Size = New System.Drawing.Size(118, MaximumBridgeExpiryNotices)
+        Me.Btn_SkipAPI.Size = New System.Drawing.Size(118, 32)
         Me.Btn_SkipAPI.TabIndex = 11476
         Me.Btn_SkipAPI.Text = "略過劵商API"
         Me.Btn_SkipAPI.TextOffset = New System.Drawing.Point(-2, 0)
@@ -420,7 +420,7 @@ Partial Class CTTrading
         Me.Btn_NickName.ShadowDecoration.Depth = 12
         Me.Btn_NickName.ShadowDecoration.Enabled = True
         Me.Btn_NickName.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 5, 5, 5)
-        Me.Btn_NickName.Size = New System.Drawing.Size(236, MaximumBridgeExpiryNotices)
+        Me.Btn_NickName.Size = New System.Drawing.Size(236, 32)
         Me.Btn_NickName.TabIndex = 11485
         Me.Btn_NickName.Text = "暱稱(點我編輯)"
         Me.Btn_NickName.TextOffset = New System.Drawing.Point(-4, 0)
@@ -455,7 +455,7 @@ Partial Class CTTrading
         Me.Txt_NickName.ShadowDecoration.Color = System.Drawing.Color.FromArgb(CType(CType(222, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(253, Byte), Integer))
         Me.Txt_NickName.ShadowDecoration.Depth = 12
         Me.Txt_NickName.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 5, 5, 5)
-        Me.Txt_NickName.Size = New System.Drawing.Size(236, MaximumBridgeExpiryNotices)
+        Me.Txt_NickName.Size = New System.Drawing.Size(236, 32)
         Me.Txt_NickName.TabIndex = 11484
         Me.Txt_NickName.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         Me.Txt_NickName.Visible = False
@@ -482,15 +482,15 @@ Partial Class CTTrading
         Me.Btn_CheckDisk.HoverState.FillColor2 = System.Drawing.Color.FromArgb(CType(CType(136, Byte), Integer), CType(CType(14, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.Btn_CheckDisk.ImageOffset = New System.Drawing.Point(-2, 0)
         Me.Btn_CheckDisk.Location = New System.Drawing.Point(748, 41)
-        Me.Btn_CheckDisk.MaximumSize = New System.Drawing.Size(AccReportReadRetryDelayMilliseconds, MaximumBridgeExpiryNotices)
-        Me.Btn_CheckDisk.MinimumSize = New System.Drawing.Size(AccReportReadRetryDelayMilliseconds, MaximumBridgeExpiryNotices)
+        Me.Btn_CheckDisk.MaximumSize = New System.Drawing.Size(200, 32)
+        Me.Btn_CheckDisk.MinimumSize = New System.Drawing.Size(200, 32)
         Me.Btn_CheckDisk.Name = "Btn_CheckDisk"
         Me.Btn_CheckDisk.ShadowDecoration.BorderRadius = 12
         Me.Btn_CheckDisk.ShadowDecoration.Color = System.Drawing.Color.FromArgb(CType(CType(222, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(253, Byte), Integer))
         Me.Btn_CheckDisk.ShadowDecoration.Depth = 12
         Me.Btn_CheckDisk.ShadowDecoration.Enabled = True
         Me.Btn_CheckDisk.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 5, 5, 5)
-        Me.Btn_CheckDisk.Size = New System.Drawing.Size(AccReportReadRetryDelayMilliseconds, MaximumBridgeExpiryNotices)
+        Me.Btn_CheckDisk.Size = New System.Drawing.Size(200, 32)
         Me.Btn_CheckDisk.TabIndex = 11486
         Me.Btn_CheckDisk.Text = "⚠" & ChrW(&HFE0F) & " 注意：磁碟空間不足！"
         Me.Btn_CheckDisk.TextOffset = New System.Drawing.Point(-2, 0)

@@ -216,9 +216,9 @@ Partial Class CTTrading
         Me.Guna2HtmlLabel15.Text = "外幣"
         Me.Guna2HtmlToolTip1.SetToolTip(Me.Guna2HtmlLabel15, "美金、日圓、港幣.等外幣約當台幣之總和")
         Me.Guna2Transition1.SetDecoration(Me.Guna2Separator5, Guna.UI2.AnimatorNS.DecorationType.None)
-        Me.Guna2Separator5.Location = New System.Drawing.Point(MobileBindingRemovalTimeoutSeconds, 170)
+        Me.Guna2Separator5.Location = New System.Drawing.Point(10, 170)
         Me.Guna2Separator5.Name = "Guna2Separator5"
-        Me.Guna2Separator5.Size = New System.Drawing.Size(232, MobileBindingRemovalTimeoutSeconds)
+        Me.Guna2Separator5.Size = New System.Drawing.Size(232, 10)
         Me.Guna2Separator5.TabIndex = 11282
         Me.Guna2Separator5.UseTransparentBackground = True
         Me.Guna2HtmlLabel23.BackColor = System.Drawing.Color.Transparent
@@ -423,12 +423,12 @@ Partial Class CTTrading
         Me.Cmb_SelectSymb.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.Cmb_SelectSymb.ForeColor = System.Drawing.Color.FromArgb(CType(CType(68, Byte), Integer), CType(CType(88, Byte), Integer), CType(CType(112, Byte), Integer))
         Me.Cmb_SelectSymb.HoverState.FillColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
-        Me.Cmb_SelectSymb.ItemHeight = MobileBindingEntryHorizontalPadding
+        Me.Cmb_SelectSymb.ItemHeight = 24
         Me.Cmb_SelectSymb.Items.AddRange(New Object() {"全部"})
         Me.Cmb_SelectSymb.ItemsAppearance.BackColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.Cmb_SelectSymb.Location = New System.Drawing.Point(3, 3)
         Me.Cmb_SelectSymb.Name = "Cmb_SelectSymb"
-        Me.Cmb_SelectSymb.Size = New System.Drawing.Size(122, MobileOwnerRegistrationSyncWaitSeconds)
+        Me.Cmb_SelectSymb.Size = New System.Drawing.Size(122, 30)
         Me.Cmb_SelectSymb.StartIndex = 0
         Me.Cmb_SelectSymb.TabIndex = 11289
         Me.Guna2Button10.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
@@ -539,7 +539,7 @@ Partial Class CTTrading
         Me.Btn_Signal_List.Location = New System.Drawing.Point(75, 13)
         Me.Btn_Signal_List.Name = "Btn_Signal_List"
         Me.Btn_Signal_List.PressedColor = System.Drawing.Color.Transparent
-        Me.Btn_Signal_List.Size = New System.Drawing.Size(74, MobileOwnerRegistrationSyncWaitSeconds)
+        Me.Btn_Signal_List.Size = New System.Drawing.Size(74, 30)
         Me.Btn_Signal_List.TabIndex = 11277
         Me.Btn_Signal_List.Text = "清單1"
         Me.Btn_Signal_List.UseTransparentBackground = True
@@ -558,7 +558,7 @@ Partial Class CTTrading
         Me.Btn_Signal_Chart.Location = New System.Drawing.Point(154, 13)
         Me.Btn_Signal_Chart.Name = "Btn_Signal_Chart"
         Me.Btn_Signal_Chart.PressedColor = System.Drawing.Color.Transparent
-        Me.Btn_Signal_Chart.Size = New System.Drawing.Size(74, MobileOwnerRegistrationSyncWaitSeconds)
+        Me.Btn_Signal_Chart.Size = New System.Drawing.Size(74, 30)
         Me.Btn_Signal_Chart.TabIndex = 11274
         Me.Btn_Signal_Chart.Text = "清單2"
         Me.Btn_Signal_Chart.UseTransparentBackground = True

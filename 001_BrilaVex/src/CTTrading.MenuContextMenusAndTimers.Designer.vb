@@ -16,7 +16,7 @@ Partial Class CTTrading
         Btn_CreateTVsignal.ShadowDecoration.Color = System.Drawing.Color.FromArgb(CType(CType(235, Byte), Integer), CType(CType(221, Byte), Integer), CType(CType(190, Byte), Integer))
         Btn_CreateTVsignal.ShadowDecoration.Enabled = True
         Btn_CreateTVsignal.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Btn_CreateTVsignal.Size = New System.Drawing.Size(370, MobileBindingEntryLeft)
+        Btn_CreateTVsignal.Size = New System.Drawing.Size(370, 42)
         Btn_CreateTVsignal.TabIndex = 11388
         Btn_CreateTVsignal.Text = "建立"
         Tb_StName.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
@@ -113,7 +113,7 @@ Partial Class CTTrading
         Btn_TV_BackPage.Name = "Btn_TV_BackPage"
         Btn_TV_BackPage.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
         Btn_TV_BackPage.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0)
-        Btn_TV_BackPage.Size = New System.Drawing.Size(MobileBindingEntryLeft, MobileBindingEntryLeft)
+        Btn_TV_BackPage.Size = New System.Drawing.Size(42, 42)
         Btn_TV_BackPage.TabIndex = 852
         pnMenu.BackColor = System.Drawing.Color.Transparent
         pnMenu.BorderRadius = 22
@@ -541,7 +541,7 @@ Partial Class CTTrading
         NotificationPaint_Logo.FillColor = System.Drawing.Color.FromArgb(CType(CType(202, Byte), Integer), CType(CType(164, Byte), Integer), CType(CType(82, Byte), Integer))
         NotificationPaint_Logo.Font = New System.Drawing.Font("Segoe UI", 8.25!, CType((System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Italic), System.Drawing.FontStyle), System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         NotificationPaint_Logo.ForeColor = System.Drawing.Color.Black
-        NotificationPaint_Logo.Location = New System.Drawing.Point(173, MobileBindingRemovalTimeoutSeconds)
+        NotificationPaint_Logo.Location = New System.Drawing.Point(173, 10)
         NotificationPaint_Logo.Offset = New System.Drawing.Point(-2, -8)
         NotificationPaint_Logo.Size = New System.Drawing.Size(58, 18)
         NotificationPaint_Logo.TargetControl = pnLogo
@@ -554,7 +554,7 @@ Partial Class CTTrading
         NotificationPaint_New.ForeColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(77, Byte), Integer), CType(CType(59, Byte), Integer))
         NotificationPaint_New.Location = New System.Drawing.Point(199, 1)
         NotificationPaint_New.Offset = New System.Drawing.Point(-2, -5)
-        NotificationPaint_New.Size = New System.Drawing.Size(MaximumBridgeExpiryNotices, MaximumBridgeExpiryNotices)
+        NotificationPaint_New.Size = New System.Drawing.Size(32, 32)
         NotificationPaint_New.TargetControl = Btn_Version
         NotificationPaint_New.Text = "●"
         NotificationPaint_New.Visible = False
@@ -587,7 +587,7 @@ Partial Class CTTrading
         Guna2HtmlToolTip1.BackColor = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(48, Byte), Integer), CType(CType(68, Byte), Integer))
         Guna2HtmlToolTip1.BorderColor = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(48, Byte), Integer), CType(CType(68, Byte), Integer))
         Guna2HtmlToolTip1.ForeColor = System.Drawing.Color.White
-        Guna2HtmlToolTip1.InitialDelay = AccReportReadRetryDelayMilliseconds
+        Guna2HtmlToolTip1.InitialDelay = 200
         Guna2HtmlToolTip1.MaximumSize = New System.Drawing.Size(0, 0)
         Guna2HtmlToolTip1.ReshowDelay = 100
         Guna2HtmlToolTip1.ShowAlways = True

@@ -60,7 +60,7 @@ Partial Class CTTrading
         Me.Btn_Setup_Backup.Name = "Btn_Setup_Backup"
         Me.Btn_Setup_Backup.ShadowDecoration.Enabled = True
         Me.Btn_Setup_Backup.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_Setup_Backup.Size = New System.Drawing.Size(136, MaximumBridgeExpiryNotices)
+        Me.Btn_Setup_Backup.Size = New System.Drawing.Size(136, 32)
         Me.Btn_Setup_Backup.TabIndex = 822
         Me.Btn_Setup_Backup.Text = "設定備份"
         Me.Guna2Panel32.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
@@ -124,7 +124,7 @@ Partial Class CTTrading
         Me.Btn_08.Location = New System.Drawing.Point(17, 16)
         Me.Btn_08.Name = "Btn_08"
         Me.Btn_08.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_08.Size = New System.Drawing.Size(MobileOwnerRegistrationSyncWaitSeconds, MobileOwnerRegistrationSyncWaitSeconds)
+        Me.Btn_08.Size = New System.Drawing.Size(30, 30)
         Me.Btn_08.TabIndex = 11408
         Me.Btn_08.TextOffset = New System.Drawing.Point(-1, 0)
         Me.Btn_08.Visible = False
@@ -139,7 +139,7 @@ Partial Class CTTrading
         Me.Lab_ReadSeconds.Size = New System.Drawing.Size(58, 16)
         Me.Lab_ReadSeconds.TabIndex = 11217
         Me.Lab_ReadSeconds.Text = "0.5秒"
-        Me.Guna2ImageButton10.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton10.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton10, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton10.HoverState.ImageOffset = New System.Drawing.Point(0, -10)
         Me.Guna2ImageButton10.HoverState.ImageSize = New System.Drawing.Size(48, 48)
@@ -232,7 +232,7 @@ Partial Class CTTrading
         Me.Lab_APISeconds.TabIndex = 11217
         Me.Lab_APISeconds.Text = "10秒"
         Me.Lab_APISeconds.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit
-        Me.Guna2ImageButton4.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton4.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton4, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton4.HoverState.ImageOffset = New System.Drawing.Point(0, -10)
         Me.Guna2ImageButton4.HoverState.ImageSize = New System.Drawing.Size(48, 48)
@@ -330,7 +330,7 @@ Partial Class CTTrading
         Me.Btn_07.Location = New System.Drawing.Point(17, 14)
         Me.Btn_07.Name = "Btn_07"
         Me.Btn_07.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_07.Size = New System.Drawing.Size(MobileOwnerRegistrationSyncWaitSeconds, MobileOwnerRegistrationSyncWaitSeconds)
+        Me.Btn_07.Size = New System.Drawing.Size(30, 30)
         Me.Btn_07.TabIndex = 11409
         Me.Btn_07.TextOffset = New System.Drawing.Point(-1, 0)
         Me.Btn_07.Visible = False
@@ -361,7 +361,7 @@ Partial Class CTTrading
         Me.Switch_DLL.Size = New System.Drawing.Size(58, 38)
         Me.Switch_DLL.TabIndex = 7
         Me.Switch_DLL.UseVisualStyleBackColor = True
-        Me.Guna2ImageButton9.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton9.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton9, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton9.HoverState.ImageOffset = New System.Drawing.Point(0, -10)
         Me.Guna2ImageButton9.HoverState.ImageSize = New System.Drawing.Size(48, 48)
@@ -505,7 +505,7 @@ Partial Class CTTrading
         Me.Guna2HtmlLabel84.TabIndex = 11217
         Me.Guna2HtmlLabel84.Text = "深入了解 WelviTix 的"
         Me.Guna2HtmlLabel84.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit
-        Me.Guna2ImageButton6.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton6.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton6, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton6.HoverState.ImageOffset = New System.Drawing.Point(0, -10)
         Me.Guna2ImageButton6.HoverState.ImageSize = New System.Drawing.Size(48, 48)
@@ -579,7 +579,7 @@ Partial Class CTTrading
         Me.Guna2Panel15.Size = New System.Drawing.Size(326, 314)
         Me.Guna2Panel15.TabIndex = 18
         Me.Guna2Panel15.Visible = False
-        Me.Guna2ImageButton1.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton1.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton1, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton1.HoverState.ImageOffset = New System.Drawing.Point(0, -10)
         Me.Guna2ImageButton1.HoverState.ImageSize = New System.Drawing.Size(48, 48)

@@ -13,7 +13,7 @@ Partial Class CTTrading
         Btn_Setup_tradingview.Name = "Btn_Setup_tradingview"
         Btn_Setup_tradingview.ShadowDecoration.Enabled = True
         Btn_Setup_tradingview.ShadowDecoration.Shadow = New Padding(0, 0, 3, 3)
-        Btn_Setup_tradingview.Size = New Size(136, MaximumBridgeExpiryNotices)
+        Btn_Setup_tradingview.Size = New Size(136, 32)
         Btn_Setup_tradingview.TabIndex = 822
         Btn_Setup_tradingview.Text = "快訊設定"
         Guna2Panel26.Anchor = CType(((AnchorStyles.Bottom Or AnchorStyles.Left) _
@@ -39,7 +39,7 @@ Partial Class CTTrading
         Guna2Panel26.ShadowDecoration.Shadow = New Padding(2, 0, 2, 3)
         Guna2Panel26.Size = New Size(326, 314)
         Guna2Panel26.TabIndex = 17
-        ImgBtn_Line.CheckedState.ImageSize = New Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        ImgBtn_Line.CheckedState.ImageSize = New Size(64, 64)
         Guna2Transition1.SetDecoration(ImgBtn_Line, Guna.UI2.AnimatorNS.DecorationType.None)
         ImgBtn_Line.HoverState.ImageOffset = New Point(0, -10)
         ImgBtn_Line.HoverState.ImageSize = New Size(48, 48)
@@ -53,7 +53,7 @@ Partial Class CTTrading
         ImgBtn_Line.Size = New Size(49, 59)
         ImgBtn_Line.TabIndex = 11216
         ImgBtn_Line.UseTransparentBackground = True
-        ImgBtn_TG.CheckedState.ImageSize = New Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        ImgBtn_TG.CheckedState.ImageSize = New Size(64, 64)
         Guna2Transition1.SetDecoration(ImgBtn_TG, Guna.UI2.AnimatorNS.DecorationType.None)
         ImgBtn_TG.HoverState.ImageOffset = New Point(0, -10)
         ImgBtn_TG.HoverState.ImageSize = New Size(48, 48)
@@ -113,7 +113,7 @@ Partial Class CTTrading
         Btn_Setup_Notify.Name = "Btn_Setup_Notify"
         Btn_Setup_Notify.ShadowDecoration.Enabled = True
         Btn_Setup_Notify.ShadowDecoration.Shadow = New Padding(0, 0, 3, 3)
-        Btn_Setup_Notify.Size = New Size(136, MaximumBridgeExpiryNotices)
+        Btn_Setup_Notify.Size = New Size(136, 32)
         Btn_Setup_Notify.TabIndex = 822
         Btn_Setup_Notify.Text = "設定推播帳號"
         Guna2Panel16.Anchor = CType(((AnchorStyles.Bottom Or AnchorStyles.Left) _
@@ -152,7 +152,7 @@ Partial Class CTTrading
         progressBindingQr.Name = "progressBindingQr"
         progressBindingQr.ProgressColor = Color.FromArgb(CType(CType(202, Byte), Integer), CType(CType(164, Byte), Integer), CType(CType(82, Byte), Integer))
         progressBindingQr.ProgressColor2 = Color.FromArgb(CType(CType(226, Byte), Integer), CType(CType(230, Byte), Integer), CType(CType(237, Byte), Integer))
-        progressBindingQr.Size = New Size(MobileBindingEntryRight, 8)
+        progressBindingQr.Size = New Size(282, 8)
         progressBindingQr.TabIndex = 11533
         progressBindingQr.Text = "0"
         progressBindingQr.TextRenderingHint = Drawing.Text.TextRenderingHint.SystemDefault
@@ -185,7 +185,7 @@ Partial Class CTTrading
         Setup_DeviceBroker.ShadowDecoration.Depth = 12
         Setup_DeviceBroker.ShadowDecoration.Enabled = True
         Setup_DeviceBroker.ShadowDecoration.Shadow = New Padding(0, 5, 5, 5)
-        Setup_DeviceBroker.Size = New Size(240, MaximumBridgeExpiryNotices)
+        Setup_DeviceBroker.Size = New Size(240, 32)
         Setup_DeviceBroker.TabIndex = 11532
         Setup_DeviceBroker.Text = "目前帳號：xx期貨 xxxx-x'x'x'x"
         Setup_DeviceBroker.TextAlign = HorizontalAlignment.Left
@@ -217,7 +217,7 @@ Partial Class CTTrading
         Setup_DeviceName.ShadowDecoration.Depth = 12
         Setup_DeviceName.ShadowDecoration.Enabled = True
         Setup_DeviceName.ShadowDecoration.Shadow = New Padding(0, 5, 5, 5)
-        Setup_DeviceName.Size = New Size(240, MaximumBridgeExpiryNotices)
+        Setup_DeviceName.Size = New Size(240, 32)
         Setup_DeviceName.TabIndex = 11531
         Setup_DeviceName.Text = "下單機：xxx-PC-x'x"
         Setup_DeviceName.TextAlign = HorizontalAlignment.Left
@@ -248,7 +248,7 @@ Partial Class CTTrading
         Setup_WebBindingStatus.ShadowDecoration.Depth = 12
         Setup_WebBindingStatus.ShadowDecoration.Enabled = True
         Setup_WebBindingStatus.ShadowDecoration.Shadow = New Padding(0, 5, 5, 5)
-        Setup_WebBindingStatus.Size = New Size(82, MobileBindingEntryHorizontalPadding)
+        Setup_WebBindingStatus.Size = New Size(82, 24)
         Setup_WebBindingStatus.TabIndex = 11530
         Setup_WebBindingStatus.Text = "尚未綁定"
         Setup_WebBindingStatus.TextOffset = New Point(2, 0)
@@ -293,7 +293,7 @@ Partial Class CTTrading
         Setup_DeviceStatus.ShadowDecoration.Depth = 12
         Setup_DeviceStatus.ShadowDecoration.Enabled = True
         Setup_DeviceStatus.ShadowDecoration.Shadow = New Padding(0, 5, 5, 5)
-        Setup_DeviceStatus.Size = New Size(78, MobileBindingEntryHorizontalPadding)
+        Setup_DeviceStatus.Size = New Size(78, 24)
         Setup_DeviceStatus.TabIndex = 11528
         Setup_DeviceStatus.Text = "未連綫"
         Setup_DeviceStatus.TextOffset = New Point(6, 0)
@@ -334,7 +334,7 @@ Partial Class CTTrading
         Setup_DeviceStatusLab.TabIndex = 11526
         Setup_DeviceStatusLab.Text = "狀態"
         Setup_DeviceStatusLab.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
-        Guna2ImageButton2.CheckedState.ImageSize = New Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Guna2ImageButton2.CheckedState.ImageSize = New Size(64, 64)
         Guna2Transition1.SetDecoration(Guna2ImageButton2, Guna.UI2.AnimatorNS.DecorationType.None)
         Guna2ImageButton2.HoverState.ImageOffset = New Point(0, -10)
         Guna2ImageButton2.HoverState.ImageSize = New Size(48, 48)
@@ -461,7 +461,7 @@ Partial Class CTTrading
         Switch_UseStrategyReader.Size = New Size(58, 38)
         Switch_UseStrategyReader.TabIndex = 7
         Switch_UseStrategyReader.UseVisualStyleBackColor = True
-        Guna2ImageButton15.CheckedState.ImageSize = New Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Guna2ImageButton15.CheckedState.ImageSize = New Size(64, 64)
         Guna2Transition1.SetDecoration(Guna2ImageButton15, Guna.UI2.AnimatorNS.DecorationType.None)
         Guna2ImageButton15.HoverState.ImageOffset = New Point(0, -10)
         Guna2ImageButton15.HoverState.ImageSize = New Size(40, 40)
@@ -515,7 +515,7 @@ Partial Class CTTrading
         Label20.Size = New Size(146, 21)
         Label20.TabIndex = 11220
         Label20.Text = "XQ讀取檔案模式"
-        Guna2ImageButton3.CheckedState.ImageSize = New Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Guna2ImageButton3.CheckedState.ImageSize = New Size(64, 64)
         Guna2Transition1.SetDecoration(Guna2ImageButton3, Guna.UI2.AnimatorNS.DecorationType.None)
         Guna2ImageButton3.HoverState.ImageOffset = New Point(0, -10)
         Guna2ImageButton3.HoverState.ImageSize = New Size(48, 48)
@@ -575,7 +575,7 @@ Partial Class CTTrading
         Btn_Setup_Ring.Name = "Btn_Setup_Ring"
         Btn_Setup_Ring.ShadowDecoration.Enabled = True
         Btn_Setup_Ring.ShadowDecoration.Shadow = New Padding(0, 0, 3, 3)
-        Btn_Setup_Ring.Size = New Size(136, MaximumBridgeExpiryNotices)
+        Btn_Setup_Ring.Size = New Size(136, 32)
         Btn_Setup_Ring.TabIndex = 822
         Btn_Setup_Ring.Text = "設定鈴聲"
         Guna2Panel18.Anchor = CType(((AnchorStyles.Bottom Or AnchorStyles.Left) _
@@ -601,7 +601,7 @@ Partial Class CTTrading
         Guna2Panel18.Size = New Size(326, 314)
         Guna2Panel18.TabIndex = 21
         Guna2Panel18.Visible = False
-        Guna2ImageButton5.CheckedState.ImageSize = New Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Guna2ImageButton5.CheckedState.ImageSize = New Size(64, 64)
         Guna2Transition1.SetDecoration(Guna2ImageButton5, Guna.UI2.AnimatorNS.DecorationType.None)
         Guna2ImageButton5.HoverState.ImageOffset = New Point(0, -10)
 

@@ -43,7 +43,7 @@ Partial Class CTTrading
         Me.Btn_Setup_MoneyManage.Name = "Btn_Setup_MoneyManage"
         Me.Btn_Setup_MoneyManage.ShadowDecoration.Enabled = True
         Me.Btn_Setup_MoneyManage.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_Setup_MoneyManage.Size = New System.Drawing.Size(136, MaximumBridgeExpiryNotices)
+        Me.Btn_Setup_MoneyManage.Size = New System.Drawing.Size(136, 32)
         Me.Btn_Setup_MoneyManage.TabIndex = 822
         Me.Btn_Setup_MoneyManage.Text = "設定資金管理"
         Me.Guna2Panel7.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
@@ -90,7 +90,7 @@ Partial Class CTTrading
         Me.ComboBox_OpMultiple.HoverState.FillColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.ComboBox_OpMultiple.HoverState.Font = New System.Drawing.Font("微軟正黑體", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Me.ComboBox_OpMultiple.HoverState.ForeColor = System.Drawing.Color.FromArgb(CType(CType(202, Byte), Integer), CType(CType(164, Byte), Integer), CType(CType(82, Byte), Integer))
-        Me.ComboBox_OpMultiple.ItemHeight = MobileOwnerRegistrationSyncWaitSeconds
+        Me.ComboBox_OpMultiple.ItemHeight = 30
         Me.ComboBox_OpMultiple.Items.AddRange(New Object() {"0.1", "0.2", "0.3", "0.4", "0.5", "0.6", "0.7", "0.8", "0.9", "1", "2", "3", "4", "5", "6", "7", "8", "9", "10"})
         Me.ComboBox_OpMultiple.ItemsAppearance.BackColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.ComboBox_OpMultiple.ItemsAppearance.Font = New System.Drawing.Font("微軟正黑體", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
@@ -129,7 +129,7 @@ Partial Class CTTrading
         Me.Lab_OPCopyTrading.ForeColor = System.Drawing.Color.Black
         Me.Lab_OPCopyTrading.Location = New System.Drawing.Point(273, 265)
         Me.Lab_OPCopyTrading.Name = "Lab_OPCopyTrading"
-        Me.Lab_OPCopyTrading.Size = New System.Drawing.Size(MobileBindingEntryLeft, 21)
+        Me.Lab_OPCopyTrading.Size = New System.Drawing.Size(42, 21)
         Me.Lab_OPCopyTrading.TabIndex = 11221
         Me.Lab_OPCopyTrading.Text = "ON"
         Me.Guna2Panel8.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
@@ -171,7 +171,7 @@ Partial Class CTTrading
         Me.Guna2HtmlLabel20.TabIndex = 11217
         Me.Guna2HtmlLabel20.Text = "Option Transfer Station Call : "
         Me.Guna2HtmlLabel20.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit
-        Me.Guna2ImageButton8.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton8.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton8, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton8.HoverState.ImageOffset = New System.Drawing.Point(0, -10)
         Me.Guna2ImageButton8.HoverState.ImageSize = New System.Drawing.Size(48, 48)
@@ -245,9 +245,9 @@ Partial Class CTTrading
         Me.Guna2Panel3.ShadowDecoration.BorderRadius = 25
         Me.Guna2Panel3.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(2, 0, 2, 3)
         Me.Guna2Panel3.Size = New System.Drawing.Size(326, 314)
-        Me.Guna2Panel3.TabIndex = MobileBindingEntryHorizontalPadding
+        Me.Guna2Panel3.TabIndex = 24
         Me.Guna2Panel3.Visible = False
-        Me.Guna2ImageButton7.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton7.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton7, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton7.HoverState.ImageOffset = New System.Drawing.Point(0, -10)
         Me.Guna2ImageButton7.HoverState.ImageSize = New System.Drawing.Size(48, 48)
@@ -307,7 +307,7 @@ Partial Class CTTrading
         Me.Btn_Setup_eToro.Name = "Btn_Setup_eToro"
         Me.Btn_Setup_eToro.ShadowDecoration.Enabled = True
         Me.Btn_Setup_eToro.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_Setup_eToro.Size = New System.Drawing.Size(136, MaximumBridgeExpiryNotices)
+        Me.Btn_Setup_eToro.Size = New System.Drawing.Size(136, 32)
         Me.Btn_Setup_eToro.TabIndex = 822
         Me.Btn_Setup_eToro.Text = "SetSignal"
         Me.Guna2Panel33.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
@@ -358,7 +358,7 @@ Partial Class CTTrading
         Me.Btn_06.Location = New System.Drawing.Point(17, 16)
         Me.Btn_06.Name = "Btn_06"
         Me.Btn_06.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_06.Size = New System.Drawing.Size(MobileOwnerRegistrationSyncWaitSeconds, MobileOwnerRegistrationSyncWaitSeconds)
+        Me.Btn_06.Size = New System.Drawing.Size(30, 30)
         Me.Btn_06.TabIndex = 11411
         Me.Btn_06.TextOffset = New System.Drawing.Point(-1, 0)
         Me.Btn_06.Visible = False
@@ -399,7 +399,7 @@ Partial Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.Label_Continuous, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Label_Continuous.Font = New System.Drawing.Font("微軟正黑體", 11.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Me.Label_Continuous.ForeColor = System.Drawing.Color.FromArgb(CType(CType(116, Byte), Integer), CType(CType(121, Byte), Integer), CType(CType(129, Byte), Integer))
-        Me.Label_Continuous.Location = New System.Drawing.Point(MobileBindingEntryLeft, 217)
+        Me.Label_Continuous.Location = New System.Drawing.Point(42, 217)
         Me.Label_Continuous.Name = "Label_Continuous"
         Me.Label_Continuous.Size = New System.Drawing.Size(102, 21)
         Me.Label_Continuous.TabIndex = 11269
@@ -440,7 +440,7 @@ Partial Class CTTrading
         Me.Switch_ContinuousSwitch.Size = New System.Drawing.Size(58, 38)
         Me.Switch_ContinuousSwitch.TabIndex = 7
         Me.Switch_ContinuousSwitch.UseVisualStyleBackColor = True
-        Me.Guna2ImageButton11.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton11.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton11, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton11.HoverState.ImageOffset = New System.Drawing.Point(0, -10)
         Me.Guna2ImageButton11.HoverState.ImageSize = New System.Drawing.Size(48, 48)
@@ -500,7 +500,7 @@ Partial Class CTTrading
         Me.Guna2VScrollBar_Setup.HighlightOnWheel = True
         Me.Guna2VScrollBar_Setup.HoverState.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2VScrollBar_Setup.InUpdate = False
-        Me.Guna2VScrollBar_Setup.LargeChange = MobileBindingRemovalTimeoutSeconds
+        Me.Guna2VScrollBar_Setup.LargeChange = 10
         Me.Guna2VScrollBar_Setup.Location = New System.Drawing.Point(1030, 183)
         Me.Guna2VScrollBar_Setup.Margin = New System.Windows.Forms.Padding(3, 5, 3, 5)
         Me.Guna2VScrollBar_Setup.Name = "Guna2VScrollBar_Setup"
@@ -514,7 +514,7 @@ Partial Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.Guna2Separator6, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2Separator6.Location = New System.Drawing.Point(13, 59)
         Me.Guna2Separator6.Name = "Guna2Separator6"
-        Me.Guna2Separator6.Size = New System.Drawing.Size(1010, MobileBindingRemovalTimeoutSeconds)
+        Me.Guna2Separator6.Size = New System.Drawing.Size(1010, 10)
         Me.Guna2Separator6.TabIndex = 37
         Me.Guna2HtmlLabel19.BackColor = System.Drawing.Color.Transparent
         Me.Guna2Transition1.SetDecoration(Me.Guna2HtmlLabel19, Guna.UI2.AnimatorNS.DecorationType.None)
@@ -532,7 +532,7 @@ Partial Class CTTrading
         Me.Label1.ForeColor = System.Drawing.Color.Black
         Me.Label1.Location = New System.Drawing.Point(9, 4)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(48, MobileBindingEntryHorizontalPadding)
+        Me.Label1.Size = New System.Drawing.Size(48, 24)
         Me.Label1.TabIndex = 35
         Me.Label1.Text = "設定"
         Me.版本.BackColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
@@ -544,20 +544,20 @@ Partial Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.版本, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.版本.Location = New System.Drawing.Point(4, 54)
         Me.版本.Name = "版本"
-        Me.版本.Size = New System.Drawing.Size(192, MobileBindingEntryLeft)
+        Me.版本.Size = New System.Drawing.Size(192, 42)
         Me.版本.TabIndex = 3
         Me.Btn_Versino_New.BackColor = System.Drawing.Color.Transparent
-        Me.Btn_Versino_New.BorderRadius = MobileBindingRemovalTimeoutSeconds
+        Me.Btn_Versino_New.BorderRadius = 10
         Me.Guna2Transition1.SetDecoration(Me.Btn_Versino_New, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Btn_Versino_New.FillColor = System.Drawing.Color.FromArgb(CType(CType(202, Byte), Integer), CType(CType(164, Byte), Integer), CType(CType(82, Byte), Integer))
         Me.Btn_Versino_New.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Btn_Versino_New.ForeColor = System.Drawing.Color.White
         Me.Btn_Versino_New.Location = New System.Drawing.Point(125, 37)
         Me.Btn_Versino_New.Name = "Btn_Versino_New"
-        Me.Btn_Versino_New.ShadowDecoration.BorderRadius = MobileBindingRemovalTimeoutSeconds
+        Me.Btn_Versino_New.ShadowDecoration.BorderRadius = 10
         Me.Btn_Versino_New.ShadowDecoration.Enabled = True
         Me.Btn_Versino_New.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_Versino_New.Size = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, 22)
+        Me.Btn_Versino_New.Size = New System.Drawing.Size(64, 22)
         Me.Btn_Versino_New.TabIndex = 11289
         Me.Btn_Versino_New.Text = "v4.1.2"
         Me.Btn_Versino_New.TextOffset = New System.Drawing.Point(0, -1)

@@ -213,7 +213,7 @@ Partial Class CTTrading
         TB_CreateSingleGroupName.FocusedState.BorderColor = System.Drawing.Color.FromArgb(CType(CType(202, Byte), Integer), CType(CType(164, Byte), Integer), CType(CType(82, Byte), Integer))
         TB_CreateSingleGroupName.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         TB_CreateSingleGroupName.HoverState.BorderColor = System.Drawing.Color.FromArgb(CType(CType(202, Byte), Integer), CType(CType(164, Byte), Integer), CType(CType(82, Byte), Integer))
-        TB_CreateSingleGroupName.Location = New System.Drawing.Point(124, MaximumBridgeExpiryNotices)
+        TB_CreateSingleGroupName.Location = New System.Drawing.Point(124, 32)
         TB_CreateSingleGroupName.Name = "TB_CreateSingleGroupName"
         TB_CreateSingleGroupName.PasswordChar = Global.Microsoft.VisualBasic.ChrW(0)
         TB_CreateSingleGroupName.PlaceholderForeColor = System.Drawing.Color.FromArgb(CType(CType(168, Byte), Integer), CType(CType(177, Byte), Integer), CType(CType(187, Byte), Integer))
@@ -275,7 +275,7 @@ Partial Class CTTrading
         Cmb_StrategyGroup.ItemsAppearance.SelectedBackColor = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(48, Byte), Integer), CType(CType(68, Byte), Integer))
         Cmb_StrategyGroup.ItemsAppearance.SelectedFont = New System.Drawing.Font("微軟正黑體", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Cmb_StrategyGroup.ItemsAppearance.SelectedForeColor = System.Drawing.Color.White
-        Cmb_StrategyGroup.Location = New System.Drawing.Point(124, MaximumBridgeExpiryNotices)
+        Cmb_StrategyGroup.Location = New System.Drawing.Point(124, 32)
         Cmb_StrategyGroup.Name = "Cmb_StrategyGroup"
         Cmb_StrategyGroup.ShadowDecoration.BorderRadius = 19
         Cmb_StrategyGroup.ShadowDecoration.Color = System.Drawing.Color.FromArgb(CType(CType(226, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(123, Byte), Integer))
@@ -412,18 +412,18 @@ Partial Class CTTrading
         ProgressBar_Load.BorderRadius = 4
         Guna2Transition1.SetDecoration(ProgressBar_Load, Guna.UI2.AnimatorNS.DecorationType.None)
         ProgressBar_Load.FillColor = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(48, Byte), Integer), CType(CType(68, Byte), Integer))
-        ProgressBar_Load.Location = New System.Drawing.Point(MobileBindingEntryHorizontalPadding, 5)
+        ProgressBar_Load.Location = New System.Drawing.Point(24, 5)
         ProgressBar_Load.Name = "ProgressBar_Load"
         ProgressBar_Load.ProgressBrushMode = Guna.UI2.WinForms.Enums.BrushMode.Gradient
         ProgressBar_Load.ProgressColor = System.Drawing.Color.FromArgb(CType(CType(202, Byte), Integer), CType(CType(164, Byte), Integer), CType(CType(82, Byte), Integer))
         ProgressBar_Load.ProgressColor2 = System.Drawing.Color.Goldenrod
-        ProgressBar_Load.Size = New System.Drawing.Size(968, MobileBindingRemovalTimeoutSeconds)
+        ProgressBar_Load.Size = New System.Drawing.Size(968, 10)
         ProgressBar_Load.TabIndex = 11377
         ProgressBar_Load.TextRenderingHint = System.Drawing.Text.TextRenderingHint.SystemDefault
         ProgressBar_Load.Value = 100
         ProgressBar_Load.Visible = False
         Guna2ImageButton28.BackColor = System.Drawing.Color.Transparent
-        Guna2ImageButton28.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Guna2ImageButton28.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Guna2ImageButton28.Cursor = System.Windows.Forms.Cursors.Hand
         Guna2Transition1.SetDecoration(Guna2ImageButton28, Guna.UI2.AnimatorNS.DecorationType.None)
         Guna2ImageButton28.HoverState.ImageFlip = Guna.UI2.WinForms.Enums.FlipOrientation.Vertical
@@ -452,7 +452,7 @@ Partial Class CTTrading
         Guna2Transition1.SetDecoration(新增快訊, Guna.UI2.AnimatorNS.DecorationType.None)
         新增快訊.Location = New System.Drawing.Point(4, 54)
         新增快訊.Name = "新增快訊"
-        新增快訊.Size = New System.Drawing.Size(192, MobileBindingEntryLeft)
+        新增快訊.Size = New System.Drawing.Size(192, 42)
         新增快訊.TabIndex = 7
         Guna2Button3.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Guna2Button3.AutoRoundedCorners = True
@@ -590,7 +590,7 @@ Partial Class CTTrading
         Guna2HtmlToolTip1.SetToolTip(Guna2HtmlLabel44, "策略名稱不可重複!")
         Guna2ImageButton13.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Guna2ImageButton13.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Guna2ImageButton13.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Guna2Transition1.SetDecoration(Guna2ImageButton13, Guna.UI2.AnimatorNS.DecorationType.None)
         Guna2ImageButton13.HoverState.ImageOffset = New System.Drawing.Point(0, -10)
         Guna2ImageButton13.HoverState.ImageSize = New System.Drawing.Size(48, 48)
@@ -598,7 +598,7 @@ Partial Class CTTrading
         Guna2ImageButton13.ImageOffset = New System.Drawing.Point(0, 0)
         Guna2ImageButton13.ImageRotate = 0!
         Guna2ImageButton13.ImageSize = New System.Drawing.Size(48, 48)
-        Guna2ImageButton13.Location = New System.Drawing.Point(135, MobileBindingRemovalTimeoutSeconds)
+        Guna2ImageButton13.Location = New System.Drawing.Point(135, 10)
         Guna2ImageButton13.Name = "Guna2ImageButton13"
         Guna2ImageButton13.PressedState.ImageSize = New System.Drawing.Size(48, 48)
         Guna2ImageButton13.Size = New System.Drawing.Size(158, 59)

@@ -35,7 +35,7 @@ Partial Class CTTrading
         Me.Guna2VScrollBar_Signal_Chart.HighlightOnWheel = True
         Me.Guna2VScrollBar_Signal_Chart.HoverState.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2VScrollBar_Signal_Chart.InUpdate = False
-        Me.Guna2VScrollBar_Signal_Chart.LargeChange = MobileBindingRemovalTimeoutSeconds
+        Me.Guna2VScrollBar_Signal_Chart.LargeChange = 10
         Me.Guna2VScrollBar_Signal_Chart.Location = New System.Drawing.Point(735, 8)
         Me.Guna2VScrollBar_Signal_Chart.Margin = New System.Windows.Forms.Padding(3, 5, 3, 5)
         Me.Guna2VScrollBar_Signal_Chart.Name = "Guna2VScrollBar_Signal_Chart"
@@ -66,7 +66,7 @@ Partial Class CTTrading
         Me.Guna2HScrollBar_Signal_List.FillColor = System.Drawing.Color.Transparent
         Me.Guna2HScrollBar_Signal_List.HoverState.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2HScrollBar_Signal_List.InUpdate = False
-        Me.Guna2HScrollBar_Signal_List.LargeChange = MobileBindingRemovalTimeoutSeconds
+        Me.Guna2HScrollBar_Signal_List.LargeChange = 10
         Me.Guna2HScrollBar_Signal_List.Location = New System.Drawing.Point(120, 274)
         Me.Guna2HScrollBar_Signal_List.Name = "Guna2HScrollBar_Signal_List"
         Me.Guna2HScrollBar_Signal_List.ScrollbarSize = 28
@@ -128,7 +128,7 @@ Partial Class CTTrading
         Me.DataGridView_Group_Signal.RowsDefaultCellStyle = DataGridViewCellStyle20
         Me.DataGridView_Group_Signal.RowTemplate.DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.DataGridView_Group_Signal.RowTemplate.DefaultCellStyle.Font = New System.Drawing.Font("微軟正黑體", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
-        Me.DataGridView_Group_Signal.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.FromArgb(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.DataGridView_Group_Signal.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.FromArgb(64, 64, 64)
         Me.DataGridView_Group_Signal.RowTemplate.DefaultCellStyle.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(230, Byte), Integer), CType(CType(237, Byte), Integer), CType(CType(253, Byte), Integer))
         Me.DataGridView_Group_Signal.RowTemplate.DefaultCellStyle.SelectionForeColor = System.Drawing.Color.Black
         Me.DataGridView_Group_Signal.RowTemplate.Height = 26
@@ -177,7 +177,7 @@ Partial Class CTTrading
         Me.DataGridViewTextBoxColumn5.DefaultCellStyle = DataGridViewCellStyle21
         Me.DataGridViewTextBoxColumn5.FillWeight = 110.0!
         Me.DataGridViewTextBoxColumn5.HeaderText = "策略群組"
-        Me.DataGridViewTextBoxColumn5.MinimumWidth = ErrLogRetentionDays
+        Me.DataGridViewTextBoxColumn5.MinimumWidth = 90
         Me.DataGridViewTextBoxColumn5.Name = "DataGridViewTextBoxColumn5"
         Me.DataGridViewTextBoxColumn5.ReadOnly = True
         '
@@ -388,7 +388,7 @@ Partial Class CTTrading
         Me.Guna2VScrollBar_Signal_List.HighlightOnWheel = True
         Me.Guna2VScrollBar_Signal_List.HoverState.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2VScrollBar_Signal_List.InUpdate = False
-        Me.Guna2VScrollBar_Signal_List.LargeChange = MobileBindingRemovalTimeoutSeconds
+        Me.Guna2VScrollBar_Signal_List.LargeChange = 10
         Me.Guna2VScrollBar_Signal_List.Location = New System.Drawing.Point(741, 5)
         Me.Guna2VScrollBar_Signal_List.Margin = New System.Windows.Forms.Padding(3, 5, 3, 5)
         Me.Guna2VScrollBar_Signal_List.Name = "Guna2VScrollBar_Signal_List"
@@ -498,7 +498,7 @@ Partial Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.Btn_Broker_Cast, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Btn_Broker_Cast.FillColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.Btn_Broker_Cast.Font = New System.Drawing.Font("微軟正黑體", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
-        Me.Btn_Broker_Cast.ForeColor = System.Drawing.Color.FromArgb(185, 40, MobileBindingEntryHorizontalPadding)
+        Me.Btn_Broker_Cast.ForeColor = System.Drawing.Color.FromArgb(185, 40, 24)
         Me.Btn_Broker_Cast.HoverState.FillColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.Btn_Broker_Cast.Image = CType(resources.GetObject("Btn_Broker_Cast.Image"), System.Drawing.Image)
         Me.Btn_Broker_Cast.ImageAlign = System.Windows.Forms.HorizontalAlignment.Right
@@ -507,7 +507,7 @@ Partial Class CTTrading
         Me.Btn_Broker_Cast.PressedColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.Btn_Broker_Cast.ShadowDecoration.Depth = 15
         Me.Btn_Broker_Cast.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_Broker_Cast.Size = New System.Drawing.Size(151, MaximumBridgeExpiryNotices)
+        Me.Btn_Broker_Cast.Size = New System.Drawing.Size(151, 32)
         Me.Btn_Broker_Cast.TabIndex = 11283
         Me.Btn_Broker_Cast.Text = "正常"
         Me.Btn_Broker_Cast.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
@@ -555,7 +555,7 @@ Partial Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.Btn_Strategy_Connect, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Btn_Strategy_Connect.FillColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.Btn_Strategy_Connect.Font = New System.Drawing.Font("微軟正黑體", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
-        Me.Btn_Strategy_Connect.ForeColor = System.Drawing.Color.FromArgb(185, 40, MobileBindingEntryHorizontalPadding)
+        Me.Btn_Strategy_Connect.ForeColor = System.Drawing.Color.FromArgb(185, 40, 24)
         Me.Btn_Strategy_Connect.HoverState.FillColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.Btn_Strategy_Connect.Image = CType(resources.GetObject("Btn_Strategy_Connect.Image"), System.Drawing.Image)
         Me.Btn_Strategy_Connect.ImageAlign = System.Windows.Forms.HorizontalAlignment.Right
@@ -564,7 +564,7 @@ Partial Class CTTrading
         Me.Btn_Strategy_Connect.PressedColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.Btn_Strategy_Connect.ShadowDecoration.Depth = 15
         Me.Btn_Strategy_Connect.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_Strategy_Connect.Size = New System.Drawing.Size(151, MaximumBridgeExpiryNotices)
+        Me.Btn_Strategy_Connect.Size = New System.Drawing.Size(151, 32)
         Me.Btn_Strategy_Connect.TabIndex = 11282
         Me.Btn_Strategy_Connect.Text = "連線"
         Me.Btn_Strategy_Connect.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
@@ -583,7 +583,7 @@ Partial Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.Btn_Broker_Connect, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Btn_Broker_Connect.FillColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.Btn_Broker_Connect.Font = New System.Drawing.Font("微軟正黑體", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
-        Me.Btn_Broker_Connect.ForeColor = System.Drawing.Color.FromArgb(185, 40, MobileBindingEntryHorizontalPadding)
+        Me.Btn_Broker_Connect.ForeColor = System.Drawing.Color.FromArgb(185, 40, 24)
         Me.Btn_Broker_Connect.HoverState.FillColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.Btn_Broker_Connect.Image = CType(resources.GetObject("Btn_Broker_Connect.Image"), System.Drawing.Image)
         Me.Btn_Broker_Connect.ImageAlign = System.Windows.Forms.HorizontalAlignment.Right
@@ -592,7 +592,7 @@ Partial Class CTTrading
         Me.Btn_Broker_Connect.PressedColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.Btn_Broker_Connect.ShadowDecoration.Depth = 15
         Me.Btn_Broker_Connect.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 3, 3)
-        Me.Btn_Broker_Connect.Size = New System.Drawing.Size(151, MaximumBridgeExpiryNotices)
+        Me.Btn_Broker_Connect.Size = New System.Drawing.Size(151, 32)
         Me.Btn_Broker_Connect.TabIndex = 11281
         Me.Btn_Broker_Connect.Text = "連線"
         Me.Btn_Broker_Connect.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
@@ -664,11 +664,11 @@ Partial Class CTTrading
         Me.CircleBtn_Broker.ImageSize = New System.Drawing.Size(28, 28)
         Me.CircleBtn_Broker.Location = New System.Drawing.Point(143, 78)
         Me.CircleBtn_Broker.Name = "CircleBtn_Broker"
-        Me.CircleBtn_Broker.ShadowDecoration.Depth = MobileBindingRemovalTimeoutSeconds
+        Me.CircleBtn_Broker.ShadowDecoration.Depth = 10
         Me.CircleBtn_Broker.ShadowDecoration.Enabled = True
         Me.CircleBtn_Broker.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
         Me.CircleBtn_Broker.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(0, 0, 5, 5)
-        Me.CircleBtn_Broker.Size = New System.Drawing.Size(MaximumBridgeExpiryNotices, MaximumBridgeExpiryNotices)
+        Me.CircleBtn_Broker.Size = New System.Drawing.Size(32, 32)
         Me.CircleBtn_Broker.TabIndex = 11269
         Me.CircleBtn_Broker.Text = "元大"
         Me.CircleBtn_Broker.UseTransparentBackground = True

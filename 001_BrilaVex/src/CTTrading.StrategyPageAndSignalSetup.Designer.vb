@@ -23,7 +23,7 @@ Partial Class CTTrading
         Me.Lab_CopyWebHookRRL2.Font = New System.Drawing.Font("微軟正黑體", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Me.Lab_CopyWebHookRRL2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(48, Byte), Integer), CType(CType(68, Byte), Integer))
         Me.Lab_CopyWebHookRRL2.IsSelectionEnabled = False
-        Me.Lab_CopyWebHookRRL2.Location = New System.Drawing.Point(4, MobileBindingRemovalTimeoutSeconds)
+        Me.Lab_CopyWebHookRRL2.Location = New System.Drawing.Point(4, 10)
         Me.Lab_CopyWebHookRRL2.Name = "Lab_CopyWebHookRRL2"
         Me.Lab_CopyWebHookRRL2.Size = New System.Drawing.Size(114, 18)
         Me.Lab_CopyWebHookRRL2.TabIndex = 11286
@@ -68,7 +68,7 @@ Partial Class CTTrading
         Me.Lab_CopyWebHookRRL.Font = New System.Drawing.Font("微軟正黑體", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Me.Lab_CopyWebHookRRL.ForeColor = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(48, Byte), Integer), CType(CType(68, Byte), Integer))
         Me.Lab_CopyWebHookRRL.IsSelectionEnabled = False
-        Me.Lab_CopyWebHookRRL.Location = New System.Drawing.Point(4, MobileBindingRemovalTimeoutSeconds)
+        Me.Lab_CopyWebHookRRL.Location = New System.Drawing.Point(4, 10)
         Me.Lab_CopyWebHookRRL.Name = "Lab_CopyWebHookRRL"
         Me.Lab_CopyWebHookRRL.Size = New System.Drawing.Size(114, 18)
         Me.Lab_CopyWebHookRRL.TabIndex = 11286
@@ -113,7 +113,7 @@ Partial Class CTTrading
         Me.Lab_AddTVSignal.Font = New System.Drawing.Font("微軟正黑體", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Me.Lab_AddTVSignal.ForeColor = System.Drawing.Color.FromArgb(CType(CType(35, Byte), Integer), CType(CType(48, Byte), Integer), CType(CType(68, Byte), Integer))
         Me.Lab_AddTVSignal.IsSelectionEnabled = False
-        Me.Lab_AddTVSignal.Location = New System.Drawing.Point(4, MobileBindingRemovalTimeoutSeconds)
+        Me.Lab_AddTVSignal.Location = New System.Drawing.Point(4, 10)
         Me.Lab_AddTVSignal.Name = "Lab_AddTVSignal"
         Me.Lab_AddTVSignal.Size = New System.Drawing.Size(114, 18)
         Me.Lab_AddTVSignal.TabIndex = 11286
@@ -138,7 +138,7 @@ Partial Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.Guna2Separator8, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2Separator8.Location = New System.Drawing.Point(13, 61)
         Me.Guna2Separator8.Name = "Guna2Separator8"
-        Me.Guna2Separator8.Size = New System.Drawing.Size(1010, MobileBindingRemovalTimeoutSeconds)
+        Me.Guna2Separator8.Size = New System.Drawing.Size(1010, 10)
         Me.Guna2Separator8.TabIndex = 11377
         Me.Guna2HtmlLabel32.BackColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2Transition1.SetDecoration(Me.Guna2HtmlLabel32, Guna.UI2.AnimatorNS.DecorationType.None)
@@ -157,7 +157,7 @@ Partial Class CTTrading
         Me.Label17.ForeColor = System.Drawing.Color.Black
         Me.Label17.Location = New System.Drawing.Point(9, 4)
         Me.Label17.Name = "Label17"
-        Me.Label17.Size = New System.Drawing.Size(48, MobileBindingEntryHorizontalPadding)
+        Me.Label17.Size = New System.Drawing.Size(48, 24)
         Me.Label17.TabIndex = 11375
         Me.Label17.Text = "策略"
         Me.Guna2Panel27.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
@@ -235,7 +235,7 @@ Partial Class CTTrading
         Me.Guna2Separator11.FillStyle = System.Drawing.Drawing2D.DashStyle.DashDot
         Me.Guna2Separator11.Location = New System.Drawing.Point(41, 87)
         Me.Guna2Separator11.Name = "Guna2Separator11"
-        Me.Guna2Separator11.Size = New System.Drawing.Size(898, MobileBindingRemovalTimeoutSeconds)
+        Me.Guna2Separator11.Size = New System.Drawing.Size(898, 10)
         Me.Guna2Separator11.TabIndex = 11408
         Me.Guna2Separator11.UseTransparentBackground = True
         Me.Label_Exchange.BackColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
@@ -284,7 +284,7 @@ Partial Class CTTrading
         Me.Btn_ErrorSignalSetup1.FillColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(77, Byte), Integer), CType(CType(59, Byte), Integer))
         Me.Btn_ErrorSignalSetup1.Font = New System.Drawing.Font("微軟正黑體", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Me.Btn_ErrorSignalSetup1.ForeColor = System.Drawing.Color.White
-        Me.Btn_ErrorSignalSetup1.Location = New System.Drawing.Point(MobileBindingEntryHorizontalPadding, 572)
+        Me.Btn_ErrorSignalSetup1.Location = New System.Drawing.Point(24, 572)
         Me.Btn_ErrorSignalSetup1.Name = "Btn_ErrorSignalSetup1"
         Me.Btn_ErrorSignalSetup1.PressedColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Btn_ErrorSignalSetup1.ShadowDecoration.BorderRadius = 17
@@ -330,7 +330,7 @@ Partial Class CTTrading
         Me.Guna2Panel28.Controls.Add(Me.Guna2VScrollBar_SignalSetup)
         Me.Guna2Panel28.Controls.Add(Me.DataGridView_SignalSetup)
         Me.Guna2Transition1.SetDecoration(Me.Guna2Panel28, Guna.UI2.AnimatorNS.DecorationType.None)
-        Me.Guna2Panel28.Location = New System.Drawing.Point(MobileBindingEntryHorizontalPadding, 125)
+        Me.Guna2Panel28.Location = New System.Drawing.Point(24, 125)
         Me.Guna2Panel28.Name = "Guna2Panel28"
         Me.Guna2Panel28.Size = New System.Drawing.Size(937, 441)
         Me.Guna2Panel28.TabIndex = 11375
@@ -345,11 +345,11 @@ Partial Class CTTrading
         Me.Btn_List_SelectAll.ForeColor = System.Drawing.Color.White
         Me.Btn_List_SelectAll.HoverState.FillColor = System.Drawing.Color.FromArgb(CType(CType(237, Byte), Integer), CType(CType(236, Byte), Integer), CType(CType(234, Byte), Integer))
         Me.Btn_List_SelectAll.ImageAlign = System.Windows.Forms.HorizontalAlignment.Left
-        Me.Btn_List_SelectAll.ImageSize = New System.Drawing.Size(MobileBindingEntryHorizontalPadding, MobileBindingEntryHorizontalPadding)
+        Me.Btn_List_SelectAll.ImageSize = New System.Drawing.Size(24, 24)
         Me.Btn_List_SelectAll.Location = New System.Drawing.Point(0, -1)
         Me.Btn_List_SelectAll.Name = "Btn_List_SelectAll"
         Me.Btn_List_SelectAll.ShadowDecoration.Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
-        Me.Btn_List_SelectAll.Size = New System.Drawing.Size(MobileBindingEntryLeft, MobileBindingEntryLeft)
+        Me.Btn_List_SelectAll.Size = New System.Drawing.Size(42, 42)
         Me.Btn_List_SelectAll.TabIndex = 21
         Me.Guna2VScrollBar_SignalSetup.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Guna2VScrollBar_SignalSetup.BackColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
@@ -359,7 +359,7 @@ Partial Class CTTrading
         Me.Guna2VScrollBar_SignalSetup.HighlightOnWheel = True
         Me.Guna2VScrollBar_SignalSetup.HoverState.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2VScrollBar_SignalSetup.InUpdate = False
-        Me.Guna2VScrollBar_SignalSetup.LargeChange = MobileBindingRemovalTimeoutSeconds
+        Me.Guna2VScrollBar_SignalSetup.LargeChange = 10
         Me.Guna2VScrollBar_SignalSetup.Location = New System.Drawing.Point(943, 8)
         Me.Guna2VScrollBar_SignalSetup.Margin = New System.Windows.Forms.Padding(3, 5, 3, 5)
         Me.Guna2VScrollBar_SignalSetup.Name = "Guna2VScrollBar_SignalSetup"
@@ -413,16 +413,16 @@ Partial Class CTTrading
         DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.DataGridView_SignalSetup.RowHeadersDefaultCellStyle = DataGridViewCellStyle4
         Me.DataGridView_SignalSetup.RowHeadersVisible = False
-        Me.DataGridView_SignalSetup.RowHeadersWidth = MobileOwnerRegistrationSyncWaitSeconds
+        Me.DataGridView_SignalSetup.RowHeadersWidth = 30
         DataGridViewCellStyle5.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle5.BackColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.DataGridView_SignalSetup.RowsDefaultCellStyle = DataGridViewCellStyle5
         Me.DataGridView_SignalSetup.RowTemplate.DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.DataGridView_SignalSetup.RowTemplate.DefaultCellStyle.Font = New System.Drawing.Font("微軟正黑體", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
-        Me.DataGridView_SignalSetup.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.FromArgb(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.DataGridView_SignalSetup.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.FromArgb(64, 64, 64)
         Me.DataGridView_SignalSetup.RowTemplate.DefaultCellStyle.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(230, Byte), Integer), CType(CType(237, Byte), Integer), CType(CType(253, Byte), Integer))
         Me.DataGridView_SignalSetup.RowTemplate.DefaultCellStyle.SelectionForeColor = System.Drawing.Color.Black
-        Me.DataGridView_SignalSetup.RowTemplate.Height = MobileOwnerRegistrationSyncWaitSeconds
+        Me.DataGridView_SignalSetup.RowTemplate.Height = 30
         Me.DataGridView_SignalSetup.Size = New System.Drawing.Size(937, 441)
         Me.DataGridView_SignalSetup.TabIndex = 19
         Me.DataGridView_SignalSetup.ThemeStyle.AlternatingRowsStyle.BackColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
@@ -443,7 +443,7 @@ Partial Class CTTrading
         Me.DataGridView_SignalSetup.ThemeStyle.RowsStyle.BorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.SingleHorizontal
         Me.DataGridView_SignalSetup.ThemeStyle.RowsStyle.Font = New System.Drawing.Font("微軟正黑體", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Me.DataGridView_SignalSetup.ThemeStyle.RowsStyle.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.DataGridView_SignalSetup.ThemeStyle.RowsStyle.Height = MobileOwnerRegistrationSyncWaitSeconds
+        Me.DataGridView_SignalSetup.ThemeStyle.RowsStyle.Height = 30
         Me.DataGridView_SignalSetup.ThemeStyle.RowsStyle.SelectionBackColor = System.Drawing.Color.Empty
         Me.DataGridView_SignalSetup.ThemeStyle.RowsStyle.SelectionForeColor = System.Drawing.Color.Empty
         Me.DataGridViewImageColumn3.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None

@@ -78,7 +78,7 @@ Partial Public Class CTTrading
         Me.Btn_OnlineUpdate2.ShadowDecoration.BorderRadius = 11
         Me.Btn_OnlineUpdate2.ShadowDecoration.Enabled = True
         Me.Btn_OnlineUpdate2.ShadowDecoration.Shadow = New System.Windows.Forms.Padding(2, 0, 3, 3)
-        Me.Btn_OnlineUpdate2.Size = New System.Drawing.Size(103, MaximumBridgeExpiryNotices)
+        Me.Btn_OnlineUpdate2.Size = New System.Drawing.Size(103, 32)
         Me.Btn_OnlineUpdate2.TabIndex = 821
         Me.Btn_OnlineUpdate2.Text = "版本更新"
         Me.Btn_OnlineUpdate2.Visible = False
@@ -95,13 +95,13 @@ Partial Public Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.淨值, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.淨值.Location = New System.Drawing.Point(4, 54)
         Me.淨值.Name = "淨值"
-        Me.淨值.Size = New System.Drawing.Size(192, MobileBindingEntryLeft)
+        Me.淨值.Size = New System.Drawing.Size(192, 42)
         Me.淨值.TabIndex = 5
         '
         'Guna2ImageButton23
         '
         Me.Guna2ImageButton23.BackColor = System.Drawing.Color.Transparent
-        Me.Guna2ImageButton23.CheckedState.ImageSize = New System.Drawing.Size(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.Guna2ImageButton23.CheckedState.ImageSize = New System.Drawing.Size(64, 64)
         Me.Guna2ImageButton23.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Guna2Transition1.SetDecoration(Me.Guna2ImageButton23, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2ImageButton23.HoverState.ImageFlip = Guna.UI2.WinForms.Enums.FlipOrientation.Horizontal
@@ -176,7 +176,7 @@ Partial Public Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.Guna2Separator3, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.Guna2Separator3.Location = New System.Drawing.Point(13, 61)
         Me.Guna2Separator3.Name = "Guna2Separator3"
-        Me.Guna2Separator3.Size = New System.Drawing.Size(1010, MobileBindingRemovalTimeoutSeconds)
+        Me.Guna2Separator3.Size = New System.Drawing.Size(1010, 10)
         Me.Guna2Separator3.TabIndex = 11278
         '
         'Guna2HtmlLabel25
@@ -201,7 +201,7 @@ Partial Public Class CTTrading
         Me.Label15.ForeColor = System.Drawing.Color.Black
         Me.Label15.Location = New System.Drawing.Point(9, 4)
         Me.Label15.Name = "Label15"
-        Me.Label15.Size = New System.Drawing.Size(48, MobileBindingEntryHorizontalPadding)
+        Me.Label15.Size = New System.Drawing.Size(48, 24)
         Me.Label15.TabIndex = 11276
         Me.Label15.Text = "淨值"
         '
@@ -352,7 +352,7 @@ Partial Public Class CTTrading
         Me.Label_Spc.Location = New System.Drawing.Point(887, 0)
         Me.Label_Spc.Name = "Label_Spc"
         Me.Label_Spc.Size = New System.Drawing.Size(11, 16)
-        Me.Label_Spc.TabIndex = MobileOwnerRegistrationSyncWaitSeconds
+        Me.Label_Spc.TabIndex = 30
         Me.Label_Spc.Text = "|"
         Me.Label_Spc.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
@@ -427,7 +427,7 @@ Partial Public Class CTTrading
         Me.Guna2Panel24.Location = New System.Drawing.Point(0, 0)
         Me.Guna2Panel24.Name = "Guna2Panel24"
         Me.Guna2Panel24.Size = New System.Drawing.Size(12, 28)
-        Me.Guna2Panel24.TabIndex = MobileBindingEntryHorizontalPadding
+        Me.Guna2Panel24.TabIndex = 24
         '
         'Guna2VScrollBar_AccProfit
         '
@@ -438,7 +438,7 @@ Partial Public Class CTTrading
         Me.Guna2VScrollBar_AccProfit.HighlightOnWheel = True
         Me.Guna2VScrollBar_AccProfit.HoverState.ThumbColor = System.Drawing.Color.FromArgb(CType(CType(212, Byte), Integer), CType(CType(215, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.Guna2VScrollBar_AccProfit.InUpdate = False
-        Me.Guna2VScrollBar_AccProfit.LargeChange = MobileBindingRemovalTimeoutSeconds
+        Me.Guna2VScrollBar_AccProfit.LargeChange = 10
         Me.Guna2VScrollBar_AccProfit.Location = New System.Drawing.Point(1028, 17)
         Me.Guna2VScrollBar_AccProfit.Margin = New System.Windows.Forms.Padding(3, 5, 3, 5)
         Me.Guna2VScrollBar_AccProfit.Name = "Guna2VScrollBar_AccProfit"
@@ -500,7 +500,7 @@ Partial Public Class CTTrading
         Me.DataGridView_AccReport.RowsDefaultCellStyle = DataGridViewCellStyle130
         Me.DataGridView_AccReport.RowTemplate.DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(CType(CType(241, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(254, Byte), Integer))
         Me.DataGridView_AccReport.RowTemplate.DefaultCellStyle.Font = New System.Drawing.Font("微軟正黑體", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
-        Me.DataGridView_AccReport.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.FromArgb(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+        Me.DataGridView_AccReport.RowTemplate.DefaultCellStyle.ForeColor = System.Drawing.Color.FromArgb(64, 64, 64)
         Me.DataGridView_AccReport.RowTemplate.DefaultCellStyle.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(230, Byte), Integer), CType(CType(237, Byte), Integer), CType(CType(253, Byte), Integer))
         Me.DataGridView_AccReport.RowTemplate.DefaultCellStyle.SelectionForeColor = System.Drawing.Color.Black
         Me.DataGridView_AccReport.RowTemplate.Height = 26
@@ -700,7 +700,7 @@ Partial Public Class CTTrading
         Me.Guna2Transition1.SetDecoration(Me.策略, Guna.UI2.AnimatorNS.DecorationType.None)
         Me.策略.Location = New System.Drawing.Point(4, 54)
         Me.策略.Name = "策略"
-        Me.策略.Size = New System.Drawing.Size(192, MobileBindingEntryLeft)
+        Me.策略.Size = New System.Drawing.Size(192, 42)
         Me.策略.TabIndex = 6
         '
         'Btn_AddStrategyMsg

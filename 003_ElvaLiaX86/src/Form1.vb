@@ -126,7 +126,7 @@ Public Class Form1
     Private Sub Timer_UpdateRate_Tick(sender As Object, e As EventArgs) Handles Timer_UpdateRate.Tick
         On Error Resume Next
         Nowbyte = FileLen(Dir & "Backup\" & DownName)
-        Dim Nowbyte7 As Int16 = Format((Nowbyte / Getbyte) * 100, 0)
+        Dim downloadPercent As Int16 = Format((Nowbyte / Getbyte) * 100, 0)
 
         '補強更新方式重要改善版本修改補足，更新程序遺失問題
         Select Case GetUpdateStatus()
@@ -146,9 +146,9 @@ Public Class Form1
                     Timer_Close.Start()
                 End If
             Case Else
-                If Nowbyte7 > 100 Then Nowbyte7 = 100
-                If Not ProcessRate = (Nowbyte7) Then
-                    ProcessRate = (Nowbyte7)
+                If downloadPercent > 100 Then downloadPercent = 100
+                If Not ProcessRate = (downloadPercent) Then
+                    ProcessRate = (downloadPercent)
                     Lab_Status.Text = "正在準備就緒..." & "(" & ProcessRate & "%)"
                 End If
         End Select

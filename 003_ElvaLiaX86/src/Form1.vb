@@ -241,9 +241,7 @@ Public Class Form1
             System.IO.File.Copy(newFilePath, targetPath, True)
 
             Dim processName As String = System.IO.Path.GetFileNameWithoutExtension(targetPath)
-            Dim oldProcesses As Boolean = Process.GetProcessesByName(processName).Any(Function(p) p.Id <> Process.GetCurrentProcess().Id)
-
-            If oldProcesses Then
+            If Process.GetProcessesByName(processName).Any(Function(p) p.Id <> Process.GetCurrentProcess().Id) Then
                 Exit Sub
             End If
 

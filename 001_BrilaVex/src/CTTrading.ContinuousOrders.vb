@@ -270,14 +270,14 @@ Partial Public Class CTTrading
         My.Settings.Setup_ContinuousSwitch = Switch_ContinuousSwitch.Checked
         If Switch_ContinuousSwitch.Checked Then
             '檢查
-            SetjinakongQty()
+            SetCheckContinuousQty()
         End If
     End Sub
     ''' <summary>
     ''' 檢查筆數設定
     ''' </summary>
     ''' <remarks></remarks>
-    Public Sub SetjinakongQty()
+    Public Sub SetCheckContinuousQty()
         ' Only empty text and counts below 2 are rejected here.
         Select Case TB_Continuous.Text
             Case Is = ""

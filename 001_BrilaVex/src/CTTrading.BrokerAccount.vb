@@ -406,9 +406,9 @@ Partial Public Class CTTrading
     End Sub
     Sub SetBrokerTextSize(value As String)  '設定帳戶權益資訊顯示字級大小
         Try
-            ' Account text shorter than MobileBindingRemovalTimeoutSeconds uses that value as the
+            ' Account text shorter than 10 characters uses 10 as the
             ' point size; longer text uses 8.
-            Dim textSize As Int16 = If(Len(value) < MobileBindingRemovalTimeoutSeconds, MobileBindingRemovalTimeoutSeconds, 8)
+            Dim textSize As Int16 = If(Len(value) < 10, 10, 8)
             Cmb_Broker_Acc.Font = New Font("Segoe UI", textSize, FontStyle.Regular)
             Cmb_Broker_Acc.ItemsAppearance.Font = New Font("Segoe UI", textSize, FontStyle.Regular)
             Cmb_Broker_Acc.ItemsAppearance.SelectedFont = New Font("Segoe UI", textSize, FontStyle.Regular)

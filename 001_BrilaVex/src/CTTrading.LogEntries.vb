@@ -25,7 +25,7 @@ Partial Public Class CTTrading
             ' catch leaves the chart hidden.
             DDChart_Reset(True)
 
-            Dim frms As Windows.Media.Color = Windows.Media.Color.FromRgb(MobileOwnerRegistrationSyncWaitSeconds, 35, 41)
+            Dim frms As Windows.Media.Color = Windows.Media.Color.FromRgb(30, 35, 41)
             Dim frmsColorDay As Windows.Media.Color = GetProfitColor(1)
             Dim frmsColorNight As Windows.Media.Color = GetProfitColor(2)
 
@@ -175,7 +175,7 @@ Partial Public Class CTTrading
 
     Public Function GetForeColor(value As Decimal) As System.Drawing.Color
         If value = 0 Then
-            Return Color.FromArgb(MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices, MaximumBridgeSharedCodeNotices)
+            Return Color.FromArgb(64, 64, 64)
         ElseIf value > 0 Then
             Return WinForeColor
         ElseIf value < 0 Then
@@ -229,7 +229,7 @@ Partial Public Class CTTrading
         Dim btn As Guna.UI2.WinForms.Guna2Button = DirectCast(sender, Guna.UI2.WinForms.Guna2Button)
         SetLogShowItem(btn.Text)
         ' The marker sits at the button's left edge plus a fixed offset.
-        SetLogFlag(btn.Left + MaximumBridgeExpiryNotices)
+        SetLogFlag(btn.Left + 32)
 
         SetSelectLast()
     End Sub

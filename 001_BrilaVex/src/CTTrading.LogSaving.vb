@@ -45,7 +45,7 @@ Partial Public Class CTTrading
             SetCheckBrokerCastStatus()
             SetCheckNextSymbCodeIsOK()
 
-            CleanOldFiles(String.Format("{0}/Log", Application.StartupPath), MobileOwnerRegistrationSyncWaitSeconds)
+            CleanOldFiles(String.Format("{0}/Log", Application.StartupPath), 30)
             CleanOldFiles(String.Format("{0}/Logs", Application.StartupPath), 2)
 
             CleanOldLogs(String.Format("{0}/Log", Application.StartupPath))
@@ -115,7 +115,7 @@ Partial Public Class CTTrading
             SafeRunDailyTask("跨日確認群組次月換倉時間", Sub() SetCheckNextSymbCodeIsOK())
 
             ' 5. 清理過期 Log / Logs
-            SafeRunDailyTask("移除超過30天系統Log", Sub() CleanOldFiles(Path.Combine(Application.StartupPath, "Log"), MobileOwnerRegistrationSyncWaitSeconds))
+            SafeRunDailyTask("移除超過30天系統Log", Sub() CleanOldFiles(Path.Combine(Application.StartupPath, "Log"), 30))
             SafeRunDailyTask("移除超過2天券商Log", Sub() CleanOldFiles(Path.Combine(Application.StartupPath, "Logs"), 2))
             SafeRunDailyTask("移除超過6天群益Log", Sub() CleanOldFiles(Path.Combine(Application.StartupPath, "CapitalLog"), 6))
             SafeRunDailyTask("清理舊系統Log", Sub() CleanOldLogs(Path.Combine(Application.StartupPath, "Log")))

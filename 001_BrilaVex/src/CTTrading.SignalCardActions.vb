@@ -95,7 +95,7 @@ Partial Public Class CTTrading
             .BackColor = Color.Transparent,
             .FillColor = ColorTranslator.FromHtml("#D4D7E0"),
             .Width = 229,
-            .Height = MobileBindingRemovalTimeoutSeconds,
+            .Height = 10,
             .Location = New Point(0, 124),
             .UseTransparentBackground = True
         }
@@ -118,7 +118,7 @@ Partial Public Class CTTrading
             .UseTransparentBackground = True
             With .ShadowDecoration
                 .Color = Color.Black
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)
@@ -162,7 +162,7 @@ Partial Public Class CTTrading
             .UseTransparentBackground = True
             With .ShadowDecoration
                 .Color = Color.Black
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)
@@ -206,7 +206,7 @@ Partial Public Class CTTrading
             .UseTransparentBackground = True
             With .ShadowDecoration
                 .Color = Color.Black
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)
@@ -253,7 +253,7 @@ Partial Public Class CTTrading
             .Cursor = Cursors.Hand
             With .ShadowDecoration
                 .Color = Color.Black
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)
@@ -279,7 +279,7 @@ Partial Public Class CTTrading
             .Cursor = Cursors.Hand
             With .ShadowDecoration
                 .Color = Color.Black
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)
@@ -304,7 +304,7 @@ Partial Public Class CTTrading
             .Cursor = Cursors.Hand
             With .ShadowDecoration
                 .Color = Color.Black
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)
@@ -329,7 +329,7 @@ Partial Public Class CTTrading
             .Cursor = Cursors.Hand
             With .ShadowDecoration
                 .Color = Color.Black
-                .Depth = MobileBindingRemovalTimeoutSeconds
+                .Depth = 10
                 .Enabled = True
                 .Mode = Guna.UI2.WinForms.Enums.ShadowMode.Circle
                 .Shadow = New Padding(0, 0, 5, 5)

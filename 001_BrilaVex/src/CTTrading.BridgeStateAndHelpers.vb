@@ -250,8 +250,7 @@ Partial Public Class CTTrading
         ' which is appended to, and any failure while writing is swallowed.
         Try
             If Not Directory.Exists("ErrLog") Then Directory.CreateDirectory("ErrLog")
-            Dim errFile As String = Date.Now.ToString("yyyy-MM-dd") & "ErrLog.txt"
-            Using sw As StreamWriter = New StreamWriter("ErrLog\" & errFile, True)
+            Using sw As StreamWriter = New StreamWriter("ErrLog\" & Date.Now.ToString("yyyy-MM-dd") & "ErrLog.txt", True)
                 sw.WriteLine("***********************************************************************")
                 sw.WriteLine(Date.Now.ToString("HH:mm:ss"))
                 sw.WriteLine(str)

@@ -108,8 +108,7 @@ Partial Public Class CTTrading
                                            If String.IsNullOrWhiteSpace(requestedDate) Then
                                                Return FenvodexCommandExecutionResult.Fail("手機未提供要上傳的日誌日期。")
                                            End If
-                                           Dim normalizedDate = NormalizeMobileLogDateForAp(requestedDate)
-                                           Dim uploadQueued = Await UploadLogToSupportAsync(normalizedDate, reportNote)
+                                           Dim uploadQueued = Await UploadLogToSupportAsync(NormalizeMobileLogDateForAp(requestedDate), reportNote)
                                            ' A false result means the upload could not be queued.
                                            ' The phone is told to retry instead of receiving a
                                            ' success reply.

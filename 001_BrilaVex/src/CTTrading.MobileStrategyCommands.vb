@@ -20,7 +20,6 @@ Partial Public Class CTTrading
 
     Public Async Sub SetPostFirebaseAsync(body As String)
         Dim dic As Dictionary(Of String, String)
-        Dim content As Dictionary(Of String, String)
         ' Serialises to {"email":acc,"title":acc,"body":body}, with acc taken from the broker
         ' account box.
         dic = New Dictionary(Of String, String) From {
@@ -28,11 +27,10 @@ Partial Public Class CTTrading
                 {"title", Cmb_Broker_Acc.Text},
                 {"body", body}
             }
-        content = dic
 
         Dim jss As String
 
-        jss = JsonConvert.SerializeObject(content)
+        jss = JsonConvert.SerializeObject(dic)
 
         Dim url As String = "https://push-api.example:8443/fcm/send"
 
@@ -87,8 +85,7 @@ Partial Public Class CTTrading
         Catch ex As Exception
             Return FenvodexCommandExecutionResult.Fail("策略模式切換失敗：" & ex.Message)
         End Try
-        Dim modeText As String = If(simulated, "模擬", "正式")
-        Return FenvodexCommandExecutionResult.Ok("AP 已切換策略為" & modeText & "。")
+        Return FenvodexCommandExecutionResult.Ok("AP 已切換策略為" & If(simulated, "模擬", "正式") & "。")
     End Function
     Private Async Sub ApplyStrategySettings(strategyGroupId As String, groupName As String, settings As JObject)
         If dt_Group_Signal Is Nothing Then

@@ -36,8 +36,7 @@ Partial Public Class CTTrading
                 Exit Sub
             End If
             Debug.WriteLine("手機 Web 同步：等待 WebSocket 連線")
-            Dim connected = Await WaitMobileWebSyncConnectedAsync(8000)
-            If Not connected Then
+            If Not Await WaitMobileWebSyncConnectedAsync(8000) Then
                 MessageBox.Show("手機 Web 同步尚未連線，請確認網路或稍後再試。")
                 Exit Sub
             End If
@@ -67,8 +66,7 @@ Partial Public Class CTTrading
                 progressBindingQr.Style = ProgressBarStyle.Blocks
                 Exit Sub
             End If
-            Dim connected = Await WaitMobileWebSyncConnectedAsync(8000)
-            If Not connected Then
+            If Not Await WaitMobileWebSyncConnectedAsync(8000) Then
                 SetBindingCodeFailed("手機 Web 同步尚未連線，請確認網路或稍後再試。")
                 Log_Add("系統", "手機 Web 同步尚未連線，請確認網路或稍後再試。", False, True)
                 Exit Sub

@@ -12,8 +12,7 @@ Partial Public Class CTTrading
         ' again only by a call made outside the window.
         If t >= "07:50" And t < "07:55" Then
             If ReUpdateAccQtyStatus = False Then Exit Sub
-            Dim BRname = CircleBtn_Broker.Text
-            SetUpdateAccFun("【07:46 ~ 07:48 進行部位二次確認，使用" & BRname & "API取得當前部位】 ")
+            SetUpdateAccFun("【07:46 ~ 07:48 進行部位二次確認，使用" & CircleBtn_Broker.Text & "API取得當前部位】 ")
             ReUpdateAccQtyStatus = False
         Else
             ReUpdateAccQtyStatus = True

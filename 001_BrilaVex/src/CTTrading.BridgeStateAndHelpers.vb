@@ -203,13 +203,13 @@ Partial Public Class CTTrading
 
 #Region "2025/06/06 新增一個datatable 查詢設定檔時 只用一個datatable查詢就好"
 #End Region
-    Public Function GetSetExitStr() As Boolean '這個UI80 手機登出新增
+    Public Function GetSetExitStr() As Boolean
         ' True only after SetExitStr has been set to exactly "系統登出". MarkLoginSessionActive clears
         ' it.
         Return SetExitStr = "系統登出"
     End Function
 
-    Public Sub MarkLoginSessionActive() '這個UI80 手機登出新增
+    Public Sub MarkLoginSessionActive()
         SetExitStr = String.Empty
         ' When _sync is Nothing, only the local logout flag is cleared.
         If _sync IsNot Nothing Then _sync.UpdateApScreenState("trading")

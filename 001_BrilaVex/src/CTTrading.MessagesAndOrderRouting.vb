@@ -188,7 +188,7 @@ Partial Public Class CTTrading
         End Try
     End Function
 
-    Private Sub btnApi2_Click(sender As Object, e As EventArgs)
+    Private Sub ReloadBrokerAccount(sender As Object, e As EventArgs)
         Restart_Acc_Qty(True)
     End Sub
 

@@ -126,11 +126,11 @@ Partial Public Class CTTrading
     End Sub
 
     ''' <summary>
-    ''' Reuses the broker API button handler with no sender or event args. It is marshalled to the
+    ''' Runs ReloadBrokerAccount with no sender or event args. It is marshalled to the
     ''' UI thread because the handler works on form state.
     ''' </summary>
     Public Async Function RefreshBrokerApiAsync() As Task
-        Await RunOnUiThreadAsync(Sub() btnApi2_Click(Nothing, Nothing))
+        Await RunOnUiThreadAsync(Sub() ReloadBrokerAccount(Nothing, Nothing))
     End Function
 
     ''' <summary>

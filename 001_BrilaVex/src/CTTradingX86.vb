@@ -122,7 +122,7 @@ Partial Public Class CTTrading
         Dim lastError As Exception = Nothing
         ' Three attempts with 200 ms between them means at most two waits, about 400 ms, before
         ' the main file counts as unreadable.
-        table = ReadAccReportWithRetry(reportPath, 3, AccReportReadRetryDelayMilliseconds, lastError)
+        table = ReadAccReportWithRetry(reportPath, AccReportReadAttempts, AccReportReadRetryDelayMilliseconds, lastError)
         If table IsNot Nothing Then
             ' 主檔可被完整讀出，才把它複製為"上次正常"。只有可載入的檔案
             ' 會進入 last-good，不讓壞檔或鎖定中的不完整檔案污染備援。

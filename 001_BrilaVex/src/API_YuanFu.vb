@@ -416,8 +416,8 @@ Public Class API_YuanFu
             End If
         End If
     End Sub
-    Public Sub SetAccountCode(x As String)
-        AccountCode = x
+    Public Sub SetAccountCode(accountNo As String)
+        AccountCode = accountNo
     End Sub
     Public Function GetAccountCode() As String
         Return AccountCode
@@ -746,8 +746,8 @@ Public Class API_YuanFu
     ''' Turns side and quantity text into a signed count: ("S", "3") gives -3, ("B", "3") gives 3,
     ''' and an empty quantity gives 0.
     ''' </summary>
-    Public Function GetBSvalue(BS As String, y As String) As Short
-        Dim x As Short = If(y = "", 0, Int(y))
+    Public Function GetBSvalue(BS As String, quantity As String) As Short
+        Dim x As Short = If(quantity = "", 0, Int(quantity))
         Return If(BS = "B", x, -x)
     End Function
     Public Function GetOrderStatue(ByVal value As String) As String

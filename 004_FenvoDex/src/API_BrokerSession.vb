@@ -191,8 +191,8 @@ Public Class BrokerApiSession
         End Try
     End Sub
 
-    Public Function GetBSvalue(BS As String, y As String) As Short
-        Dim ans As Short = CShort(If(y = "", 0, Int(y)))
+    Public Function GetBSvalue(BS As String, quantity As String) As Short
+        Dim ans As Short = CShort(If(quantity = "", 0, Int(quantity)))
         Return If(BS = "B", ans, -ans)
     End Function
 

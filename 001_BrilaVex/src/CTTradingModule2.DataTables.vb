@@ -66,7 +66,7 @@ Partial Public Class CTTradingModule2
         dt_Settlement.WriteXml(Application.StartupPath + "/DB/UserSettlementNew")
         dt_FProduct.WriteXml(Application.StartupPath + "/DB/FProduct")
         dt_FFProduct.WriteXml(Application.StartupPath + $"/DB/FFProduct_{GetBrokerAPIName()}")
-        dt_OFSymbselttlenmtRowData.WriteXml(Application.StartupPath + "/DB/OFSettlementList")
+        dt_OFSettlementList.WriteXml(Application.StartupPath + "/DB/OFSettlementList")
     End Sub
 
     Sub SetActionGo(ByVal mYstate As Boolean)
@@ -312,9 +312,9 @@ Partial Public Class CTTradingModule2
 
     Sub CreateOFSettlement()
 
-        dt_OFSymbselttlenmtRowData = New DataTable("OFSettlementList")
+        dt_OFSettlementList = New DataTable("OFSettlementList")
 
-        With dt_OFSymbselttlenmtRowData
+        With dt_OFSettlementList
             .Columns.Add("No", System.Type.GetType("System.String"))
             .Columns.Add("ExchangeCode", System.Type.GetType("System.String"))
             .Columns.Add("ProductCode", System.Type.GetType("System.String"))
@@ -334,7 +334,7 @@ Partial Public Class CTTradingModule2
         Try
             '假如有檔案 就把檔案覆蓋進去
             If My.Computer.FileSystem.FileExists(Application.StartupPath + "/DB/OFSettlementList") Then
-                dt_OFSymbselttlenmtRowData.ReadXml(Application.StartupPath + "/DB/OFSettlementList")
+                dt_OFSettlementList.ReadXml(Application.StartupPath + "/DB/OFSettlementList")
             End If
 
         Catch ex As Exception

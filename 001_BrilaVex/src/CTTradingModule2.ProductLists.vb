@@ -314,12 +314,12 @@ Partial Public Class CTTradingModule2
 
             ' Settlement entries are unique on ProductCode plus ContractMonth; ExchangeCode is not
             ' part of the key.
-            Dim existingRow As DataRow() = dt_OFSymbselttlenmtRowData.Select($"ProductCode='{productCode}' AND ContractMonth='{ContractMonth}'")
+            Dim existingRow As DataRow() = dt_OFSettlementList.Select($"ProductCode='{productCode}' AND ContractMonth='{ContractMonth}'")
             If existingRow.Length > 0 Then Return
 
-            Dim targetRow As DataRow = dt_OFSymbselttlenmtRowData.NewRow()
+            Dim targetRow As DataRow = dt_OFSettlementList.NewRow()
             ' No is the row count plus one, so with 5 rows the new row gets 6.
-            targetRow("No") = dt_OFSymbselttlenmtRowData.Rows.Count + 1
+            targetRow("No") = dt_OFSettlementList.Rows.Count + 1
             targetRow("ExchangeCode") = ExchangeCode
             targetRow("ProductCode") = productCode
             targetRow("ContractMonth") = ContractMonth
@@ -329,7 +329,7 @@ Partial Public Class CTTradingModule2
             targetRow("ProductType") = 0
             targetRow("OptionType") = "N"
             targetRow("StrikePrice") = 0
-            dt_OFSymbselttlenmtRowData.Rows.Add(targetRow)
+            dt_OFSettlementList.Rows.Add(targetRow)
 
         Catch ex As Exception
             CTTrading.Log_Add("異常", $"新增交易商品時發生錯誤: {ex.Message}", False, True)
@@ -377,12 +377,12 @@ Partial Public Class CTTradingModule2
             Dim fileTable As New DataTable
             ' Clone copies only the schema, so the file is read into the same columns before
             ' merging.
-            fileTable = dt_OFSymbselttlenmtRowData.Clone
+            fileTable = dt_OFSettlementList.Clone
             fileTable.ReadXml(filePath)
             ' An empty file leaves the current list and its saved file untouched.
             If fileTable.Rows.Count = 0 Then Exit Sub
 
-            MergeSettlementData(dt_OFSymbselttlenmtRowData, fileTable)
+            MergeSettlementData(dt_OFSettlementList, fileTable)
             CTTrading.Log_Add("系統", "換倉明細已成功更新。", False, False)
 
         Catch ex As Exception
@@ -420,9 +420,9 @@ Partial Public Class CTTradingModule2
                 End If
             Next
 
-            ' 更新 dt_OFSymbselttlenmtRowData 並保存
-            dt_OFSymbselttlenmtRowData = mainTable.Copy()
-            dt_OFSymbselttlenmtRowData.WriteXml(Application.StartupPath & "/DB/OFSettlementList")
+            ' 更新 dt_OFSettlementList 並保存
+            dt_OFSettlementList = mainTable.Copy()
+            dt_OFSettlementList.WriteXml(Application.StartupPath & "/DB/OFSettlementList")
         Catch ex As Exception
             Throw
         End Try

@@ -188,7 +188,7 @@ Partial Public Class CTTradingModule2
             ' expiry filtering.
             symb = SetSymbChange(symb)
 
-            Dim rows() As DataRow = dt_OFSymbselttlenmtRowData.Select($"ProductCode='{symb}'")
+            Dim rows() As DataRow = dt_OFSettlementList.Select($"ProductCode='{symb}'")
 
             Dim now As Date = DateTime.Now.Date
 
@@ -208,7 +208,7 @@ Partial Public Class CTTradingModule2
                     filteredRows.Add(row)
                 End If
             Next
-            dt_OFSymbselttlenmtRowData.AcceptChanges()
+            dt_OFSettlementList.AcceptChanges()
 
             If filteredRows.Count = 0 Then Exit Sub
 
@@ -238,7 +238,7 @@ Partial Public Class CTTradingModule2
         Try
             If String.IsNullOrWhiteSpace(symb) Then Exit Sub
 
-            Dim rows() As DataRow = dt_OFSymbselttlenmtRowData.Select($"ProductCode='{symb}'")
+            Dim rows() As DataRow = dt_OFSettlementList.Select($"ProductCode='{symb}'")
             If rows.Length = 0 Then
                 Dim msg As String = $"未找到 {symb} 的換倉資料，請手動新增。"
                 CTTrading.Log_Add("系統", msg, False, True)

@@ -48,7 +48,7 @@ Partial Public Class CTTradingModule2
     ''' Nothing until assigned, like the other DataTable fields above. Reading rows before one is
     ''' created throws.
     ''' </summary>
-    Private dt_OFSymbselttlenmtRowData As DataTable
+    Private dt_OFSettlementList As DataTable
 
     Private SelectSymb As String
     Private SuppressEarlyDaysUpdate As Boolean

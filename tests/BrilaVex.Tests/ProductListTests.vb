@@ -30,7 +30,7 @@ Public Class ProductListTests
         Dim result = CTTradingUi.Run(Function(f)
                                          Dim m = CTTradingUi.Forms.CTTradingModule2
                                          ' 其他測試沿用同一個下單設定視窗：商品表與商品檔在結束時還原
-                                         Dim keptTables = {"dt_FProduct", "dt_OFSymbselttlenmtRowData"}.ToDictionary(Function(n) n, Function(n) ModuleTable(m, n).Copy())
+                                         Dim keptTables = {"dt_FProduct", "dt_OFSettlementList"}.ToDictionary(Function(n) n, Function(n) ModuleTable(m, n).Copy())
                                          Dim keptFiles = {Path.Combine(Application.StartupPath, "DB\FProduct"), Application.StartupPath & "/DB/OFSettlementList"}.ToDictionary(Function(n) n, Function(n) If(IO.File.Exists(n), IO.File.ReadAllBytes(n), Nothing))
                                          Try
                                              f.ShowModule()
@@ -47,7 +47,7 @@ Public Class ProductListTests
                                                  CTTradingUi.Click(m.Btn_UpdateSymbList)
                                              End Using
                                              Dim products = ModuleTable(m, "dt_FProduct").Select().Select(Function(r) r("ProductCode").ToString()).ToList()
-                                             Dim settlement = ModuleTable(m, "dt_OFSymbselttlenmtRowData").Select().Select(Function(r) r("ExchangeCode").ToString() & ":" & r("ProductCode").ToString()).ToList()
+                                             Dim settlement = ModuleTable(m, "dt_OFSettlementList").Select().Select(Function(r) r("ExchangeCode").ToString() & ":" & r("ProductCode").ToString()).ToList()
                                              Return New Object() {products, settlement, caption}
                                          Finally
                                              For Each kept In keptTables
@@ -135,7 +135,7 @@ Public Class ProductListTests
                                                  FillDomesticProducts(m)
                                                  ModuleTable(m, "dt_FFProduct").Clear()
                                                  ModuleTable(m, "dt_FFProduct").Rows.Add("1", "CBOT", "芝加哥期交所", "MYM", "微型道瓊")
-                                                 Dim ofList = ModuleTable(m, "dt_OFSymbselttlenmtRowData")
+                                                 Dim ofList = ModuleTable(m, "dt_OFSettlementList")
                                                  ofList.Clear()
                                                  ofList.Rows.Add("1", "CBOT", "MYM", $"{year}03", "N", "N", $"{year}/03/20", "0", "N", "0")
                                                  ofList.Rows.Add("2", "CBOT", "MYM", $"{year}06", "N", "N", $"{year}/06/18", "0", "N", "0")

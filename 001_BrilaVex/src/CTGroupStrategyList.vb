@@ -378,10 +378,10 @@ Public Class CTGroupStrategyList
         MoveStatus = value
     End Sub
 
-    Public Sub SetMessageDialog(capiion As String, text As String)
+    Public Sub SetMessageDialog(caption As String, text As String)
         Guna2MessageDialog1.Icon = Guna.UI2.WinForms.MessageDialogIcon.None
         Guna2MessageDialog1.Style = Guna.UI2.WinForms.MessageDialogStyle.Light
-        Guna2MessageDialog1.Caption = capiion
+        Guna2MessageDialog1.Caption = caption
         Guna2MessageDialog1.Buttons = Guna.UI2.WinForms.MessageDialogButtons.OK
 
         Guna2MessageDialog1.Text = text

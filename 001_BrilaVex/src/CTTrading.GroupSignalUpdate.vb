@@ -294,7 +294,7 @@ Partial Public Class CTTrading
         End If
 
         '更新帳戶持倉
-        If IsingUpdate Then BeginInvoke(New MyDelegate2(AddressOf Update_Acc_SignalQty))
+        If IsingUpdate Then BeginInvoke(New UiAction(AddressOf Update_Acc_SignalQty))
 
         GroupDt.EndEdit()
         GroupDt.AcceptChanges()
@@ -350,7 +350,7 @@ Partial Public Class CTTrading
                 groupRow("訊號") = SetQtyChange(groupRow, Convert.ToInt16(signalQty))
 
                 ' 更新帳戶持倉
-                BeginInvoke(New MyDelegate2(AddressOf Update_Acc_SignalQty))
+                BeginInvoke(New UiAction(AddressOf Update_Acc_SignalQty))
                 ToAPP_orderandstrategy()
 
                 If Not Timer_SaveAccQty.Enabled Then Timer_SaveAccQty.Start()
@@ -451,11 +451,11 @@ Partial Public Class CTTrading
                 groupRow("訊號") = SetQtyChange(groupRow, Convert.ToInt16(signalQty))
                 ' BeginInvoke queues the account update and the app refresh to run later rather
                 ' than inline.
-                BeginInvoke(New MyDelegate2(AddressOf Update_Acc_SignalQty))
+                BeginInvoke(New UiAction(AddressOf Update_Acc_SignalQty))
 
                 ' 傳送通知並處理 APP
                 ToAPPNotify(groupRow, Convert.ToInt16(signalQty))
-                BeginInvoke(New MyDelegate2(AddressOf ToAPP_all))
+                BeginInvoke(New UiAction(AddressOf ToAPP_all))
 
                 If Not Timer_SaveAccQty.Enabled Then
                     Timer_SaveAccQty.Start()

@@ -1,7 +1,7 @@
 Partial Public Class CTTrading
     Inherits Form
 
-    Private Delegate Sub MyDelegate2()
+    Private Delegate Sub UiAction()
 
 #Region "訊息中心"
     ''' <summary>

@@ -34,7 +34,7 @@ Partial Public Class CTTrading
         End Try
     End Sub
 
-    Private Async Sub DelayThenUpdateAcc2(message As String, delayMs As Integer, Symb As String)
+    Private Async Sub DelayThenNoticeAccMismatch(message As String, delayMs As Integer, Symb As String)
         Try
 
             ' Check-and-set happens before the first Await, so overlapping calls on the UI thread
@@ -79,7 +79,7 @@ Partial Public Class CTTrading
                                End Sub)
             Else
                 Log_Add("異常", "轉市價單執行因刪單已中止，重新檢查帳戶持倉資訊", True, False)
-                DelayThenUpdateAcc2("轉市價單執行因刪單已中止，重新檢查帳戶持倉資訊", 3000, CStr(row("代碼")))
+                DelayThenNoticeAccMismatch("轉市價單執行因刪單已中止，重新檢查帳戶持倉資訊", 3000, CStr(row("代碼")))
             End If
             CanSendChangOrder = True
             _waitChangOrder = True

@@ -61,7 +61,7 @@ Partial Public Class CTTrading
                     If GetOrderIsMarketType(DR(0)("委託方式").ToString) Then SetOrderSendTable(DR(0), MatchQtyNow = OrigQty) '更新委託回補暫存表 ;市價類型才寫入緩存避免確認帳戶庫存次數過多
 
                     If DR(0)("狀態").ToString = "部份成交" Then
-                        Call DelayThenUpdateAcc2($"【委託書號 : {OrderNO}】部份成交重新取得賬戶資訊", 3000, Symb) '重新取得帳戶庫存資料
+                        Call DelayThenNoticeAccMismatch($"【委託書號 : {OrderNO}】部份成交重新取得賬戶資訊", 3000, Symb) '重新取得帳戶庫存資料
                     Else
                         SetOrderNotSyncToNotice(DR(0)("代碼").ToString)
                     End If

@@ -19,11 +19,7 @@ Partial Public Class CTNotify
                 CTTrading.Log_Add("警告", "⚠️ 已達每日寄送上限，跳過此次批次發信", False, False)
                 ' The quota check marks every pending Line row as sent, so those rows are
                 ' dropped while rows for other apps stay.
-                For Each r As DataRow In dt_List.Select("APP='Line' and 已傳送='False'")
-                    r("已傳送") = True
-                    r.EndEdit()
-                    r.AcceptChanges()
-                Next
+                MarkPendingLineNotificationsSent()
                 Exit Function
             End If
 
@@ -41,11 +37,7 @@ Partial Public Class CTNotify
                 ' 再次檢查每日限額（只在成功或出錯階段不會消耗，但保險起見）
                 If Not EmailVerifier.CanSendToself() Then
                     CTTrading.Log_Add("警告", "⚠️ 已達每日寄送上限，跳過此次批次發信", False, False)
-                    For Each r As DataRow In dt_List.Select("APP='Line' and 已傳送='False'")
-                        r("已傳送") = True
-                        r.EndEdit()
-                        r.AcceptChanges()
-                    Next
+                    MarkPendingLineNotificationsSent()
                     Exit Function
                 End If
                 Dim TokenID As String = rows(n)("TokenID")
@@ -161,11 +153,7 @@ Partial Public Class CTNotify
             If Not EmailVerifier.CanSendToself() Then
                 ' With no quota left, all pending Line rows are discarded before any send.
                 SyncLock dt_List
-                    For Each r As DataRow In dt_List.Select("APP='Line' and 已傳送='False'")
-                        r("已傳送") = True
-                        r.EndEdit()
-                        r.AcceptChanges()
-                    Next
+                    MarkPendingLineNotificationsSent()
                 End SyncLock
                 Exit Function
             End If

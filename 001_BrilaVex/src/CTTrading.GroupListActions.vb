@@ -389,7 +389,7 @@ Partial Public Class CTTrading
             If dt_Group_Signal.AsEnumerable.Any(Function(x) Not IsDBNull(x("策略")) AndAlso x("策略").ToString.Contains(StratrgyName)) = True Then Exit Sub
             DelStrategyUsed(StratrgyName)
             DelStrategyList(StratrgyName, GroupName)
-            Dim rows As DataRow() = dt_Strategy.Select($"{GroupName}='{GroupName}'")
+            Dim rows As DataRow() = dt_Strategy.Select(GroupFilter(GroupName))
             ' When no strategy row is tagged with this group any more, the whole group is removed.
             If rows.Length = 0 Then SetDelStarategyGroup(GroupName)
 

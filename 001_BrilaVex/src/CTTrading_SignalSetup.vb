@@ -97,7 +97,7 @@ Partial Public Class CTTrading
                     ' The group name is also a column of dt_Strategy, and a strategy belongs to the
                     ' group when that column holds the group name. A count of zero therefore means the
                     ' group has no strategies.
-                    Dim nothingList As Boolean = dt_Strategy.Select($"{groupName}='{groupName}'").Count() = 0
+                    Dim nothingList As Boolean = dt_Strategy.Select(GroupFilter(groupName)).Count() = 0
                     Dim isNotificationNeeded As Boolean = UpdateSignalListIcon(groupName, nothingList)
                     If isNotificationNeeded Then
                         Dim EmptyMessage As String = $"系統偵測到{groupName}群組内無策略清單，請盡速前往確認！"
@@ -333,14 +333,14 @@ Partial Public Class CTTrading
     Private Function CreateGroupSignalRow(groupName As String) As DataRow
         Dim imgConverter As New ImageConverter()
         ' The newest row by 更新時間 supplies the quote. With no matching row, the quote is 0.
-        Dim strategyRows = dt_Strategy.Select($"{groupName}='{groupName}'", "更新時間 DESC")
+        Dim strategyRows = dt_Strategy.Select(GroupFilter(groupName), "更新時間 DESC")
         Dim strategesDR As DataRow = strategyRows.FirstOrDefault() ' 單行數據
         Dim 群組DR As DataRow = dt_Group_Signal.NewRow
         With 群組DR
             .Item("群組") = groupName
             ' Compute returns DBNull when no strategy matches, so the sum goes through
             ' GetNullChange.
-            .Item("Qty") = GetNullChange(dt_Strategy.Compute("Sum(當前部位)", $"{groupName}='{groupName}'"))
+            .Item("Qty") = GetNullChange(dt_Strategy.Compute("Sum(當前部位)", GroupFilter(groupName)))
             .Item("報價") = If(strategesDR IsNot Nothing, strategesDR("報價"), 0)
             .Item("市場") = "TF"
             .Item("交易所") = "TAIFEX"

@@ -209,9 +209,10 @@ Partial Public Class CTTrading
             For i = 0 To Rows.Count - 1
                 Rows(i)("狀態") = "刪單"
                 If Rows(i)("委託書號").ToString <> "" Then
-                    If Convert.ToInt32(GetNullChange(Rows(i)("委託數量"))) <> Convert.ToInt32(GetNullChange(Rows(i)("成交數量"))) Then '未全成交
+                    Dim remainingQty As Integer = Convert.ToInt32(GetNullChange(Rows(i)("委託數量"))) - Convert.ToInt32(GetNullChange(Rows(i)("成交數量")))
+                    If remainingQty <> 0 Then '未全成交
                         Log_Add("訊號", "【交易商品 : " & symbCode & "】【取消掛單】【委託方式 : " & Rows(i)("委託方式") & "、委託價格 : " & Rows(i)("委託價格") & "、委託數量 : " & Rows(i)("委託數量") & "】" & StatusName & "前取消預掛單", True, False)
-                        SetSendBorkerOrder_CloseOrder(Rows(i), Convert.ToInt32(GetNullChange(Rows(i)("委託數量"))) - Convert.ToInt32(GetNullChange(Rows(i)("成交數量"))))
+                        SetSendBorkerOrder_CloseOrder(Rows(i), remainingQty)
                     End If
                 End If
             Next

@@ -56,7 +56,7 @@ Partial Public NotInheritable Class FenvodexReportReplyInbox
                      Dim item = document.Items.FirstOrDefault(Function(candidate) String.Equals(candidate.ReportId, normalizedId, StringComparison.OrdinalIgnoreCase))
                      If item Is Nothing Then
                          item = New FenvodexReportReplyItem With {
-                             .ReportId = Guid.Parse(reportId).ToString("D"),
+                             .ReportId = normalizedId,
                              .DisplayCode = displayCode,
                              .OriginalSummary = LimitText(originalSummary, 500),
                              .UpdatedAtUtc = DateTimeOffset.UtcNow.ToString("O", CultureInfo.InvariantCulture)}
@@ -98,7 +98,7 @@ Partial Public NotInheritable Class FenvodexReportReplyInbox
                             Dim item = document.Items.FirstOrDefault(Function(candidate) String.Equals(candidate.ReportId, normalizedId, StringComparison.OrdinalIgnoreCase))
                             If item Is Nothing Then
                                 item = New FenvodexReportReplyItem With {
-                                    .ReportId = Guid.Parse(reportId).ToString("D"),
+                                    .ReportId = normalizedId,
                                     .DisplayCode = displayCode,
                                     .OriginalSummary = LimitText(originalSummary, 500)}
                                 document.Items.Add(item)

@@ -275,8 +275,7 @@ Public Class CTMessages
         End If
 
         '同時移除UI物件
-        Dim idx As Integer = FlowLayoutPanel_Messages.Controls.IndexOfKey("NoticePn_" & sCode)
-        Dim pn As Control = If(idx >= 0, FlowLayoutPanel_Messages.Controls(idx), Nothing)
+        Dim pn As Control = FlowLayoutPanel_Messages.Controls("NoticePn_" & sCode)
         FlowLayoutPanel_Messages.Controls.RemoveByKey("NoticePn_" & sCode)
         If pn IsNot Nothing Then
             ' Deferred so the chip whose Click started this is not disposed inside its own handler.

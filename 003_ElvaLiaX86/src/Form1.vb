@@ -112,7 +112,7 @@ Public Class Form1
     Sub SetUpdateStatus(UpdateStr As String)
         Try
             Dim dr As DataRow = dt_UpdateStatus.Rows.Find(UpdateKey)
-            If dr Is Nothing Then Exit Sub
+            If dr Is Nothing Then dr = dt_UpdateStatus.Rows.Add("", UpdateKey)
             dr.Item("更新狀態") = UpdateStr
             dr.EndEdit()
             dr.AcceptChanges()

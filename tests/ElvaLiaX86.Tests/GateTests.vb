@@ -85,6 +85,17 @@ Public Class GateTests
         Assert.False(GatePasses())
     End Sub
 
+    <Fact>
+    Public Sub Finished_run_is_kept_without_a_status_file()
+        ' 由全域變數啟動、DB\UpdateStatus 還沒有這個 key：進度計時器要讀到更新完畢才會結束並開啟主程式
+        ElvaLiaX86.Form1.GV_SetNamedString(UpdateKey, "ON")
+        Using f As New ElvaLiaX86.Form1()
+            ElvaLiaX86.Form1.GV_SetNamedString(UpdateKey, "OFF")
+            f.SetUpdateStatus("更新完畢")
+            Assert.Equal("更新完畢", f.GetUpdateStatus())
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If File.Exists(StatusFile) Then File.Delete(StatusFile)
         File.Delete(GvStore)

@@ -176,7 +176,7 @@ Public Class Form1
         Catch ex As Exception
             BeginInvoke(New MethodInvoker(Sub() UpdateError(ex.Message)))
             Set_CT_Notice(ex.Message)
-            Call ErrorStateOpen()
+            BeginInvoke(New MethodInvoker(Sub() ErrorStateOpen()))
         End Try
 
     End Sub

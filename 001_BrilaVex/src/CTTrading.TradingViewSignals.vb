@@ -47,7 +47,8 @@ Partial Public Class CTTrading
             timeS = CDate(If(time2.Split("~")(0) = "24:00", "00:00", time2.Split("~")(0)))
             timeE = CDate(time2.Split("~")(1))
             If time2.Split("~")(0) = "24:00" Then
-                bt2 = nowTime >= timeS Or nowTime <= timeE
+                ' With the start mapped to midnight, "24:00~05:00" is true from 00:00 to 05:00.
+                bt2 = nowTime >= timeS And nowTime <= timeE
             End If
             If time2.Split("~")(0) <> "24:00" Then
                 bt2 = nowTime >= timeS And nowTime <= timeE

@@ -164,6 +164,23 @@ Public Class TradingViewSetupTests
         End Try
     End Sub
 
+    ' 交易時段2 以 24:00 起算（如 24:00~05:00）：只在午夜到結束時間之間為真，不是整天
+    <Fact>
+    Public Sub RunTime_SecondWindowFromMidnight_EndsAtEndTime()
+        Dim notDisturb = BrilaVex.My.MySettings.Default.ShortCut_NotDisturb_Holiday
+        BrilaVex.My.MySettings.Default.ShortCut_NotDisturb_Holiday = False
+        Try
+            ' 結束時間取五分鐘前：午夜後五分鐘內執行時回到前一天的時刻，此時應為真
+            Dim result = CTTradingUi.Run(Function(f)
+                                             Dim endText = Date.Now.AddMinutes(-5).ToString("HH:mm")
+                                             Return {Date.Now.ToString("HH:mm") <= endText, f.GetRunTime(False, True, False, "", "24:00~" & endText, "")}
+                                         End Function)
+            Assert.Equal(result(0), result(1))
+        Finally
+            BrilaVex.My.MySettings.Default.ShortCut_NotDisturb_Holiday = notDisturb
+        End Try
+    End Sub
+
     ' 6. 異常訊號清單的欄位顯示值
     <Fact>
     Public Sub ErrorSignalList_ShowsCellValues()

@@ -489,6 +489,8 @@ Partial Public Class CTTrading
         ' A second call on the same day finds the existing row and updates it instead of adding a
         ' duplicate.
         Dim IsAdd As Boolean = (dt_AccReport.Rows.Find(sDateValue) Is Nothing)
+        ' A day's first row at zero balance would get 起始餘額 0, and 損益 divides by that value.
+        If IsAdd AndAlso DR.Item("全倉帳戶餘額") = 0 Then Exit Sub
         Dim newRow As DataRow = If(IsAdd, dt_AccReport.NewRow, dt_AccReport.Rows.Find(sDateValue))
         newRow.Item("日期") = sDateValue
         newRow.Item("時間") = Now().ToString("HH:mm:ss")

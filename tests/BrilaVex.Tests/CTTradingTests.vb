@@ -76,6 +76,29 @@ Public Class CTTradingTests
         Assert.Equal(2, rows)
     End Sub
 
+    ' 帳戶資料列當天第一次回報餘額 0：淨值報表不新增起始餘額 0 的一列（損益除以起始餘額），可用餘額照常顯示
+    <Fact>
+    Public Sub AccMoney_ZeroBalanceFirstOfDay_ShowsBalance()
+        Dim result = CTTradingUi.Run(Function(f)
+                                         Dim reportField = GetType(CTTrading).GetField("dt_AccReport", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                         Dim report = CType(reportField.GetValue(f), DataTable)
+                                         Dim label = f.Lab_MyACC_AccMoney.Text
+                                         Dim acc As New DataTable()
+                                         acc.Columns.Add("全倉帳戶餘額", GetType(Decimal)) : acc.Columns.Add("全倉未實現盈虧", GetType(Decimal))
+                                         ' 今天還沒有報表列的淨值表（其他測試的登入可能已加上今天的一列）
+                                         reportField.SetValue(f, report.Clone())
+                                         f.Lab_MyACC_AccMoney.Text = "當前餘額 : 0"
+                                         Try
+                                             f.UpdateAccMoney(acc.Rows.Add(0D, 0D))
+                                             Return {f.Lab_MyACC_AccMoney.Text, CType(reportField.GetValue(f), DataTable).Rows.Count.ToString()}
+                                         Finally
+                                             reportField.SetValue(f, report)
+                                             f.Lab_MyACC_AccMoney.Text = label
+                                         End Try
+                                     End Function)
+        Assert.Equal({"可用餘額 : 0", "0"}, result)
+    End Sub
+
     <Fact>
     Public Sub MessageCentre_OpensWithBtnMsg_AndDeletes()
         Dim result = CTTradingUi.Run(Function(f)

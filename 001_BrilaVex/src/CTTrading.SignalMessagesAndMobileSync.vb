@@ -225,7 +225,7 @@ Partial Public Class CTTrading
             Dim receivedBytes As Byte() = e.Data
 
 
-            Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+            Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter With {.Binder = New DataTableFrameBinder}
             Dim recvData As DataTable
             recvData = CType(formatter.Deserialize(New MemoryStream(receivedBytes)), DataTable)
 
@@ -250,6 +250,24 @@ Partial Public Class CTTrading
 
         End If
     End Sub
+
+    ''' <summary>
+    ''' Binds only the types that a serialized DataTable names (its Xml remoting form names DataTable
+    ''' and Version; its Binary form adds the rest), whatever assembly the frame gives for them.
+    ''' Any other type in a frame is refused before it is built.
+    ''' </summary>
+    Private NotInheritable Class DataTableFrameBinder
+        Inherits Runtime.Serialization.SerializationBinder
+
+        Private Shared ReadOnly Allowed As Type() = {GetType(DataTable), GetType(Version), GetType(SerializationFormat), GetType(MappingType), GetType(DataSetDateTime),
+            GetType(PropertyCollection), GetType(ArrayList), GetType(BitArray), GetType(Hashtable), Type.GetType("System.UnitySerializationHolder")}
+
+        Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
+            Dim found As Type = Allowed.FirstOrDefault(Function(t) t IsNot Nothing AndAlso t.FullName = typeName)
+            If found Is Nothing Then Throw New Runtime.Serialization.SerializationException("訊號資料含不接受的型別：" & typeName)
+            Return found
+        End Function
+    End Class
 
     Public Sub SetChenkSignalName(ByVal dt_OnceSignal As DataTable)
         Try

@@ -155,6 +155,38 @@ Public Class NetworkJobsTests
         Assert.StartsWith("TXF," & name & "(TXF),", File.ReadAllText(folder & name & "(TXF).txt"))
     End Sub
 
+    ' 中繼的二進位訊框（BinaryFormatter 的 DataTable，與 SetReturn_Notify 送出的相同）照常讀入；其他型別的物件不被建立
+    <Fact>
+    Public Sub TradingView_BinaryFrame_ReadsDataTable_BuildsNoOtherType()
+        Dim table As New DataTable("SubSignal")
+        table.Columns.Add("訂閱方案") : table.Columns.Add("到期日", GetType(Date))
+        table.Rows.Add("訊框方案", Date.Today)
+        Dim result = CTTradingUi.Run(Function(f)
+                                         f.Websocket_DataReceived(Nothing, New WebSocket4Net.DataReceivedEventArgs(Frame(table)))
+                                         Dim read = CType(CTTradingUi.Field(f, "dt_SubSignal"), DataTable).Rows(0)("訂閱方案").ToString()
+                                         Dim err = Record.Exception(Sub() f.Websocket_DataReceived(Nothing, New WebSocket4Net.DataReceivedEventArgs(Frame(New FrameProbe()))))
+                                         Return {read, (err IsNot Nothing).ToString(), FrameProbe.Built.ToString()}
+                                     End Function)
+        Assert.Equal({"訊框方案", "True", "False"}, result)
+    End Sub
+
+    Private Shared Function Frame(graph As Object) As Byte()
+        Using stream As New MemoryStream()
+            Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            formatter.Serialize(stream, graph)
+            Return stream.ToArray()
+        End Using
+    End Function
+
+    <Serializable>
+    Private Class FrameProbe
+        Friend Shared Built As Boolean
+        <Runtime.Serialization.OnDeserialized>
+        Private Sub Done(context As Runtime.Serialization.StreamingContext)
+            Built = True
+        End Sub
+    End Class
+
     Private Shared Function PostHook(json As String) As JObject
         Using http As New HttpClient()
             Return JObject.Parse(http.PostAsync("https://hooks-a.example/webhook", New StringContent(json, Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result)

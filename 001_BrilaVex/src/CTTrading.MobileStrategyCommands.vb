@@ -57,6 +57,7 @@ Partial Public Class CTTrading
 
     End Sub
     Private Async Sub ApplyStrategyMode(strategyGroupId As String, target As String, simulated As Boolean)
+        If String.IsNullOrWhiteSpace(target) Then target = FindGroupNameByStrategyGroupId(strategyGroupId)
         SetSimulationProgram(target, simulated)
         Await SetupAccountAsync()
     End Sub
@@ -70,22 +71,31 @@ Partial Public Class CTTrading
         Dim target As String = payload.Value(Of String)("target")
         ' A missing simulated flag means live trading (正式), not simulated.
         Dim simulated As Boolean = If(payload.Value(Of Boolean?)("simulated"), False)
-        ' Either id is enough. The command fails only when both are blank.
+        ' Either id is enough. The command fails when both are blank, or when neither names a group.
         If String.IsNullOrWhiteSpace(strategyGroupId) AndAlso String.IsNullOrWhiteSpace(target) Then
             Return FenvodexCommandExecutionResult.Fail("策略模式切換失敗：缺少策略群組。")
         End If
 
+        Dim found As Boolean = False
         Dim setupTask As Task = Nothing
         Try
             Await RunOnUiThreadAsync(Sub()
+                                         If String.IsNullOrWhiteSpace(target) Then target = FindGroupNameByStrategyGroupId(strategyGroupId)
+                                         found = target IsNot Nothing AndAlso dt_Group_Signal.Rows.Find(target) IsNot Nothing
+                                         If Not found Then Return
                                          SetSimulationProgram(target, simulated)
                                          setupTask = SetupAccountAsync()
                                      End Sub)
+            If Not found Then Return FenvodexCommandExecutionResult.Fail("策略模式切換失敗：找不到策略群組：" & If(target, strategyGroupId))
             Await setupTask
         Catch ex As Exception
             Return FenvodexCommandExecutionResult.Fail("策略模式切換失敗：" & ex.Message)
         End Try
         Return FenvodexCommandExecutionResult.Ok("AP 已切換策略為" & If(simulated, "模擬", "正式") & "。")
+    End Function
+    ''' <summary>The 群組 of the row whose published id (BuildStableStrategyGroupId) is strategyGroupId; Nothing when none is.</summary>
+    Private Function FindGroupNameByStrategyGroupId(strategyGroupId As String) As String
+        Return dt_Group_Signal.Rows.Cast(Of DataRow)().Where(Function(r) BuildStableStrategyGroupId(r) = strategyGroupId).Select(Function(r) SafeString(r("群組"))).FirstOrDefault()
     End Function
     Private Async Sub ApplyStrategySettings(strategyGroupId As String, groupName As String, settings As JObject)
         If dt_Group_Signal Is Nothing Then

@@ -130,6 +130,36 @@ Public Class NetworkJobsTests
                                          k("message")("data")("items").Any(Function(i) i.Value(Of String)("productCode") = symb AndAlso i.Value(Of Integer)("stockQty") = 2), 15))
         Assert.NotNull(WaitKept("sync", Function(k) k.Value(Of Long)("seq") > before AndAlso k.Value(Of String)("type") = "account.summary.updated", 5))
     End Sub
+
+    ' 手機切換策略模式，指令只帶策略群組快照中的 id：該群組切換為模擬；不屬於任何群組的 id 回報失敗
+    <Fact>
+    Public Sub MobileSync_StrategyModeByGroupId_SwitchesThatGroup()
+        Assert.True(CTTradingUi.ConnectMobileSync(), "手機同步沒有連線")
+        Dim name = "模式群組" & New Random().Next(1000, 9999)
+        Dim ids = CTTradingUi.Run(Function(f)
+                                      CTTradingUi.AddGroup(f, name)
+                                      f.SchedulePublishStrategyGroupsSnapshot()
+                                      Return {FenvodexDeviceIdentity.GetOrCreateApDeviceUuidForInstance(Nothing), f.Cmb_Broker_Acc.Text}
+                                  End Function)
+        Dim snapshot = WaitKept("sync", Function(k) k.Value(Of String)("type") = "strategy.groups.snapshot" AndAlso k("message")("data")("items").Any(Function(i) i.Value(Of String)("name") = name), 15)
+        Assert.NotNull(snapshot)
+        Dim item = snapshot("message")("data")("items").Where(Function(i) i.Value(Of String)("name") = name).First()
+        Dim modeResult = Function(groupId As String)
+                             Dim dispatched = PostStub("sync/dispatch?deviceId=" & Uri.EscapeDataString(ids(0)) & "&commandType=strategy_mode&accountId=" & ids(1), "{""strategyGroupId"":""" & groupId & """,""simulated"":true}")
+                             Dim deadline = DateTime.UtcNow.AddSeconds(15)
+                             Do
+                                 Using http As New HttpClient()
+                                     Dim command = JObject.Parse(http.GetStringAsync(StubUrl & "sync/command?commandId=" & dispatched.Value(Of String)("commandId")).Result)
+                                     If command("result") IsNot Nothing Then Return command("result")("data").Value(Of String)("message")
+                                 End Using
+                                 Thread.Sleep(300)
+                             Loop Until DateTime.UtcNow > deadline
+                             Return ""
+                         End Function
+        Assert.Equal("AP 已切換策略為模擬。", modeResult(item.Value(Of String)("id")))
+        Assert.True(CTTradingUi.Run(Function(f) CBool(CType(CTTradingUi.Field(f, "dt_Group_Signal"), DataTable).Rows.Find(name)("模擬Check"))), "群組沒有切換為模擬")
+        Assert.StartsWith("策略模式切換失敗：找不到策略群組", modeResult("strategy_0"))
+    End Sub
 #End Region
 
 #Region "TradingView 快訊"

@@ -130,6 +130,36 @@ Public Class NetworkJobsTests
                                          k("message")("data")("items").Any(Function(i) i.Value(Of String)("productCode") = symb AndAlso i.Value(Of Integer)("stockQty") = 2), 15))
         Assert.NotNull(WaitKept("sync", Function(k) k.Value(Of Long)("seq") > before AndAlso k.Value(Of String)("type") = "account.summary.updated", 5))
     End Sub
+
+    ' 手機切換策略模式，指令只帶策略群組快照中的 id：該群組切換為模擬；不屬於任何群組的 id 回報失敗
+    <Fact>
+    Public Sub MobileSync_StrategyModeByGroupId_SwitchesThatGroup()
+        Assert.True(CTTradingUi.ConnectMobileSync(), "手機同步沒有連線")
+        Dim name = "模式群組" & New Random().Next(1000, 9999)
+        Dim ids = CTTradingUi.Run(Function(f)
+                                      CTTradingUi.AddGroup(f, name)
+                                      f.SchedulePublishStrategyGroupsSnapshot()
+                                      Return {FenvodexDeviceIdentity.GetOrCreateApDeviceUuidForInstance(Nothing), f.Cmb_Broker_Acc.Text}
+                                  End Function)
+        Dim snapshot = WaitKept("sync", Function(k) k.Value(Of String)("type") = "strategy.groups.snapshot" AndAlso k("message")("data")("items").Any(Function(i) i.Value(Of String)("name") = name), 15)
+        Assert.NotNull(snapshot)
+        Dim item = snapshot("message")("data")("items").Where(Function(i) i.Value(Of String)("name") = name).First()
+        Dim modeResult = Function(groupId As String)
+                             Dim dispatched = PostStub("sync/dispatch?deviceId=" & Uri.EscapeDataString(ids(0)) & "&commandType=strategy_mode&accountId=" & ids(1), "{""strategyGroupId"":""" & groupId & """,""simulated"":true}")
+                             Dim deadline = DateTime.UtcNow.AddSeconds(15)
+                             Do
+                                 Using http As New HttpClient()
+                                     Dim command = JObject.Parse(http.GetStringAsync(StubUrl & "sync/command?commandId=" & dispatched.Value(Of String)("commandId")).Result)
+                                     If command("result") IsNot Nothing Then Return command("result")("data").Value(Of String)("message")
+                                 End Using
+                                 Thread.Sleep(300)
+                             Loop Until DateTime.UtcNow > deadline
+                             Return ""
+                         End Function
+        Assert.Equal("AP 已切換策略為模擬。", modeResult(item.Value(Of String)("id")))
+        Assert.True(CTTradingUi.Run(Function(f) CBool(CType(CTTradingUi.Field(f, "dt_Group_Signal"), DataTable).Rows.Find(name)("模擬Check"))), "群組沒有切換為模擬")
+        Assert.StartsWith("策略模式切換失敗：找不到策略群組", modeResult("strategy_0"))
+    End Sub
 #End Region
 
 #Region "TradingView 快訊"
@@ -154,6 +184,38 @@ Public Class NetworkJobsTests
                              End Function, 15), "快訊沒有更新訊號")
         Assert.StartsWith("TXF," & name & "(TXF),", File.ReadAllText(folder & name & "(TXF).txt"))
     End Sub
+
+    ' 中繼的二進位訊框（BinaryFormatter 的 DataTable，與 SetReturn_Notify 送出的相同）照常讀入；其他型別的物件不被建立
+    <Fact>
+    Public Sub TradingView_BinaryFrame_ReadsDataTable_BuildsNoOtherType()
+        Dim table As New DataTable("SubSignal")
+        table.Columns.Add("訂閱方案") : table.Columns.Add("到期日", GetType(Date))
+        table.Rows.Add("訊框方案", Date.Today)
+        Dim result = CTTradingUi.Run(Function(f)
+                                         f.Websocket_DataReceived(Nothing, New WebSocket4Net.DataReceivedEventArgs(Frame(table)))
+                                         Dim read = CType(CTTradingUi.Field(f, "dt_SubSignal"), DataTable).Rows(0)("訂閱方案").ToString()
+                                         Dim err = Record.Exception(Sub() f.Websocket_DataReceived(Nothing, New WebSocket4Net.DataReceivedEventArgs(Frame(New FrameProbe()))))
+                                         Return {read, (err IsNot Nothing).ToString(), FrameProbe.Built.ToString()}
+                                     End Function)
+        Assert.Equal({"訊框方案", "True", "False"}, result)
+    End Sub
+
+    Private Shared Function Frame(graph As Object) As Byte()
+        Using stream As New MemoryStream()
+            Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            formatter.Serialize(stream, graph)
+            Return stream.ToArray()
+        End Using
+    End Function
+
+    <Serializable>
+    Private Class FrameProbe
+        Friend Shared Built As Boolean
+        <Runtime.Serialization.OnDeserialized>
+        Private Sub Done(context As Runtime.Serialization.StreamingContext)
+            Built = True
+        End Sub
+    End Class
 
     Private Shared Function PostHook(json As String) As JObject
         Using http As New HttpClient()

@@ -252,18 +252,16 @@ Partial Public Class CTTrading
     End Sub
 
     ''' <summary>
-    ''' Binds only the types that a serialized DataTable names (its Xml remoting form names DataTable
-    ''' and Version; its Binary form adds the rest), whatever assembly the frame gives for them.
-    ''' Any other type in a frame is refused before it is built.
+    ''' Binds only the types that a DataTable serialized in its default (Xml) remoting form names, as
+    ''' SetReturn_Notify sends it: DataTable and Version. Any other type in a frame is refused before it is built.
     ''' </summary>
     Private NotInheritable Class DataTableFrameBinder
         Inherits Runtime.Serialization.SerializationBinder
 
-        Private Shared ReadOnly Allowed As Type() = {GetType(DataTable), GetType(Version), GetType(SerializationFormat), GetType(MappingType), GetType(DataSetDateTime),
-            GetType(PropertyCollection), GetType(ArrayList), GetType(BitArray), GetType(Hashtable), Type.GetType("System.UnitySerializationHolder")}
+        Private Shared ReadOnly Allowed As Type() = {GetType(DataTable), GetType(Version)}
 
         Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
-            Dim found As Type = Allowed.FirstOrDefault(Function(t) t IsNot Nothing AndAlso t.FullName = typeName)
+            Dim found As Type = Allowed.FirstOrDefault(Function(t) t.FullName = typeName)
             If found Is Nothing Then Throw New Runtime.Serialization.SerializationException("訊號資料含不接受的型別：" & typeName)
             Return found
         End Function

@@ -108,13 +108,13 @@ Partial Public Class CTLogin
         Select Case True
             Case (findDr IsNot Nothing)
                 findDr("帳號") = SetBase64(ID)
-                findDr("密碼") = SetBase64(PW)
+                findDr("密碼") = SetProtectPW(PW)
 
             Case (findDr Is Nothing)
                 Dim newDr As DataRow = dt_AccountID.NewRow()
                 newDr("劵商") = Broker
                 newDr("帳號") = SetBase64(ID)
-                newDr("密碼") = SetBase64(PW)
+                newDr("密碼") = SetProtectPW(PW)
                 dt_AccountID.Rows.Add(newDr)
         End Select
 
@@ -147,7 +147,7 @@ Partial Public Class CTLogin
 
         Dim findDr = dt_AccountID.Rows.Find(Broker)
         If findDr IsNot Nothing Then
-            Return GetBase64(CStr(findDr("密碼")))
+            Return If(GetProtectPW(CStr(findDr("密碼"))), GetBase64(CStr(findDr("密碼"))))
         Else
             Return ""
         End If
@@ -169,6 +169,18 @@ Partial Public Class CTLogin
     End Function
     Public Function GetBase64(ByVal value As String) As String
         Return System.Text.Encoding.Unicode.GetString(Convert.FromBase64String(value))
+    End Function
+    '密碼以目前使用者的資料保護(DPAPI)加密後保存；解不開的值(舊版存的)傳回 Nothing，由呼叫端照舊讀取
+    Public Function SetProtectPW(ByVal value As String) As String
+        If value = "" Then Return ""
+        Return Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.Unicode.GetBytes(value), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+    End Function
+    Public Function GetProtectPW(ByVal value As String) As String
+        Try
+            Return System.Text.Encoding.Unicode.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(value), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            Return Nothing
+        End Try
     End Function
     Function GetUUID() As String
         Dim UUID As String = ""

@@ -270,4 +270,33 @@ Public Class CTLoginTests
             SMSVerifier.Init()
         End Try
     End Sub
+
+    ' 記住帳號：券商密碼存進 DB\UserAccountID 時不是可還原的 Base64；按台新時表單填回同一密碼，舊版存的 Base64 也照樣填回
+    <Fact>
+    Public Sub SavedAccount_FilePassword_NotBase64_FillsTheFormAgain()
+        Dim accounts = Path.Combine(Application.StartupPath, "DB", "UserAccountID")
+        CTTradingUi.OnUi(Sub()
+            Try
+                Dim login = StartProgram()
+                login.Btn_Login.Text = "台新"
+                login.TB_Login_ID.Text = "A123456789"
+                login.TB_Login_PW.Text = "pw-Secret9"
+                login.Btn_SaveAcc.Checked = False
+                CTTradingUi.Click(login.Btn_SaveAcc)
+                Assert.DoesNotContain(login.SetBase64("pw-Secret9"), File.ReadAllText(accounts))
+                login.TB_Login_PW.Text = ""
+                CTTradingUi.Click(login.Btn_YuanFu)
+                Assert.Equal("pw-Secret9", login.TB_Login_PW.Text)
+
+                EndProgram()
+                File.WriteAllText(accounts, "<DocumentElement><AccountID><劵商>台新</劵商><帳號>" & login.SetBase64("A123456789") & "</帳號><密碼>" & login.SetBase64("pw-Old1") & "</密碼></AccountID></DocumentElement>")
+                login = StartProgram()
+                CTTradingUi.Click(login.Btn_YuanFu)
+                Assert.Equal("pw-Old1", login.TB_Login_PW.Text)
+            Finally
+                EndProgram()
+                File.Delete(accounts)
+            End Try
+        End Sub)
+    End Sub
 End Class

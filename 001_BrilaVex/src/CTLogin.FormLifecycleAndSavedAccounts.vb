@@ -218,7 +218,7 @@ Partial Public Class CTLogin
         Btn_SaveAcc.Checked = My.Settings.Login_SaveAccount
         If Btn_SaveAcc.Checked Then
             TB_Login_ID.Text = My.Settings.Login_ID
-            TB_Login_PW.Text = My.Settings.Login_PW
+            TB_Login_PW.Text = If(GetProtectPW(My.Settings.Login_PW), My.Settings.Login_PW)
         End If
         Btn_AutoLogin.Checked = My.Settings.Login_AutoLogin
         Btn_Login.Text = My.Settings.Broker_Name
@@ -243,7 +243,7 @@ Partial Public Class CTLogin
     Public Sub SetSaveLoginINFO()
         My.Settings.Login_SaveAccount = Btn_SaveAcc.Checked
         My.Settings.Login_ID = If(Btn_SaveAcc.Checked = True, TB_Login_ID.Text, "")
-        My.Settings.Login_PW = If(Btn_SaveAcc.Checked = True, TB_Login_PW.Text, "")
+        My.Settings.Login_PW = If(Btn_SaveAcc.Checked = True, SetProtectPW(TB_Login_PW.Text), "")
         My.Settings.Login_AutoLogin = Btn_AutoLogin.Checked
         My.Settings.Broker_Name = Btn_Login.Text
     End Sub

@@ -299,4 +299,28 @@ Public Class CTLoginTests
             End Try
         End Sub)
     End Sub
+
+    ' 記住帳號後關閉登入畫面：設定的 Login_PW 不是明文；再次啟動時表單填回同一密碼，舊版存的明文也照樣填回
+    <Fact>
+    Public Sub SavedAccount_SettingPassword_NotPlain_FillsTheFormAgain()
+        Dim settings = Global.BrilaVex.My.MySettings.Default
+        CTTradingUi.OnUi(Sub()
+            Try
+                Dim login = StartProgram()
+                login.TB_Login_ID.Text = "A123456789"
+                login.TB_Login_PW.Text = "pw-Secret9"
+                login.Btn_SaveAcc.Checked = True
+                login.Close()
+                Assert.NotEqual("pw-Secret9", settings.Login_PW)
+                Assert.Equal("pw-Secret9", StartProgram().TB_Login_PW.Text)
+
+                settings.Login_PW = "pwOld123"
+                Assert.Equal("pwOld123", StartProgram().TB_Login_PW.Text)
+            Finally
+                EndProgram()
+                settings.Login_SaveAccount = False : settings.Login_ID = "" : settings.Login_PW = ""
+                File.Delete(Path.Combine(Application.StartupPath, "DB", "UserAccountID"))
+            End Try
+        End Sub)
+    End Sub
 End Class

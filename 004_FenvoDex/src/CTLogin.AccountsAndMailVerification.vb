@@ -41,12 +41,12 @@ Partial Public Class CTLogin
         Select Case Account IsNot Nothing
             Case True
                 Account("帳號") = SetBase64(ID)
-                Account("密碼") = SetBase64(PW)
+                Account("密碼") = SetProtectPW(PW)
             Case False
                 Dim newAccount = dt_AccountID.NewRow()
                 newAccount("劵商") = Broker
                 newAccount("帳號") = SetBase64(ID)
-                newAccount("密碼") = SetBase64(PW)
+                newAccount("密碼") = SetProtectPW(PW)
                 dt_AccountID.Rows.Add(newAccount)
         End Select
     End Sub
@@ -81,7 +81,7 @@ Partial Public Class CTLogin
     Public Function GetAccountPW(Broker As String) As String
         Dim Account = dt_AccountID.Rows.Find(Broker)
         If Account IsNot Nothing Then
-            Return GetBase64(Account("密碼"))
+            Return If(GetProtectPW(Account("密碼")), GetBase64(Account("密碼")))
         Else
             Return ""
         End If
@@ -113,6 +113,23 @@ Partial Public Class CTLogin
     ''' </summary>
     Public Function GetBase64(value As String) As String
         Return Encoding.Unicode.GetString(Convert.FromBase64String(value))
+    End Function
+    ''' <summary>
+    ''' 密碼以目前使用者的資料保護(DPAPI)加密後保存；"" 仍存成 ""。
+    ''' </summary>
+    Public Function SetProtectPW(value As String) As String
+        If value = "" Then Return ""
+        Return Convert.ToBase64String(ProtectedData.Protect(Encoding.Unicode.GetBytes(value), Nothing, DataProtectionScope.CurrentUser))
+    End Function
+    ''' <summary>
+    ''' 解不開的值(舊版存的 Base64 或明文)傳回 Nothing，由呼叫端照舊讀取。
+    ''' </summary>
+    Public Function GetProtectPW(value As String) As String
+        Try
+            Return Encoding.Unicode.GetString(ProtectedData.Unprotect(Convert.FromBase64String(value), Nothing, DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            Return Nothing
+        End Try
     End Function
 
     Public Function GetUUID() As String
@@ -155,7 +172,7 @@ Partial Public Class CTLogin
         Btn_SaveAcc.Checked = My.Settings.Login_SaveAccount
         If Btn_SaveAcc.Checked Then
             TB_Login_ID.Text = My.Settings.Login_ID
-            TB_Login_PW.Text = My.Settings.Login_PW
+            TB_Login_PW.Text = If(GetProtectPW(My.Settings.Login_PW), My.Settings.Login_PW)
         End If
 
         ' An old My.Settings auto-login value is copied into the user config only when the config
@@ -184,7 +201,7 @@ Partial Public Class CTLogin
 
         '設定憑證檔案路徑
         TB_PingZhengPath.Text = My.Settings.PengZhengPath
-        TB_PingZhengPW.Text = My.Settings.PengZhengPW
+        TB_PingZhengPW.Text = If(GetProtectPW(My.Settings.PengZhengPW), My.Settings.PengZhengPW)
     End Sub
 
     Public Sub SetLoginPage()
@@ -206,7 +223,7 @@ Partial Public Class CTLogin
         ' When saving is off, the stored ID and password are blanked rather than left as they
         ' were.
         My.Settings.Login_ID = If(Btn_SaveAcc.Checked, TB_Login_ID.Text, "")
-        My.Settings.Login_PW = If(Btn_SaveAcc.Checked, TB_Login_PW.Text, "")
+        My.Settings.Login_PW = If(Btn_SaveAcc.Checked, SetProtectPW(TB_Login_PW.Text), "")
         ' 關閉程式時主視窗可能已先關閉：此時不再取用 CTTrading（取用會重新建立主視窗）
         If Application.OpenForms.OfType(Of CTTrading).Any Then CTTrading.SetUserConfig("自動登入", Btn_AutoLogin.Checked)
         My.Settings.Login_AutoLogin = Btn_AutoLogin.Checked
@@ -215,7 +232,7 @@ Partial Public Class CTLogin
 
         '儲存憑證檔案路徑
         My.Settings.PengZhengPath = TB_PingZhengPath.Text
-        My.Settings.PengZhengPW = TB_PingZhengPW.Text
+        My.Settings.PengZhengPW = SetProtectPW(TB_PingZhengPW.Text)
     End Sub
 
     ''' <summary>

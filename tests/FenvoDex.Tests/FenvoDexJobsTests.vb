@@ -207,6 +207,25 @@ Public Class FenvoDexJobsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' 記住帳號後關閉：帳號檔的密碼不是 Base64，設定的登入與憑證密碼不是明文；再啟動時表單填回同樣的密碼，舊版的存法也照樣填回。
+    ''' </summary>
+    <Fact>
+    Public Sub SavedAccount_PasswordsNotKeptReadable_FillTheFormAgain()
+        Dim folder As String = Nothing, domain As AppDomain = Nothing
+        Dim program = StartProgramDomain(folder, domain)
+        Try
+            Dim r = program.SaveAndFillPasswords(Path.Combine(folder, "FenvoDex.exe"))
+            Assert.DoesNotContain(Convert.ToBase64String(Text.Encoding.Unicode.GetBytes("pw-Secret9")), r(0))
+            Assert.DoesNotContain("pw-Secret9", r(0))
+            Assert.DoesNotContain("cert-Pw77", r(0))
+            Assert.Equal("pw-Secret9 cert-Pw77 pw-Secret9", r(1))
+            Assert.Equal("pwOld123 certOld1 pw-Old1", r(2))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Sub
+
     ''' <summary>測試輸出複製到新資料夾，在以它為基底的 AppDomain 中建立 ProgramRun；AppDomain 名稱不重複，程式設定從空白開始。</summary>
     Private Shared Function StartProgramDomain(ByRef folder As String, ByRef domain As AppDomain) As ProgramRun
         folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "fdx-run-" & Guid.NewGuid().ToString("N"))).FullName
@@ -230,6 +249,34 @@ Public Class ProgramRun
                                    End If
                                    Return "ended autologin=" & login.Timer_AutoLogin.Enabled
                                End Function)
+    End Function
+
+    ''' <summary>
+    ''' 康和：填入登入與憑證密碼、勾選記住帳號後關閉，傳回帳號檔與設定裡存的內容；再啟動兩次（第二次前換成舊版存法：帳號檔 Base64、設定明文），
+    ''' 各傳回表單從設定填回的登入、憑證密碼與按康和後從帳號檔填回的密碼。
+    ''' </summary>
+    Public Function SaveAndFillPasswords(exe As String) As String()
+        Dim accounts = Path.Combine(Application.StartupPath, "DB", "UserAccountID")
+        Dim settings = FenvoDex.My.MySettings.Default
+        Dim filled = Function(login As CTLogin)
+                         Dim fromSettings = login.TB_Login_PW.Text & " " & login.TB_PingZhengPW.Text
+                         FenvoDexUi.Click(login.Btn_Concord)
+                         Return fromSettings & " " & login.TB_Login_PW.Text
+                     End Function
+        RunProgram(exe, Function(login)
+                            FenvoDexUi.Click(login.Btn_Concord)
+                            login.TB_Login_PW.Text = "pw-Secret9"
+                            login.TB_PingZhengPW.Text = "cert-Pw77"
+                            login.Btn_SaveAcc.Checked = True
+                            Return ""
+                        End Function)
+        Dim saved = File.ReadAllText(accounts) & settings.Login_PW & " " & settings.PengZhengPW
+        Dim again = RunProgram(exe, filled)
+        File.WriteAllText(accounts, "<DocumentElement><AccountID><劵商>康和</劵商><帳號></帳號><密碼>" & Convert.ToBase64String(Text.Encoding.Unicode.GetBytes("pw-Old1")) & "</密碼></AccountID></DocumentElement>")
+        settings.Login_PW = "pwOld123" : settings.PengZhengPW = "certOld1"
+        Dim old = RunProgram(exe, filled)
+        File.Delete(accounts)
+        Return {saved, again, old}
     End Function
 
     ''' <summary>登入畫面所在的分頁與安裝鈕是否顯示；再選群益、按安裝鈕。</summary>

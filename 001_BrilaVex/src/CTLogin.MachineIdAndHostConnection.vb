@@ -368,7 +368,8 @@ Partial Public Class CTLogin
         DisConnect = False
     End Sub
     Private Sub Websocket_Closed(sender As Object, e As EventArgs)
-        If InvokeRequired Then
+        ' 連線事件來自連線的執行緒；Mono 在 Load 期間 InvokeRequired 仍回 False，所以有視窗控制代碼就排回 UI 執行緒
+        If InvokeRequired OrElse IsHandleCreated Then
             BeginInvoke(Sub()
                             SuspendHostReportLogSession()
                             ResetHostLoginHandshakeState()

@@ -323,4 +323,37 @@ Public Class CTLoginTests
             End Try
         End Sub)
     End Sub
+
+    ' 驗證主機連不上：登入畫面載入中（讀入記住的帳號時）連線就已關閉，訊息排回 UI 執行緒，載入完成後顯示連線失敗，程式不當掉
+    <Fact>
+    Public Sub HostClosedWhileLoginLoads_FailureShownAfterLoad()
+        Dim settings = Global.BrilaVex.My.MySettings.Default
+        CTTradingUi.OnUi(Sub()
+            Try
+                EndProgram()
+                settings.Login_SaveAccount = True : settings.Login_ID = "A123456789"
+                Dim login = CTTradingUi.Forms.CTLogin
+                Dim failure As Exception = Nothing
+                AddHandler login.TB_Login_ID.TextChanged, Sub()
+                    Dim socket As New Threading.Thread(Sub()
+                        Try
+                            GetType(CTLogin).GetMethod("Websocket_Closed", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(login, {Nothing, EventArgs.Empty})
+                        Catch ex As Exception
+                            failure = ex
+                        End Try
+                    End Sub)
+                    socket.Start() : socket.Join()
+                End Sub
+                CTTradingUi.SkipUpdatePrompt()
+                CTTradingUi.Forms.CTTrading.Show()
+                PumpUntil(Function() login.Lab_CreateError.Text = "驗證伺服器連線失敗", 10)
+
+                Assert.Null(failure)
+                Assert.Equal("驗證伺服器連線失敗", login.Lab_CreateError.Text)
+            Finally
+                EndProgram()
+                settings.Login_SaveAccount = False : settings.Login_ID = ""
+            End Try
+        End Sub)
+    End Sub
 End Class

@@ -270,4 +270,90 @@ Public Class CTLoginTests
             SMSVerifier.Init()
         End Try
     End Sub
+
+    ' 記住帳號：券商密碼存進 DB\UserAccountID 時不是可還原的 Base64；按台新時表單填回同一密碼，舊版存的 Base64 也照樣填回
+    <Fact>
+    Public Sub SavedAccount_FilePassword_NotBase64_FillsTheFormAgain()
+        Dim accounts = Path.Combine(Application.StartupPath, "DB", "UserAccountID")
+        CTTradingUi.OnUi(Sub()
+            Try
+                Dim login = StartProgram()
+                login.Btn_Login.Text = "台新"
+                login.TB_Login_ID.Text = "A123456789"
+                login.TB_Login_PW.Text = "pw-Secret9"
+                login.Btn_SaveAcc.Checked = False
+                CTTradingUi.Click(login.Btn_SaveAcc)
+                Assert.DoesNotContain(login.SetBase64("pw-Secret9"), File.ReadAllText(accounts))
+                login.TB_Login_PW.Text = ""
+                CTTradingUi.Click(login.Btn_YuanFu)
+                Assert.Equal("pw-Secret9", login.TB_Login_PW.Text)
+
+                EndProgram()
+                File.WriteAllText(accounts, "<DocumentElement><AccountID><劵商>台新</劵商><帳號>" & login.SetBase64("A123456789") & "</帳號><密碼>" & login.SetBase64("pw-Old1") & "</密碼></AccountID></DocumentElement>")
+                login = StartProgram()
+                CTTradingUi.Click(login.Btn_YuanFu)
+                Assert.Equal("pw-Old1", login.TB_Login_PW.Text)
+            Finally
+                EndProgram()
+                File.Delete(accounts)
+            End Try
+        End Sub)
+    End Sub
+
+    ' 記住帳號後關閉登入畫面：設定的 Login_PW 不是明文；再次啟動時表單填回同一密碼，舊版存的明文也照樣填回
+    <Fact>
+    Public Sub SavedAccount_SettingPassword_NotPlain_FillsTheFormAgain()
+        Dim settings = Global.BrilaVex.My.MySettings.Default
+        CTTradingUi.OnUi(Sub()
+            Try
+                Dim login = StartProgram()
+                login.TB_Login_ID.Text = "A123456789"
+                login.TB_Login_PW.Text = "pw-Secret9"
+                login.Btn_SaveAcc.Checked = True
+                login.Close()
+                Assert.NotEqual("pw-Secret9", settings.Login_PW)
+                Assert.Equal("pw-Secret9", StartProgram().TB_Login_PW.Text)
+
+                settings.Login_PW = "pwOld123"
+                Assert.Equal("pwOld123", StartProgram().TB_Login_PW.Text)
+            Finally
+                EndProgram()
+                settings.Login_SaveAccount = False : settings.Login_ID = "" : settings.Login_PW = ""
+                File.Delete(Path.Combine(Application.StartupPath, "DB", "UserAccountID"))
+            End Try
+        End Sub)
+    End Sub
+
+    ' 驗證主機連不上：登入畫面載入中（讀入記住的帳號時）連線就已關閉，訊息排回 UI 執行緒，載入完成後顯示連線失敗，程式不當掉
+    <Fact>
+    Public Sub HostClosedWhileLoginLoads_FailureShownAfterLoad()
+        Dim settings = Global.BrilaVex.My.MySettings.Default
+        CTTradingUi.OnUi(Sub()
+            Try
+                EndProgram()
+                settings.Login_SaveAccount = True : settings.Login_ID = "A123456789"
+                Dim login = CTTradingUi.Forms.CTLogin
+                Dim failure As Exception = Nothing
+                AddHandler login.TB_Login_ID.TextChanged, Sub()
+                    Dim socket As New Threading.Thread(Sub()
+                        Try
+                            GetType(CTLogin).GetMethod("Websocket_Closed", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(login, {Nothing, EventArgs.Empty})
+                        Catch ex As Exception
+                            failure = ex
+                        End Try
+                    End Sub)
+                    socket.Start() : socket.Join()
+                End Sub
+                CTTradingUi.SkipUpdatePrompt()
+                CTTradingUi.Forms.CTTrading.Show()
+                PumpUntil(Function() login.Lab_CreateError.Text = "驗證伺服器連線失敗", 10)
+
+                Assert.Null(failure)
+                Assert.Equal("驗證伺服器連線失敗", login.Lab_CreateError.Text)
+            Finally
+                EndProgram()
+                settings.Login_SaveAccount = False : settings.Login_ID = ""
+            End Try
+        End Sub)
+    End Sub
 End Class

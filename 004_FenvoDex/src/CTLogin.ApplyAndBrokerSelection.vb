@@ -395,10 +395,9 @@ Partial Public Class CTLogin
 
     Public Sub SavePingZhengPw()
         Try
-            ' Both stores get the trimmed password: My.Settings as typed, and the user config
-            ' through SetBase64.
-            My.Settings.PengZhengPW = TB_PingZhengPW.Text.Trim
-            CTTrading.SetUserConfig("憑證密碼", SetBase64(TB_PingZhengPW.Text.Trim))
+            ' Both stores get the trimmed password, kept with the user's data protection (SetProtectPW).
+            My.Settings.PengZhengPW = SetProtectPW(TB_PingZhengPW.Text.Trim)
+            CTTrading.SetUserConfig("憑證密碼", SetProtectPW(TB_PingZhengPW.Text.Trim))
         Catch ex As Exception
 
         End Try

@@ -390,8 +390,10 @@ Public Class API_YuanFu
                 CTTrading.Log_Add("API", $"{BrokerName}5.GW查詢連線 : {If(aIsConn, "已連線", "未連線")}", False, False)
                 CTLogin.Add_LoadMsg($"5.GW查詢連線 : {If(aIsConn, "已連線", "未連線")}")
                 GWQryConn = aIsConn
-                SetLoginStatus(True, "登入成功")
-                SetLoginSuccess()
+                If aIsConn Then
+                    SetLoginStatus(True, "登入成功")
+                    SetLoginSuccess()
+                End If
             End If
         Catch ex As Exception
         End Try

@@ -19,6 +19,11 @@ Public Class ApiYuanFuTests
                CTTradingUi.WaitFor(Function(f) f.GetBrokerConnectStatus() AndAlso CTTradingUi.Forms.API_YuanFu.GWQryConn)
     End Function
 
+    ' 券商 SDK 的連線事件（交易連線、GW 查詢連線），交給 API_YuanFu 接上的處理常式
+    Private Shared Sub BrokerConnEvent(api As API_YuanFu, handler As String, isConn As Boolean)
+        GetType(API_YuanFu).GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(api, {Nothing, isConn})
+    End Sub
+
     Private Shared Function Table(f As CTTrading, name As String) As DataTable
         Return CType(CTTradingUi.Field(f, name), DataTable)
     End Function
@@ -148,6 +153,28 @@ Public Class ApiYuanFuTests
         Assert.False(orders(0))
         Assert.True(orders(1))
         Assert.Equal(0, CTTradingUi.Run(Function(f) Table(f, "dt_OrderNo").Select($"代碼='{symb}'").Length))
+    End Sub
+
+    ' 網路中斷：交易連線與 GW 查詢連線先後回報未連線，券商連線維持斷線，不當作登入成功
+    <Fact>
+    Public Sub GWQueryDisconnect_IsNotTakenAsLogin()
+        Dim id = NewLoginID()
+        CTTradingUi.OpenTaishin(id, "pw1")
+        Assert.True(WaitLoggedIn(id))
+        Try
+            Dim after = CTTradingUi.Run(Function(f)
+                                            Dim api = CTTradingUi.Forms.API_YuanFu
+                                            BrokerConnEvent(api, "MasterFutTradeAPI_OnConnEvent", False)
+                                            BrokerConnEvent(api, "MasterFutTradeAPI_OnGWQryConnEvent", False)
+                                            Return {f.GetBrokerConnectStatus(), api.Timer_ReturnProfit.Enabled, api.GWQryConn}
+                                        End Function)
+            Assert.Equal({False, False, False}, after)
+        Finally
+            CTTradingUi.Run(Function(f)
+                                CTTradingUi.Forms.API_YuanFu.Timer_Disconnection.Stop()
+                                Return True
+                            End Function)
+        End Try
     End Sub
 
     <Fact>

@@ -809,9 +809,9 @@ Public Class API_YuanFu
         If GWQryConn = False Then
             Exit Sub
         End If
-        ' From 15:00 onward the after-hours query kind is used instead of the day-session one. The
-        ' same cutoff is used in GetAccountMoney.
-        If DateTime.Now.TimeOfDay >= TimeSpan.Parse("15:00:00") Then
+        ' From 15:00 until the night session closes at 05:00 the after-hours query kind is used
+        ' instead of the day-session one. The same cutoff is used in GetAccountMoney.
+        If DateTime.Now.TimeOfDay >= TimeSpan.Parse("15:00:00") OrElse DateTime.Now.TimeOfDay < TimeSpan.Parse("05:00:00") Then
             GetAccountOrder_Aft()
         Else
             ' Queries may be triggered from timers or API callbacks. This re-enters on the UI
@@ -854,7 +854,7 @@ Public Class API_YuanFu
         ' the margin result below.
         CTTrading.Update_Acc_Money("USD", 0, 0, 0)
 
-        If DateTime.Now.TimeOfDay >= TimeSpan.Parse("15:00:00") Then
+        If DateTime.Now.TimeOfDay >= TimeSpan.Parse("15:00:00") OrElse DateTime.Now.TimeOfDay < TimeSpan.Parse("05:00:00") Then
             GetAccountMoney_Aft()
         Else
             If Me.InvokeRequired Then

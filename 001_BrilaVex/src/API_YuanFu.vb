@@ -268,9 +268,9 @@ Public Class API_YuanFu
         CTTrading.Log_Add("API", $"執行登入 {LoginID}" & vbCrLf, False, False)
         ' Always connects over a socket with demo mode on.
         fMasterFutTradeAPI.Connect(LoginID, LoginPWD, tmpfutSvrKind, tmpfutDemoMode)
-        ' Set immediately after Connect returns, before any connection event arrives. After that
-        ' point SetLoginStatus no longer writes progress or failure messages to the login form.
-        LoginState = True
+        ' Cleared immediately after Connect returns, before any connection event arrives, so that
+        ' SetLoginStatus reports this login's progress or failure on the login form.
+        LoginState = False
     End Sub
     Public Sub APILogout(ByVal sMsg As String)
         If fMasterFutTradeAPI Is Nothing Then
@@ -304,6 +304,7 @@ Public Class API_YuanFu
                 ' Bad credentials are recognised only by this exact message text. Any change in
                 ' the wording from the API falls through to a plain log line.
                 If aMsg.ToString = "[Login] Auth Failed: error Msg=帳號或密碼輸入錯誤，請確認後重新輸入！" Then
+                    LoginState = True
                     CTLogin.LoginFail("帳號或密碼輸入錯誤，請確認後重新輸入！")
                 End If
             End If
@@ -407,14 +408,15 @@ Public Class API_YuanFu
         End If
 
         CTTrading.SetBrokerConnectStatus(bSuccess)
-        ' Login-form messages are shown only before a login has been started or after a logout,
-        ' because that is when LoginState is False.
+        ' Login-form messages are shown while LoginState is False: it is set once a bad-credentials
+        ' failure has been shown there, so the drop that follows it is not reported over it. A drop
+        ' ("False") shows as the trade connection being down.
         If CTLogin.Visible = True And LoginState = False Then
             If bSuccess Then
                 CTLogin.Add_LoadMsg($"驗證登入中......")
             End If
             If bSuccess = False Then
-                CTLogin.LoginFail(sMsg)
+                CTLogin.LoginFail(If(sMsg = "False", "交易連線 : 未連線", sMsg))
             End If
         End If
     End Sub

@@ -177,6 +177,38 @@ Public Class ApiYuanFuTests
         End Try
     End Sub
 
+    ' 登入畫面進度進行中（驗證成功後登入券商）交易連線中斷：登入畫面立即顯示失敗並結束進度；
+    ' 其後以錯誤密碼再登入，登入畫面留下的仍是密碼錯誤的原因
+    <Fact>
+    Public Sub TradeDrop_WhileLoginFormShown_ShowsFailure()
+        Dim id = NewLoginID()
+        CTTradingUi.OnUi(Sub()
+            Try
+                Dim login = CTLoginTests.StartProgram()
+                Dim loadMsgs = Function() CType(GetType(CTLogin).GetField("dt_Msg", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(login), DataTable).Select().Select(Function(r) r("訊息").ToString()).ToList()
+                login.CheckBox_SkipAPI.Checked = False
+                login.Btn_Login.Text = "台新"
+                login.TB_Login_ID.Text = id : login.TB_Login_PW.Text = "pw1"
+                BrilaVex.My.MySettings.Default.Apply_Mail = "member@mail.example.com"
+                Dim hostVerdict = "驗證成功|王小明|0912345678|member@mail.example.com|LitePro|正式版|2099/12/31".Split("|"c)
+                login.LoginSuccess(hostVerdict)
+                CTLoginTests.PumpUntil(Function() loadMsgs().Contains("5.GW查詢連線 : 已連線"), 10)
+                Assert.True(login.Timer_LoadAPI.Enabled)
+                BrokerConnEvent(CTTradingUi.Forms.API_YuanFu, "MasterFutTradeAPI_OnConnEvent", False)
+                Assert.Equal("交易連線 : 未連線", login.Lab_CreateError.Text)
+                Assert.False(login.Timer_LoadAPI.Enabled)
+
+                login.TB_Login_PW.Text = "wrong"
+                login.LoginSuccess(hostVerdict)
+                CTLoginTests.PumpUntil(Function() loadMsgs().Contains("4.交易連線 : 未連線"), 10)
+                Assert.Equal("帳號或密碼輸入錯誤，請確認後重新輸入！", login.Lab_CreateError.Text)
+            Finally
+                CTTradingUi.Forms.API_YuanFu.Timer_Disconnection.Stop()
+                CTLoginTests.EndProgram()
+            End Try
+        End Sub)
+    End Sub
+
     <Fact>
     Public Sub EmptyPassword_EndsInLoginFailure()
         Try

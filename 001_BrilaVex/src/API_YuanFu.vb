@@ -268,9 +268,9 @@ Public Class API_YuanFu
         CTTrading.Log_Add("API", $"執行登入 {LoginID}" & vbCrLf, False, False)
         ' Always connects over a socket with demo mode on.
         fMasterFutTradeAPI.Connect(LoginID, LoginPWD, tmpfutSvrKind, tmpfutDemoMode)
-        ' Set immediately after Connect returns, before any connection event arrives. After that
-        ' point SetLoginStatus no longer writes progress or failure messages to the login form.
-        LoginState = True
+        ' Cleared immediately after Connect returns, before any connection event arrives, so that
+        ' SetLoginStatus reports this login's progress or failure on the login form.
+        LoginState = False
     End Sub
     Public Sub APILogout(ByVal sMsg As String)
         If fMasterFutTradeAPI Is Nothing Then
@@ -304,6 +304,7 @@ Public Class API_YuanFu
                 ' Bad credentials are recognised only by this exact message text. Any change in
                 ' the wording from the API falls through to a plain log line.
                 If aMsg.ToString = "[Login] Auth Failed: error Msg=帳號或密碼輸入錯誤，請確認後重新輸入！" Then
+                    LoginState = True
                     CTLogin.LoginFail("帳號或密碼輸入錯誤，請確認後重新輸入！")
                 End If
             End If
@@ -390,8 +391,10 @@ Public Class API_YuanFu
                 CTTrading.Log_Add("API", $"{BrokerName}5.GW查詢連線 : {If(aIsConn, "已連線", "未連線")}", False, False)
                 CTLogin.Add_LoadMsg($"5.GW查詢連線 : {If(aIsConn, "已連線", "未連線")}")
                 GWQryConn = aIsConn
-                SetLoginStatus(True, "登入成功")
-                SetLoginSuccess()
+                If aIsConn Then
+                    SetLoginStatus(True, "登入成功")
+                    SetLoginSuccess()
+                End If
             End If
         Catch ex As Exception
         End Try
@@ -405,14 +408,15 @@ Public Class API_YuanFu
         End If
 
         CTTrading.SetBrokerConnectStatus(bSuccess)
-        ' Login-form messages are shown only before a login has been started or after a logout,
-        ' because that is when LoginState is False.
+        ' Login-form messages are shown while LoginState is False: it is set once a bad-credentials
+        ' failure has been shown there, so the drop that follows it is not reported over it. A drop
+        ' ("False") shows as the trade connection being down.
         If CTLogin.Visible = True And LoginState = False Then
             If bSuccess Then
                 CTLogin.Add_LoadMsg($"驗證登入中......")
             End If
             If bSuccess = False Then
-                CTLogin.LoginFail(sMsg)
+                CTLogin.LoginFail(If(sMsg = "False", "交易連線 : 未連線", sMsg))
             End If
         End If
     End Sub
@@ -807,9 +811,9 @@ Public Class API_YuanFu
         If GWQryConn = False Then
             Exit Sub
         End If
-        ' From 15:00 onward the after-hours query kind is used instead of the day-session one. The
-        ' same cutoff is used in GetAccountMoney.
-        If DateTime.Now.TimeOfDay >= TimeSpan.Parse("15:00:00") Then
+        ' From 15:00 until the night session closes at 05:00 the after-hours query kind is used
+        ' instead of the day-session one. The same cutoff is used in GetAccountMoney.
+        If DateTime.Now.TimeOfDay >= TimeSpan.Parse("15:00:00") OrElse DateTime.Now.TimeOfDay < TimeSpan.Parse("05:00:00") Then
             GetAccountOrder_Aft()
         Else
             ' Queries may be triggered from timers or API callbacks. This re-enters on the UI
@@ -852,7 +856,7 @@ Public Class API_YuanFu
         ' the margin result below.
         CTTrading.Update_Acc_Money("USD", 0, 0, 0)
 
-        If DateTime.Now.TimeOfDay >= TimeSpan.Parse("15:00:00") Then
+        If DateTime.Now.TimeOfDay >= TimeSpan.Parse("15:00:00") OrElse DateTime.Now.TimeOfDay < TimeSpan.Parse("05:00:00") Then
             GetAccountMoney_Aft()
         Else
             If Me.InvokeRequired Then

@@ -408,9 +408,11 @@ Namespace ZALREREXFoundation.Commodities
             ''TickPoint
             Dim attrTickPoint As String = If(node.Attributes("TKPNT") IsNot Nothing, "TKPNT", "TickPoint")
             If node.Attributes(attrTickPoint) IsNot Nothing Then
-                ' Trailing zeros and a bare dot are removed before counting decimal places. For
-                ' example, "0.0500" becomes "0.05", which gives 2 places and format "F2".
-                Dim tpStr As String = node.Attributes(attrTickPoint).Value.TrimEnd("0"c).TrimEnd("."c)
+                ' Trailing zeros and a bare dot are removed before counting decimal places, only
+                ' when the value has a dot. For example, "0.0500" becomes "0.05", which gives 2
+                ' places and format "F2", while a whole "10" stays 10.
+                Dim tpStr As String = node.Attributes(attrTickPoint).Value
+                If tpStr.Contains(".") Then tpStr = tpStr.TrimEnd("0"c).TrimEnd("."c)
                 ''Check if this a valid tickpoint
                 If Double.TryParse(tpStr, dblValue) AndAlso dblValue <> 0 Then
                     ''Update the tick point

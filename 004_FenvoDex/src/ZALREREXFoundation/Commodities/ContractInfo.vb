@@ -452,12 +452,11 @@ Namespace ZALREREXFoundation.Commodities
             ChineseName = constractName
             Me.ZALREREXCategory = zalrerexCategory
             Dim timeValue As Integer
-            Dim _eTime, _cTime As TimeSpan
             If Integer.TryParse(eTime, timeValue) Then
-                _eTime = New TimeSpan(timeValue \ 10000, (timeValue \ 100) Mod 100, timeValue Mod 100)
+                Me.ETime = New TimeSpan(timeValue \ 10000, (timeValue \ 100) Mod 100, timeValue Mod 100)
             End If
             If Integer.TryParse(cTime, timeValue) Then
-                _cTime = New TimeSpan(timeValue \ 10000, (timeValue \ 100) Mod 100, timeValue Mod 100)
+                Me.CTime = New TimeSpan(timeValue \ 10000, (timeValue \ 100) Mod 100, timeValue Mod 100)
             End If
             Me.TickAmount = tickAmount
             ' A non-positive tick point is ignored, so the field default of 1 stays.

@@ -1009,7 +1009,8 @@ Namespace ZALREREXFoundation.Commodities
         ''' <returns>轉換好的字串.</returns>
         Public Shared Function ToFractionString(deno As Integer, val As Double) As String
             ' Formats bond-style prices. For example, deno 32 and 101.5 give "101 16/32", 0.5
-            ' gives "16/32", and 101 gives "101".
+            ' gives "16/32", and 101 gives "101". A negative price keeps its sign, so -101.5
+            ' gives "-101 16/32" and -0.5 gives "-16/32", as ParseFromFractionString reads them.
             If val = 0 Then
                 Return "0"
             End If
@@ -1019,9 +1020,9 @@ Namespace ZALREREXFoundation.Commodities
             Dim intPart As Integer = CInt(Fix(val))
             Dim fraction As Double = System.Math.Abs(val - intPart)
             Dim denoVal As Double = fraction * deno
-            Dim tmpStr As String = (If(intPart > 0, intPart.ToString(), "")) & (If(denoVal = 0, "", " " + denoVal.ToString("F0") + "/" + deno.ToString()))
+            Dim tmpStr As String = (If(intPart <> 0, intPart.ToString(), "")) & (If(denoVal = 0, "", " " + denoVal.ToString("F0") + "/" + deno.ToString()))
 
-            Return tmpStr.Trim()
+            Return If(intPart = 0 AndAlso val < 0, "-", "") & tmpStr.Trim()
         End Function
 
         ''' <summary>

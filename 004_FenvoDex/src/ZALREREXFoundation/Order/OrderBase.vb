@@ -88,12 +88,12 @@ Public Class OrderBase
     End Function
 
     ''' <summary>
-    ''' Any string made only of 0-9, a-f or A-F is decoded as hexa. Input must have even length: for
-    ''' "ABC" the array holds 1 byte and the second step reads past the end.
+    ''' Any string of even length made only of 0-9, a-f or A-F is decoded as hexa. Anything else,
+    ''' such as "ABC", is returned unchanged like other non-hexa text.
     ''' </summary>
     Public Shared Function HexaToString(ByVal hexa As String) As String '訊息可能是繁中 因此要解
         If String.IsNullOrEmpty(hexa) Then Return String.Empty
-        If Not IsHexa(hexa) Then Return hexa '舊交易室可能已經有無hexa的資料，SaveOrderExt會去取出非hexa的資料
+        If Not IsHexa(hexa) OrElse hexa.Length Mod 2 <> 0 Then Return hexa '舊交易室可能已經有無hexa的資料，SaveOrderExt會去取出非hexa的資料
 
         Dim span As Integer = hexa.Length
         Dim data As Byte() = New Byte(span \ 2 - 1) {}

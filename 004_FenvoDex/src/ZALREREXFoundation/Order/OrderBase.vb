@@ -632,9 +632,10 @@ Public Class OrderBase
     ''' </summary>
     Public Overridable Function AddTransactionOnly(ByVal deal As DealReport) As Boolean
         If deal Is Nothing Then Return False
-        ' The lists are created before the lock is taken, because the lock needs an object.
-        If _lstTransactoins Is Nothing Then _lstTransactoins = New List(Of DealReport)
-        If _hsDealReport Is Nothing Then _hsDealReport = New HashSet(Of String)
+        ' The lists are created before the lock is taken, because the lock needs an object. Only
+        ' the first one created is kept, so two threads adding the first deals share one list.
+        If _lstTransactoins Is Nothing Then Interlocked.CompareExchange(_lstTransactoins, New List(Of DealReport), Nothing)
+        If _hsDealReport Is Nothing Then Interlocked.CompareExchange(_hsDealReport, New HashSet(Of String), Nothing)
         SyncLock _lstTransactoins
             If _hsDealReport.Contains(deal.TransID) Then Return False
             ' Example: the first deal from origin "X" fixes DealOrigin. A later "Y" deal is

@@ -971,6 +971,7 @@ Public Class OrderBase
         If dict.ContainsKey("Acno") Then
             strActno = dict.Item("Acno")
             If String.IsNullOrWhiteSpace(strActno) = False Then strActno = strActno '轉統一帳號
+            _ivacNo = strActno
         End If
 
         If dict.ContainsKey("BrokerEx") Then

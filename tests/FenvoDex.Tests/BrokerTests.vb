@@ -4,6 +4,8 @@ Imports System.Windows.Forms
 Imports FenvoDex
 Imports Xunit
 Imports FenvoDex.Tests.FenvoDexUi
+Imports FenvoDex.ZALREREXFoundation.Commodities
+Imports FenvoDex.ZALREREXFoundation.Order
 
 ''' <summary>
 ''' 其他八家券商視窗：CTTrading、CTLogin 與券商視窗都在共用的 UI 執行緒上（FenvoDexUi）；
@@ -161,6 +163,65 @@ Public Class BrokerTests
                 Forms.CTLogin.SetCloseAPI()
                 Return True
             End Function)
+    End Sub
+
+    ''' <summary>
+    ''' 國票商品檔：XML 的整數跳動點 TKPNT="10" 照 10 點檢查；SetCommodity 的參數建構保存收盤與結算時間；
+    ''' 分母 32 的報價，負價保留整數部分與正負號，並能由 ParseFromFractionString 讀回。
+    ''' </summary>
+    <Fact>
+    Public Sub ZALREREXContract_WholeTickPoint_Times_AndNegativeFractionPrices()
+        Dim doc As New Xml.XmlDocument()
+        doc.LoadXml("<C STOCK=""ES"" TCODE=""CME"" MTYPE=""1"" TKPNT=""10""/>")
+        Dim es As New ContractInfo(doc.DocumentElement)
+        Assert.False(es.IsFitTickPoint(15))
+        Assert.True(es.IsFitTickPoint(20))
+        Dim zb As New ContractInfo("CBT", "F", "ZB", "美國長債", "IR", 31.25, 1 / 32, 1000, 32, "134500", "050000", "USD")
+        Assert.Equal(New TimeSpan(13, 45, 0), zb.ETime)
+        Assert.Equal(New TimeSpan(5, 0, 0), zb.CTime)
+        Assert.Equal("-101 16/32", zb.ToPriceString(-101.5))
+        Assert.Equal("-2", zb.ToPriceString(-2))
+        Assert.Equal("-16/32", zb.ToPriceString(-0.5))
+        Assert.Equal(-101.5D, ContractInfo.ParseFromFractionString(zb.ToPriceString(-101.5)))
+    End Sub
+
+    ''' <summary>
+    ''' 國票委託回報（OrderBase.FromDSV）：舊資料的 HexaUserDefine "123" 位數為奇數，照原文讀回；
+    ''' 商品檔裡沒有的商品，帳號取自回報本身。
+    ''' </summary>
+    <Fact>
+    Public Sub ZALREREXOrderDsv_OddHexaAndUnknownCommodity_KeepTextAndAccount()
+        Dim dsv = String.Join(OrderBase.Delimiter, "Type=OrderBase", "Acno=1234567", "BrokerEx=9A00", "Exchange=CME", "Symbol=NQZ9",
+                              "ProductID=CME.NQZ9", "OrderNo=A0001", "Side=Buy", "Qty=1", "HexaMessage=" & OrderBase.StringToHexa("委託成功"), "HexaUserDefine=123")
+        Dim ord = OrderBase.FromDSV(dsv, New OrderManager("國票"))
+        Assert.Equal("委託成功", ord.Message)
+        Assert.Equal("123", ord.UserDefine)
+        Assert.Equal("1234567", ord.Acno)
+        Assert.Equal("1234567", ord.UIAccount)
+    End Sub
+
+    ''' <summary>同一委託的頭兩筆成交由兩條執行緒同時交給 OrderManager.HandleDealReport：兩筆都記在委託上（一方失敗時另一方不再等它）。</summary>
+    <Fact>
+    Public Sub ZALREREXDeals_TwoThreadsAddFirstDeals_BothKept()
+        Dim d = OrderBase.Delimiter
+        Dim mgr As New OrderManager("國票")
+        Const n As Integer = 3000
+        For i = 1 To n
+            mgr.HandleReport(OrderBase.FromDSV(String.Join(d, "Acno=1234567", "BrokerEx=9A00", "Exchange=TAIFEX", "Symbol=TMFF6", "OrderNo=R" & i,
+                                                           "OrderID=R" & i, "Side=Buy", "Qty=2", "Leaves=2", "Status=Working", "UniqueKey=R" & i), mgr))
+        Next
+        Dim gate As New Barrier(2)
+        Dim fill = Sub(leg As Integer)
+                       For i = 1 To n
+                           Dim deal = DealReport.FromDSV(String.Join(d, "Acno=1234567", "BrokerEx=9A00", "Exchange=TAIFEX", "Symbol=TMFF6", "OrderNo=R" & i,
+                                                                     "TransID=R" & i & "-" & leg, "Side=Buy", "MatchQty=1", "MatchPrice=17000"))
+                           If Not gate.SignalAndWait(2000) Then Exit For
+                           mgr.HandleDealReport(deal)
+                       Next
+                   End Sub
+        Task.WaitAll(Task.Run(Sub() fill(1)), Task.Run(Sub() fill(2)))
+        Dim lost = Enumerable.Range(1, n).Count(Function(i) mgr.GetOrderByOrderNo("R" & i & "@9A00").Transactions.Length <> 2)
+        Assert.Equal(0, lost)
     End Sub
 
     <Fact>

@@ -408,9 +408,11 @@ Namespace ZALREREXFoundation.Commodities
             ''TickPoint
             Dim attrTickPoint As String = If(node.Attributes("TKPNT") IsNot Nothing, "TKPNT", "TickPoint")
             If node.Attributes(attrTickPoint) IsNot Nothing Then
-                ' Trailing zeros and a bare dot are removed before counting decimal places. For
-                ' example, "0.0500" becomes "0.05", which gives 2 places and format "F2".
-                Dim tpStr As String = node.Attributes(attrTickPoint).Value.TrimEnd("0"c).TrimEnd("."c)
+                ' Trailing zeros and a bare dot are removed before counting decimal places, only
+                ' when the value has a dot. For example, "0.0500" becomes "0.05", which gives 2
+                ' places and format "F2", while a whole "10" stays 10.
+                Dim tpStr As String = node.Attributes(attrTickPoint).Value
+                If tpStr.Contains(".") Then tpStr = tpStr.TrimEnd("0"c).TrimEnd("."c)
                 ''Check if this a valid tickpoint
                 If Double.TryParse(tpStr, dblValue) AndAlso dblValue <> 0 Then
                     ''Update the tick point
@@ -450,12 +452,11 @@ Namespace ZALREREXFoundation.Commodities
             ChineseName = constractName
             Me.ZALREREXCategory = zalrerexCategory
             Dim timeValue As Integer
-            Dim _eTime, _cTime As TimeSpan
             If Integer.TryParse(eTime, timeValue) Then
-                _eTime = New TimeSpan(timeValue \ 10000, (timeValue \ 100) Mod 100, timeValue Mod 100)
+                Me.ETime = New TimeSpan(timeValue \ 10000, (timeValue \ 100) Mod 100, timeValue Mod 100)
             End If
             If Integer.TryParse(cTime, timeValue) Then
-                _cTime = New TimeSpan(timeValue \ 10000, (timeValue \ 100) Mod 100, timeValue Mod 100)
+                Me.CTime = New TimeSpan(timeValue \ 10000, (timeValue \ 100) Mod 100, timeValue Mod 100)
             End If
             Me.TickAmount = tickAmount
             ' A non-positive tick point is ignored, so the field default of 1 stays.
@@ -1008,7 +1009,8 @@ Namespace ZALREREXFoundation.Commodities
         ''' <returns>轉換好的字串.</returns>
         Public Shared Function ToFractionString(deno As Integer, val As Double) As String
             ' Formats bond-style prices. For example, deno 32 and 101.5 give "101 16/32", 0.5
-            ' gives "16/32", and 101 gives "101".
+            ' gives "16/32", and 101 gives "101". A negative price keeps its sign, so -101.5
+            ' gives "-101 16/32" and -0.5 gives "-16/32", as ParseFromFractionString reads them.
             If val = 0 Then
                 Return "0"
             End If
@@ -1018,9 +1020,9 @@ Namespace ZALREREXFoundation.Commodities
             Dim intPart As Integer = CInt(Fix(val))
             Dim fraction As Double = System.Math.Abs(val - intPart)
             Dim denoVal As Double = fraction * deno
-            Dim tmpStr As String = (If(intPart > 0, intPart.ToString(), "")) & (If(denoVal = 0, "", " " + denoVal.ToString("F0") + "/" + deno.ToString()))
+            Dim tmpStr As String = (If(intPart <> 0, intPart.ToString(), "")) & (If(denoVal = 0, "", " " + denoVal.ToString("F0") + "/" + deno.ToString()))
 
-            Return tmpStr.Trim()
+            Return If(intPart = 0 AndAlso val < 0, "-", "") & tmpStr.Trim()
         End Function
 
         ''' <summary>

@@ -88,12 +88,12 @@ Public Class OrderBase
     End Function
 
     ''' <summary>
-    ''' Any string made only of 0-9, a-f or A-F is decoded as hexa. Input must have even length: for
-    ''' "ABC" the array holds 1 byte and the second step reads past the end.
+    ''' Any string of even length made only of 0-9, a-f or A-F is decoded as hexa. Anything else,
+    ''' such as "ABC", is returned unchanged like other non-hexa text.
     ''' </summary>
     Public Shared Function HexaToString(ByVal hexa As String) As String '訊息可能是繁中 因此要解
         If String.IsNullOrEmpty(hexa) Then Return String.Empty
-        If Not IsHexa(hexa) Then Return hexa '舊交易室可能已經有無hexa的資料，SaveOrderExt會去取出非hexa的資料
+        If Not IsHexa(hexa) OrElse hexa.Length Mod 2 <> 0 Then Return hexa '舊交易室可能已經有無hexa的資料，SaveOrderExt會去取出非hexa的資料
 
         Dim span As Integer = hexa.Length
         Dim data As Byte() = New Byte(span \ 2 - 1) {}
@@ -632,9 +632,10 @@ Public Class OrderBase
     ''' </summary>
     Public Overridable Function AddTransactionOnly(ByVal deal As DealReport) As Boolean
         If deal Is Nothing Then Return False
-        ' The lists are created before the lock is taken, because the lock needs an object.
-        If _lstTransactoins Is Nothing Then _lstTransactoins = New List(Of DealReport)
-        If _hsDealReport Is Nothing Then _hsDealReport = New HashSet(Of String)
+        ' The lists are created before the lock is taken, because the lock needs an object. Only
+        ' the first one created is kept, so two threads adding the first deals share one list.
+        If _lstTransactoins Is Nothing Then Interlocked.CompareExchange(_lstTransactoins, New List(Of DealReport), Nothing)
+        If _hsDealReport Is Nothing Then Interlocked.CompareExchange(_hsDealReport, New HashSet(Of String), Nothing)
         SyncLock _lstTransactoins
             If _hsDealReport.Contains(deal.TransID) Then Return False
             ' Example: the first deal from origin "X" fixes DealOrigin. A later "Y" deal is
@@ -970,6 +971,7 @@ Public Class OrderBase
         If dict.ContainsKey("Acno") Then
             strActno = dict.Item("Acno")
             If String.IsNullOrWhiteSpace(strActno) = False Then strActno = strActno '轉統一帳號
+            _ivacNo = strActno
         End If
 
         If dict.ContainsKey("BrokerEx") Then

@@ -424,7 +424,7 @@ Public Class OrderBase
     ''' </summary>
     Public Overridable ReadOnly Property History() As List(Of OrderBase)
         Get
-            If _lstHistory Is Nothing Then _lstHistory = New List(Of OrderBase)
+            If _lstHistory Is Nothing Then Interlocked.CompareExchange(_lstHistory, New List(Of OrderBase), Nothing)
             SyncLock _lstHistory
                 Return _lstHistory.ToList()
             End SyncLock
@@ -576,7 +576,7 @@ Public Class OrderBase
     ''' Add order history and set uiOrder to this instance
     ''' </summary>
     Public Overridable Sub AddOrderHistory(ByVal ord As OrderBase)
-        If _lstHistory Is Nothing Then _lstHistory = New List(Of OrderBase)
+        If _lstHistory Is Nothing Then Interlocked.CompareExchange(_lstHistory, New List(Of OrderBase), Nothing)
         SyncLock _lstHistory
             If Not _lstHistory.Contains(ord) Then _lstHistory.Add(ord)
         End SyncLock

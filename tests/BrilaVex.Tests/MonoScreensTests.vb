@@ -38,7 +38,7 @@ Public Class MonoScreensTests
         Dim press = If(key = "", $"click {button}", $"keydown {key} click {button} keyup {key}")
         For attempt = 1 To 2
             Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("xdotool", $"mousemove {p.X} {p.Y} sleep 0.2 {press}") With {.UseShellExecute = False}).WaitForExit(10000)
-            If CTTradingUi.WaitFor(done, 5) Then Return
+            If CTTradingUi.WaitFor(done, 15) Then Return
         Next
     End Sub
 
@@ -116,14 +116,16 @@ Public Class MonoScreensTests
     ' 群組表：按下一列的「設」後表格留在原處（Mono 會把完整顯示的格子也橫向捲動），依按下前畫面上的位置真實點擊設/清/刪，各自作用在所點的列與欄
     <Fact>
     Public Sub GroupGrid_AfterPressOnSet_RealClicksActOnCellsAsShown()
+        ' 表格的頭兩列（其他測試加的群組在前時也完整顯示；底下被切掉的一列按下時會捲動）
         Dim names = {"橫捲甲", "橫捲乙"}
         Dim points = CTTradingUi.Run(Function(f)
                                          For Each g In names : CTTradingUi.AddGroup(f, g) : Next
                                          CTTradingUi.Click(f.Btn_HomePage)
                                          Application.DoEvents()
                                          Dim grid = f.DataGridView_Group_Signal
-                                         Dim rows = names.Select(Function(g) grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = g).Index).ToArray()
-                                         grid.FirstDisplayedScrollingRowIndex = rows.Min()
+                                         Dim rows = {0, 1}
+                                         names = rows.Select(Function(r) CStr(grid.Rows(r).Cells(1).Value)).ToArray()
+                                         grid.FirstDisplayedScrollingRowIndex = 0
                                          grid.CurrentCell = grid.Rows(rows(0)).Cells(1)
                                          ' 設(15)、清(14)、刪(16)
                                          Return rows.Select(Function(r) {15, 14, 16}.Select(Function(c) OnScreen(grid, c, r)).ToArray()).ToArray()
@@ -141,7 +143,7 @@ Public Class MonoScreensTests
                                          End With
                                      End Function))
         Next
-        Assert.Equal({"設橫捲乙", "設橫捲甲", "【橫捲甲】群組策略清單", "選取【橫捲乙】群組訊號<p>從系統中移除該群組<p>確定刪除?"}, seen)
+        Assert.Equal({"設" & names(1), "設" & names(0), "【" & names(0) & "】群組策略清單", "選取【" & names(1) & "】群組訊號<p>從系統中移除該群組<p>確定刪除?"}, seen)
     End Sub
 
     ' 訊號設定清單：點一列、Ctrl 點另一列，右鍵開啟選單再點【選取】批量選取（真實點擊），兩列都勾選

@@ -170,18 +170,6 @@ Partial Public Class CTLogin
     Public Function GetBase64(ByVal value As String) As String
         Return System.Text.Encoding.Unicode.GetString(Convert.FromBase64String(value))
     End Function
-    '密碼以目前使用者的資料保護(DPAPI)加密後保存；解不開的值(舊版存的)傳回 Nothing，由呼叫端照舊讀取
-    Public Function SetProtectPW(ByVal value As String) As String
-        If value = "" Then Return ""
-        Return Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.Unicode.GetBytes(value), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
-    End Function
-    Public Function GetProtectPW(ByVal value As String) As String
-        Try
-            Return System.Text.Encoding.Unicode.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(value), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
-        Catch ex As Exception
-            Return Nothing
-        End Try
-    End Function
     Function GetUUID() As String
         Dim UUID As String = ""
         Dim mc As New Management.ManagementClass("Win32_ComputerSystemProduct")

@@ -157,6 +157,26 @@ Partial Public Class CTLogin
     End Sub
 #End Region
 
+#Region "保存的密碼"
+    ''' <summary>
+    ''' 密碼以目前使用者的資料保護(DPAPI)加密後保存；"" 仍存成 ""。
+    ''' </summary>
+    Public Function SetProtectPW(value As String) As String
+        If value = "" Then Return ""
+        Return Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.Unicode.GetBytes(value), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+    End Function
+    ''' <summary>
+    ''' 解不開的值(舊版存的 Base64 或明文)傳回 Nothing，由呼叫端照舊讀取。
+    ''' </summary>
+    Public Function GetProtectPW(value As String) As String
+        Try
+            Return System.Text.Encoding.Unicode.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(value), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+#End Region
+
 #Region "按鈕"
     ''' <summary>
     ''' The button toggles itself (ButtonMode CheckBox); the choice is kept for CTLogin_Shown.

@@ -114,23 +114,6 @@ Partial Public Class CTLogin
     Public Function GetBase64(value As String) As String
         Return Encoding.Unicode.GetString(Convert.FromBase64String(value))
     End Function
-    ''' <summary>
-    ''' 密碼以目前使用者的資料保護(DPAPI)加密後保存；"" 仍存成 ""。
-    ''' </summary>
-    Public Function SetProtectPW(value As String) As String
-        If value = "" Then Return ""
-        Return Convert.ToBase64String(ProtectedData.Protect(Encoding.Unicode.GetBytes(value), Nothing, DataProtectionScope.CurrentUser))
-    End Function
-    ''' <summary>
-    ''' 解不開的值(舊版存的 Base64 或明文)傳回 Nothing，由呼叫端照舊讀取。
-    ''' </summary>
-    Public Function GetProtectPW(value As String) As String
-        Try
-            Return Encoding.Unicode.GetString(ProtectedData.Unprotect(Convert.FromBase64String(value), Nothing, DataProtectionScope.CurrentUser))
-        Catch ex As Exception
-            Return Nothing
-        End Try
-    End Function
 
     Public Function GetUUID() As String
         Dim UUID As String = ""

@@ -24,6 +24,14 @@ Public Class ApiYuanFuTests
         GetType(API_YuanFu).GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(api, {Nothing, isConn})
     End Sub
 
+    ' 主視窗在前景時斷線會啟動自動重連計時器；測試結束時停下
+    Private Shared Sub StopReconnectTimer()
+        CTTradingUi.Run(Function(f)
+                            CTTradingUi.Forms.API_YuanFu.Timer_Disconnection.Stop()
+                            Return True
+                        End Function)
+    End Sub
+
     Private Shared Function Table(f As CTTrading, name As String) As DataTable
         Return CType(CTTradingUi.Field(f, name), DataTable)
     End Function
@@ -170,10 +178,7 @@ Public Class ApiYuanFuTests
                                         End Function)
             Assert.Equal({False, False, False}, after)
         Finally
-            CTTradingUi.Run(Function(f)
-                                CTTradingUi.Forms.API_YuanFu.Timer_Disconnection.Stop()
-                                Return True
-                            End Function)
+            StopReconnectTimer()
         End Try
     End Sub
 
@@ -220,11 +225,7 @@ Public Class ApiYuanFuTests
             Assert.True(CTTradingUi.WaitFor(Function(f) CTTradingUi.Forms.CTLogin.Lab_CreateError.Text = "帳號或密碼輸入錯誤，請確認後重新輸入！"))
             Assert.False(CTTradingUi.Run(Function(f) f.GetBrokerConnectStatus() OrElse CTTradingUi.Forms.API_YuanFu.TxConn))
         Finally
-            ' 主視窗在前景時斷線會啟動自動重連計時器；測試結束時停下
-            CTTradingUi.Run(Function(f)
-                                CTTradingUi.Forms.API_YuanFu.Timer_Disconnection.Stop()
-                                Return True
-                            End Function)
+            StopReconnectTimer()
         End Try
     End Sub
 End Class

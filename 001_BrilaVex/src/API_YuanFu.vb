@@ -559,6 +559,7 @@ Public Class API_YuanFu
             End If
 
         Catch ex As Exception
+            CTTrading.Log_Add("異常", BrokerName & "[下單] 委託失敗，" & ex.Message, False, True)
         End Try
     End Sub
     ''' <summary>
@@ -598,6 +599,7 @@ Public Class API_YuanFu
             End If
 
         Catch ex As Exception
+            CTTrading.Log_Add("異常", BrokerName & "[下單] 平倉委託失敗，" & ex.Message, False, True)
         End Try
     End Sub
     ''' <summary>
